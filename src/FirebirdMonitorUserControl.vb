@@ -1,0 +1,69 @@
+Imports FirebirdSql.Data.FirebirdClient
+
+Public Class FirebirdMonitorUserControl
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    Private _cs As String
+    Private _con As FbConnection
+    Private _status As FbDatabaseInfo
+
+    Sub New(ByVal cs As String)
+        Me.New()
+        _cs = cs
+    End Sub
+
+    Private Sub FirebirdMonitorUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ConnectionStringTextBox.Text = _cs
+        ' The control must already sit on a form when it loads. Closing that form stops the timer
+        ' and closes the connection.
+        AddHandler Me.ParentForm.Closing, AddressOf FormClosing
+
+        changeConnection(_cs)
+        SecondTimer.Enabled = True
+    End Sub
+
+    Private Sub changeConnection(ByVal cs As String)
+        Try
+            ' The new string is kept even if the open below fails.
+            _cs = cs
+            ' The previous connection is closed first, so only one is held open at a time.
+            If _con IsNot Nothing Then _con.Close()
+            _con = New FbConnection(cs)
+            _con.Open()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub updateStatus()
+        Try
+            ' A new info object is built on each refresh and shown in the property grid.
+            _status = New FbDatabaseInfo(_con)
+            Me.PropertyGrid.SelectedObject = _status
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub FormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Try
+            SecondTimer.Enabled = False
+            If _con IsNot Nothing Then _con.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub ChangeConnectionButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeConnectionButton.Click
+        changeConnection(Me.ConnectionStringTextBox.Text)
+    End Sub
+
+    Private Sub RefreshButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
+        updateStatus()
+    End Sub
+
+End Class
