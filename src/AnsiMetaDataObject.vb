@@ -124,7 +124,7 @@ Public Class AnsiMetaDataObject
     ' part and everything broader. Example: Cluster "X", Catalog "", Schema "S", Object "T" ends
     ' as "S.T".
     For i As Integer = ObjectType - 1 To 1 Step -1
-      If Me(i) = "" Then
+      If Me.Item(i) = "" Then
         LeftTruncate(i)
         Exit Sub
       End If
@@ -190,15 +190,15 @@ Public Class AnsiMetaDataObject
   Property Item() As String
     Get
       ' Reads or writes the part at this object's own ObjectType level.
-      Return Me(ObjectType)
+      Return Me.Item(ObjectType)
     End Get
     Set(ByVal Value As String)
-      Me(ObjectType) = Value
+      Me.Item(ObjectType) = Value
     End Set
   End Property
 
   <XmlIgnore()>
-  Default Property Item(ByVal ansiLevel As Level) As String
+  Property Item(ByVal ansiLevel As Level) As String
     Get
       If ansiLevel = Level.Cluster Then Return [Cluster]
       If ansiLevel = Level.Catalog Then Return [Catalog]

@@ -137,7 +137,7 @@ Public Class ComparisonResultUserControl
 
 #Region "Selection Management"
 
-    Public Event RowsSelected(ByVal sender As Object, ByVal e As RowsSelectedEventArgs) Implements IRowSelected.RowsSelected
+    Public Event RowsSelected(ByVal sender As Object, ByVal e As RowSelectionEventArgs) Implements IRowSelected.RowsSelected
 
     Public Sub SelectRows(ByVal Identifier As String, ByVal indices() As Integer, ByVal retainSelection As Boolean) Implements IRowSelected.SelectRows
 
@@ -192,7 +192,7 @@ Public Class ComparisonResultUserControl
 
     Public Event StateChanging( _
             ByVal Sender As Object, _
-            ByVal e As IVisualPropertyMemento.StateChangingEventArgs _
+            ByVal e As IVisualPropertyMementoChangeArgs _
                 ) Implements IVisualPropertyMemento.StateChanging
 
 #End Region

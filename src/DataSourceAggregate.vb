@@ -22,6 +22,13 @@ Public Class DataSourceAggregate
     ''' </summary>
     Public Groupings As New SqlExpressionCollection
 
+    ''' <summary>
+    ''' The table or view the aggregate reads from, aliased by RowSourceAlias in the FROM clause;
+    ''' normally a SqlMetaDataExpression cut to object level. Like Groupings it is serialized as a
+    ''' SqlExpression, so the serializer must know the concrete expression types.
+    ''' </summary>
+    Public RowSource As SqlExpression
+
 #Region "Properties"
     Dim _rowSourceAlias As String = "a"
 

@@ -105,6 +105,7 @@ Partial Public Class DataSourceRuleCommandUserControl
 
 #Region "Variables"
   Private _fc As RuleTreeGridController
+  Private _dsrtc As DataSourceRuleTreeCommand
 #End Region
 
 #Region "Constructor"

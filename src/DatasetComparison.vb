@@ -293,7 +293,7 @@ Partial Public Class DatasetComparison
 	''' Order matters here. Handles are named before anything is persisted, and result sets are
 	''' persisted only after the comparison has filled Progress.
 	''' </summary>
-	Public Sub Execute() Implements IRepositoryObjectExecutable.Execute
+	Public Sub Execute()
 		'Do the work
 		buildResultHandles()
 		Dim leftTable As DataTable = CType(Me.Repository.GetObject(Me.SourceLeft), IRepositoryObjectResult).Result
@@ -677,7 +677,7 @@ Partial Public Class DatasetComparison
 	''' result handles are then registered against the clone's, whose handles Execute renames from
 	''' the description.
 	''' </summary>
-	Public Function CloneAndExecute(ByVal context As RepositoryObjectExecutionContext) As RepositoryObject
+	Public Function CloneAndExecute(ByVal context As RepositoryObjectExecutionContext) As RepositoryObject Implements IRepositoryObjectExecutable.CloneAndExecute
 		Try
 			Dim ds As DatasetComparison = Me.Clone()
 			ds.SourceLeft = context.CloneAndRenameClonedObjectHandle(ds.SourceLeft)

@@ -52,7 +52,7 @@ Public Class DatasetComparisonResultSetRepositoryObject
     End Property
 
     Private _resultContainer As RepositoryObject
-    Public ReadOnly Property ResultContainer() As RepositoryObject
+    Public ReadOnly Property ResultContainer() As RepositoryObject Implements IRepositoryObjectResult.ResultContainer
         Get
             ' Lookup order: cached container, then the repository by ResultHandle, then a rebuild
             ' from the parent comparison.

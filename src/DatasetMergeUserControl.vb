@@ -5,6 +5,7 @@ Public Class DatasetMergeUserControl
     End Sub
     Private _rep As Repository
     Private _merge As RepositoryResultDataTableMerger
+    Private _roc As RepositoryObjectCollection
     Public Sub New(ByVal rep As Repository, ByVal roc As RepositoryObjectCollection)
         Me.New()
 

@@ -16,6 +16,10 @@ Public Class LOVUserControl
 
     Private _rowsText As String
     Private _rep As Repository = Repository.DefaultRepository
+    ' _agg is the working copy being edited and executed; _preCloneAgg (via _persistedAgg) is the
+    ' last executed, persisted object that it was cloned from.
+    Private _agg As DataSourceAggregate
+    Private _preCloneAgg As DataSourceAggregate
     Private _blobAggMenuItem As MenuItem
     Private _filteredGridBlobMenuItem As MenuItem
     Dim Populating As Boolean = True
@@ -732,7 +736,7 @@ Public Class LOVUserControl
 #End Region 'Menu Launchers
 
 #Region "Interface Implementation"
-    Public Event RowsSelected(ByVal sender As Object, ByVal rowsselectedeventargs As Replay.RowsSelectedEventArgs) Implements Replay.IRowSelected.RowsSelected
+    Public Event RowsSelected(ByVal sender As Object, ByVal rowsselectedeventargs As Replay.RowSelectionEventArgs) Implements Replay.IRowSelected.RowsSelected
 
     ''' <summary>
     ''' Requests for other objects' identifiers are ignored.
@@ -833,6 +837,7 @@ Public Class LOVUserControl
 
 #Region "Menu Actions"
     Private Delegate Function WrapMetadataExpressionDelegate(ByVal exp As SqlMetaDataExpression) As SqlExpression
+    Private Delegate Sub DrillInNewThreadCompleteDelegate(ByVal drill As DataSourceAggregateDrilldown)
 
 #End Region
 
@@ -852,6 +857,17 @@ Public Class LOVUserControl
 
     Private Sub ChartToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChartToolStripButton.Click
         launchChart()
+    End Sub
+
+    ''' <summary>
+    ''' Measures grid menu: select adds the current row or column to the selection, clear empties
+    ''' the row or column selection.
+    ''' </summary>
+    Private Sub SimpleAggMenuItems_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SimpleAggSelectRowMenuItem.Click, SimpleAggSelectColumnMenuItem.Click, SimpleAggClearRowMenuItem.Click, SimpleAggClearColumnMenuItem.Click
+        If sender Is SimpleAggSelectRowMenuItem Then SimpleAggGrid.SelectedRows.Add(SimpleAggGrid.Row)
+        If sender Is SimpleAggSelectColumnMenuItem Then SimpleAggGrid.SelectedCols.Add(SimpleAggGrid.Splits(0).DisplayColumns(SimpleAggGrid.Col).DataColumn)
+        If sender Is SimpleAggClearRowMenuItem Then SimpleAggGrid.SelectedRows.Clear()
+        If sender Is SimpleAggClearColumnMenuItem Then SimpleAggGrid.SelectedCols.Clear()
     End Sub
 
 #End Region

@@ -317,7 +317,7 @@ Public Class RepositoryObjectMappingForm
     End Function
     Private Function ReferencedObjectImageIndex(ByVal ro As RepositoryObject) As Integer
         Try
-            Dim rot As RepositoryObjectType = RepositoryObjectTypeDescriptionFactory.TypeDescription(ro.GetType)
+            Dim rot As String = RepositoryObjectTypeDescriptionFactory.TypeDescription(ro.GetType)
             Dim idx As Int32 = RepositoryFolderControl.GetImageIndexForTypeDescription(rot)
             Return idx
         Catch ex As Exception

@@ -1,4 +1,3 @@
-Imports System.IComparable
 
 Public Class RepositorySearchAttribute
     Implements IComparable(Of RepositorySearchAttribute)

@@ -17,13 +17,13 @@ Public MustInherit Class ApplicationPropertiesBase
             If _repositoryProperties Is Nothing Then
                 ' Filled from the default repository on first read only; later reads never go
                 ' back to the repository.
-                _repositoryProperties = Me(Repository.DefaultRepository)
+                _repositoryProperties = Me.PropertiesRepositoryObject(Repository.DefaultRepository)
             End If
             Return _repositoryProperties
         End Get
     End Property
 
-    Default Public ReadOnly Property PropertiesRepositoryObject(ByVal rep As Repository) As RespositoryStringPropertySet
+    Public ReadOnly Property PropertiesRepositoryObject(ByVal rep As Repository) As RespositoryStringPropertySet
         Get
             Dim o As RespositoryStringPropertySet = getPropertiesRepositoryObject(rep)
             ' A missing object, or a failed lookup, yields a new object with repository and
@@ -61,7 +61,7 @@ Public MustInherit Class ApplicationPropertiesBase
     Public Function Properties(ByVal rep As Repository) As StringPropertySet
         Try
             ' Returns Nothing on any failure, so callers must check the result.
-            Return Me(rep).Properties
+            Return Me.PropertiesRepositoryObject(rep).Properties
         Catch ex As Exception
             Return Nothing
         End Try

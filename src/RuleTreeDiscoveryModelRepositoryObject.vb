@@ -277,7 +277,7 @@ Public Overrides Function References() As RepositoryObjectHandleCollection
     Return result
 End Function
 
-Public Property ResultHandle() As RepositoryObjectHandle Implements IRepositoryObjectResult.ResultHandle
+Public Property ResultHandle() As RepositoryObjectHandle
     Get
         Return _resHandle
     End Get

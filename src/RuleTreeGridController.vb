@@ -171,6 +171,15 @@ Partial Public Class RuleTreeGridController
 #End Region
 
 #Region "Spline Control Ruletree event handlers"
+    ''' <summary>
+    ''' The spline control's Changed events are private, so they are reached through its interfaces.
+    ''' </summary>
+    Private Sub bindRuleTreeSplineControlEvents()
+        AddHandler RuleTreeSplineControl.SelectedRuleChanged, AddressOf SplineSelectedRuleChangedHandler
+        AddHandler CType(RuleTreeSplineControl, IRuleTreeRuleEditor).Changed, AddressOf SplineRuleChangedHandler
+        AddHandler CType(RuleTreeSplineControl, IRuleTreeRuleCollectionEditor).Changed, AddressOf SplineRuleCollectionChangedHandler
+    End Sub
+
     Private Sub SplineSelectedRuleChangedHandler(ByVal rule As Replay.RuleTreeRule)
     End Sub
 
@@ -198,6 +207,29 @@ Partial Public Class RuleTreeGridController
     End Sub
 
 #Region "filter form handling"
+    ''' <summary>
+    ''' Opens the rule tree filter window over the grid's rows, or brings the open one forward. The
+    ''' editor shares this controller's rule tree and view cache, so the tree is kept between
+    ''' windows and each edit rebinds the grid to the rows of the checked rules. The window is a
+    ''' sibling of owner, reopens where the last one was, and closes with owner.
+    ''' </summary>
+    Public Sub LaunchDataViewFilterWindow(ByVal owner As Form)
+        If _managedRuleTreeForm IsNot Nothing Then
+            FormHelper.BringToFrontAndMakeTheDamnThingVisible(_managedRuleTreeForm)
+            Return
+        End If
+        RuleTreeSplineControl = New RuleTreeSplineEditorUserControl(RuleTree, ViewCache)
+        bindRuleTreeSplineControlEvents()
+        _managedRuleTreeForm = New UserControlHostForm(owner.Text & " Filter", RuleTreeSplineControl)
+        _managedRuleTreeForm.MdiParent = owner.MdiParent
+        AddHandler _managedRuleTreeForm.Closing, AddressOf ManagedFilterFormClosingHandler
+        AddHandler _managedRuleTreeForm.FormClosed, AddressOf RuleTreeSplineControl.ContainingFormClosed
+        RemoveHandler owner.Closing, AddressOf FilterFormOwnerClosingHandler
+        AddHandler owner.Closing, AddressOf FilterFormOwnerClosingHandler
+        applyManagedFormMemento()
+        buildSelectedRuleGridDataSource()
+    End Sub
+
     Private Sub FilterFormOwnerClosingHandler(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Try
             If _managedRuleTreeForm IsNot Nothing Then

@@ -64,7 +64,7 @@ Public Class RuleTreeNullConditionUserControl
     ''' Populating the check box fires CheckedChanged. No event goes out until _loaded is true, so
     ''' loading is not reported as an edit.
     ''' </summary>
-    Public Sub raiseChangeEvent() Implements IRuleTreeConditionEditor.raiseChangeEvent
+    Public Sub raiseChangeEvent()
         ' Raise the event
         If _loaded Then
             RaiseEvent Changed(Me, New RuleTreeConditionEditorEventArgs(_rule, _ruleCondition))

@@ -12,7 +12,7 @@ Public Class RuleTreeRootNodeTreeUserControl
     Private _sourceObject As RepositoryObject
 
     ' Events
-    Public Event Changed(ByVal sender As Object, ByVal e As EventArgs) Implements IRuleTreeRuleCollectionEditor.Changed
+    Public Event Changed(ByVal sender As Object, ByVal rules As RuleTreeRuleCollection) Implements IRuleTreeRuleCollectionEditor.Changed
 
     Public Sub New(ByVal rt As RuleTree, ByVal sourceObject As RepositoryObject)
 

@@ -59,7 +59,7 @@ Public Class RuleTreeRuleResultUserControl
     End Sub
 
 
-    Public Event RowsSelected(ByVal sender As Object, ByVal Identifier As String, ByVal selectedIndicies() As Integer, ByVal retainSelection As Boolean) Implements IRowSelected.RowsSelected
+    Public Event RowsSelected(ByVal sender As Object, ByVal e As RowSelectionEventArgs) Implements IRowSelected.RowsSelected
 
     Public Sub SelectRows(ByVal Identifier As String, ByVal indices() As Integer, ByVal retainSelection As Boolean) Implements IRowSelected.SelectRows
         Try

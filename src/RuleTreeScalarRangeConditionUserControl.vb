@@ -8,8 +8,8 @@ Public Class RuleTreeScalarRangeConditionUserControl
     ''' neither write back to the condition nor raise Changed.
     ''' </summary>
     Private _loaded As Boolean
-    Public Event Changed(ByVal sender As IRuleTreeConditionEditor, ByVal e As RuleTreeConditionEditorEventArgs) Implements IRuleTreeConditionEditor.Changed
-    Public Event Delete(ByVal sender As IRuleTreeConditionEditor, ByVal e As RuleTreeConditionEditorEventArgs) Implements IRuleTreeConditionEditor.Delete
+    Public Event Changed(ByVal sender As Object, ByVal e As RuleTreeConditionEditorEventArgs) Implements IRuleTreeConditionEditor.Changed
+    Public Event Delete(ByVal sender As Object, ByVal e As RuleTreeConditionEditorEventArgs) Implements IRuleTreeConditionEditor.Delete
 
 
     Public Sub New()

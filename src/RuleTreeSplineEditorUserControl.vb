@@ -230,7 +230,7 @@ Public Class RuleTreeSplineEditorUserControl
     ''' Rule summaries also bubble their Changed event. The root summary built by the overload below
     ''' does not.
     ''' </summary>
-    Private Function buildRuleEditor(ByVal rule As Replay.RuleTreeRule) As System.Windows.Forms.UserControl
+    Private Overloads Function buildRuleEditor(ByVal rule As Replay.RuleTreeRule) As System.Windows.Forms.UserControl
         Try
             Dim r As New RuleTreeStatisticsSummaryUserControl(rule, _dataViewCache)
             addRuleEditorHandlers(r)

@@ -6,7 +6,7 @@ Public MustInherit Class SqlExpression
     Implements ICloneable
 
     Private _desc As String
-    Public MustOverride Function ToString(ByVal stmt As SqlStatement) As String
+    Public MustOverride Overloads Function ToString(ByVal stmt As SqlStatement) As String
 
     Public Overrides Function ToString() As String
         Return Description

@@ -220,6 +220,22 @@ Public Class InteractiveSession
 End Class
 
 
+''' <summary>
+''' Mementos are held as SetMemento, so the XmlSerializer that stores UserVisualProperties is told
+''' every subclass here.
+''' </summary>
+<System.Xml.Serialization.XmlInclude(GetType(ControlVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(FormVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(UserControlHostFormVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(MainFormVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(DataSetChartFormMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(DatasetComparisonFormVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(RuleTreeExplorerSplineFormMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(DataGridHelperVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(RepositoryFolderControlVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(SqlCommandControlVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(LOVCommandControlVisualPropertyMemento)), _
+ System.Xml.Serialization.XmlInclude(GetType(DatasetComparisonResultControlVisualPropertyMemento))> _
 Public Class SetMemento
     Private _id As String
 

@@ -1,0 +1,4 @@
+Public Enum CompressionMethod
+    None
+    Zlib
+End Enum

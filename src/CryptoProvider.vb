@@ -1,0 +1,6 @@
+Public Enum CryptoProvider
+    AES
+    DES
+    TripleDES
+    RC2
+End Enum

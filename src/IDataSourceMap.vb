@@ -1,0 +1,3 @@
+Public Interface IDataSourceMap
+    ReadOnly Property Sources() As List(Of DataSourceMapSource)
+End Interface

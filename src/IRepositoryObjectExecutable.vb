@@ -1,0 +1,3 @@
+Public Interface IRepositoryObjectExecutable
+    Function CloneAndExecute(ByVal context As RepositoryObjectExecutionContext) As RepositoryObject
+End Interface

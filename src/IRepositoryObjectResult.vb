@@ -1,0 +1,4 @@
+Public Interface IRepositoryObjectResult
+    ReadOnly Property Result() As DataTable
+    ReadOnly Property ResultContainer() As RepositoryObject
+End Interface
