@@ -130,6 +130,31 @@ Public Class ControlResizeBorder
 
     End Sub
 
+    ''' <summary>
+    ''' The four edge strips between the corners, clockwise from the top.
+    ''' </summary>
+    Private Function clockwiseBorders() As Rectangle()
+        Dim b As Integer = BorderSize
+        Return New Rectangle() { _
+            New Rectangle(b, 0, Width - 2 * b, b), _
+            New Rectangle(Width - b, b, b, Height - 2 * b), _
+            New Rectangle(b, Height - b, Width - 2 * b, b), _
+            New Rectangle(0, b, b, Height - 2 * b)}
+    End Function
+
+    ''' <summary>
+    ''' For each corner, clockwise from the top left, the bounds of a circle of radius BorderSize
+    ''' centred on the inner corner; OnPaint fills the quarter of it that lies in the corner.
+    ''' </summary>
+    Private Function clockwiseCorners() As Rectangle()
+        Dim d As Integer = 2 * BorderSize
+        Return New Rectangle() { _
+            New Rectangle(0, 0, d, d), _
+            New Rectangle(Width - d, 0, d, d), _
+            New Rectangle(Width - d, Height - d, d, d), _
+            New Rectangle(0, Height - d, d, d)}
+    End Function
+
     Public Property OuterEdgeColour() As Color
         Get
             Return _outerEdgeColour

@@ -31,6 +31,32 @@ Public Class CreatePasswordForm
         End Get
     End Property
 
+    ''' <summary>
+    ''' Creates and persists the passphrase. Its password is handed to the repository first, so the
+    ''' challenge (encrypted with itself) is not prompted for again; "Use as default" then makes it
+    ''' the repository's default encryption.
+    ''' </summary>
+    Private Sub FormOKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FormOKButton.Click
+        Try
+            Dim rp As New RepositoryPassphraseChallenge
+            rp.Description = Me.DescriptionTextBox.Text
+            rp.Repository = _rep
+            _rep.SetPassword(New RepositoryObjectHandle(rp), Me.PasswordTextBox.Text)
+            rp.Persist()
+            _rp = rp
+            If Me.UseAsDefaultCheckBox.Checked Then _rep.DefaultEncryptionSettings = New EncryptionSettings(New RepositoryObjectHandle(_rp))
+            If ApplicationInfo.MainMDIWindow IsNot Nothing Then
+                If Me.UseAsDefaultCheckBox.Checked Then ApplicationInfo.MainMDIWindow.DefaultEncryptionSettingsChanged()
+                ApplicationInfo.MainMDIWindow.AllEncryptionKeyRefresh()
+            End If
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        Catch ex As Exception
+            TraceLog.Log(ex)
+            MsgBox("Unable to create the passphrase: " & ex.Message, MsgBoxStyle.Critical, "Passphrase not created")
+        End Try
+    End Sub
+
     Private Sub FormCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FormCancelButton.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()

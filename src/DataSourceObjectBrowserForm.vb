@@ -374,6 +374,7 @@ Public Class DataSourceObjectBrowserForm
                 Case AnsiMetaDataObject.Level.Object
                     mic.Add("&New SQL Command...", AddressOf NewSqlCommand_Click)
                     mic.Add("&Segment New Snapshot...", AddressOf NewSnapshotCommand_Click)
+                    mic.Add("&Profile Wizard...", AddressOf QuickProfileWizzard_Click)
             End Select
         Else
             mic.Add("&New SQL Command...", AddressOf NewSqlCommandOnConnection)

@@ -276,6 +276,10 @@ Public Class DataSourceProfileWizardForm
         End Try
     End Sub
 
+    Private Sub FormCancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FormCancelButton.Click
+        Me.Close()
+    End Sub
+
     Private Sub ShowResult(ByVal rtf As StringBuilder)
         Try
             Dim au As AnnotationsUserControl = New AnnotationsUserControl(rtf.ToString)

@@ -540,6 +540,10 @@ Public Class DatasetComparisonForm
         addComparison()
     End Sub
 
+    Private Sub ComparisonDeleteMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComparisonDeleteMenuItem.Click
+        deleteComparison()
+    End Sub
+
     Private Sub addComparison()
         Try
             Dim drc As New DataRowComparison()

@@ -38,6 +38,7 @@ Public Class FirebirdEmbeddedDataSource
         csb.Pooling = AllowConnectionPooling
         csb.UserID = "SYSDBA"
         csb.Password = ""
+        If Environment.OSVersion.Platform = PlatformID.Unix Then csb.ClientLibrary = "libfbclient.so.2"
 
         Return csb.ConnectionString
     End Function

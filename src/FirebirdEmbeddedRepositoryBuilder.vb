@@ -74,7 +74,7 @@ Public Class FirebirdEmbeddedRepositoryBuilder
         Return CreateRepository(CType(Me.DataSource, FirebirdEmbeddedDataSource).DataSourcePath.Path)
     End Function
 
-    Public Function CreateRepository(ByVal filename As String) As Repository
+    Public Overloads Function CreateRepository(ByVal filename As String) As Repository
 
         ' Shutdown and delete failures are only logged, so a missing or locked old file does
         ' not stop the rebuild.
@@ -99,9 +99,11 @@ Public Class FirebirdEmbeddedRepositoryBuilder
         cn.Open()
         Dim script As New FbScript(RepositoryScriptSqlStream("BuildRepositoryFirebird.sql"))
         script.Parse()
-        Dim be As New FbBatchExecution(cn, script)
+        Dim be As New FbBatchExecution(cn)
+        be.AppendSqlStatements(script)
         ' The script runs on the connection opened above, with autocommit on.
         be.Execute(True)
+        cn.Close()
 
         Dim rp As New Repository(eds)
 

@@ -32,7 +32,7 @@ Public Class OracleRepositoryBuilder
         For i As Integer = 0 To script.Results.Count - 1
             Dim cm As IDbCommand
             cm = cn.CreateCommand
-            cm.CommandText = script.Results(i)
+            cm.CommandText = script.Results(i).Text
             cm.ExecuteNonQuery()
         Next
         Dim rp As New Repository(Me.DataSource)

@@ -15,7 +15,7 @@ Public MustInherit Class ProfileWizardAction
         ' Each column gets its bold RTF heading only once per context, however many actions report
         ' on it.
         If Not args.titlesAlreadyAdded.Contains(amd) Then
-            args.rtf.Append("\b " & amd(AnsiMetaDataObject.Level.Column) & "\b0\par ")
+            args.rtf.Append("\b " & amd.Item(AnsiMetaDataObject.Level.Column) & "\b0\par ")
             args.titlesAlreadyAdded.Add(amd)
         End If
     End Sub

@@ -26,6 +26,30 @@ Public Class RuleTreeExplorerSplineForm
     End Sub
 
     ''' <summary>
+    ''' Wired by the constructors. The handle constructor points the empty model at its source.
+    ''' The editor fills the area below the toolbar, works over the source's rows, and any edit it
+    ''' reports marks the model as changed.
+    ''' </summary>
+    Private Sub RuleTreeSplineExplorerForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            If _initHand IsNot Nothing Then _rtd.SourceHandle = _initHand
+            _rtd.Repository = _rep
+            DataViewCache = New RuleTreeDataViewController(_rtd.SourceObject, _rtd.RuleTree)
+            RuleTreeEditor = New RuleTreeSplineEditorUserControl(_rtd.RuleTree, DataViewCache)
+            RuleTreeEditor.Dock = DockStyle.Fill
+            Controls.Add(RuleTreeEditor)
+            RuleTreeEditor.BringToFront()
+            AddHandler DirectCast(RuleTreeEditor, IRuleTreeRuleEditor).Changed, AddressOf SomethingChanged
+            AddHandler DirectCast(RuleTreeEditor, IRuleTreeRuleCollectionEditor).Changed, AddressOf SomethingChanged
+            DescToolStripItem.Object = _rtd
+            ToolStripHelper.ManageExpandingToolStripItem(DescToolStripItem)
+            populateForm()
+        Catch ex As Exception
+            TraceLog.Log(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Yes saves, Cancel keeps the form open, No closes and drops the edits. Any error is ignored
     ''' so closing is not blocked.
     ''' </summary>

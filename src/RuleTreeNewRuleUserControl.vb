@@ -257,6 +257,18 @@ Partial Public Class RuleTreeNewRuleUserControl
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The column list's menu picks the rule type (Default, List of values or Scalar range) and
+    ''' then adds the selected columns exactly as the Add button does.
+    ''' </summary>
+    Private Sub NewFilterMenuItems_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
+        Handles NewDefaultFilterMenuItem.Click, NewValuesFilterMenuItem.Click, NewRangeFilterMenuItem.Click
+        DefaultRuleRadioButton.Checked = sender Is NewDefaultFilterMenuItem
+        LOVRuleRadioButton.Checked = sender Is NewValuesFilterMenuItem
+        ScalarRuleRadioButton.Checked = sender Is NewRangeFilterMenuItem
+        AddRuleTypeButton_Click(sender, e)
+    End Sub
+
     Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelRuleTypeButton.Click
         RaiseEvent Complete(Me, RuleRule)
     End Sub

@@ -433,6 +433,63 @@ Public Class RuleTreeSplineEditorUserControl
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Opens the new rule panel for the rule, or for the root when rule is Nothing, one window per
+    ''' key. Its changes go through the same handlers as the other editors, and rules it asks to
+    ''' have edited open in the rule editor. The panel closes its window when it completes.
+    ''' </summary>
+    Private Sub AddChildRuleRequestedHandler(ByVal sender As Object, ByVal rule As Replay.RuleTreeRule)
+        Try
+            Dim found As Form = Nothing
+            Dim ident As String = If(rule Is Nothing, Me.RuleTree.Identifier, rule.Identifier)
+            If Not OpenRuleAddEditors.TryGetValue(ident, found) Then
+                Dim addControl As RuleTreeNewRuleUserControl
+                If rule Is Nothing Then
+                    addControl = New RuleTreeNewRuleUserControl(DataViewCache, Me.RuleTree)
+                Else
+                    addControl = New RuleTreeNewRuleUserControl(DataViewCache, rule)
+                End If
+                AddHandler addControl.Complete, AddressOf addConditionComplete
+                AddHandler addControl.EditRuleRequested, AddressOf EditRuleConditionsHandler
+                AddHandler DirectCast(addControl, IRuleTreeRuleEditor).Changed, AddressOf IRuleTreeRuleEditorChanged
+                AddHandler DirectCast(addControl, IRuleTreeRuleCollectionEditor).Changed, AddressOf IRuleTreeRuleCollectionEditorChanged
+                found = New UserControlHostForm("Add to " & If(rule Is Nothing, RuleTree.Description, rule.Description), addControl)
+                found.MdiParent = Me.ParentForm.MdiParent
+                OpenRuleAddEditors.Add(ident, found)
+                found.Tag = ident
+                AddHandler found.FormClosed, AddressOf addConditionFormClosed
+                found.Show()
+            Else
+                FormHelper.BringToFrontAndMakeTheDamnThingVisible(found)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the sub rules editor on the rule's children, or the top-level rules when rule is
+    ''' Nothing. It writes back only on OK, and its Changed event rebuilds the layout.
+    ''' </summary>
+    Private Sub EditRuleRulesHandler(ByVal sender As Object, ByVal rule As Replay.RuleTreeRule)
+        Try
+            Dim found As Form = Nothing
+            Dim ident As String = If(rule Is Nothing, Me.RuleTree.Identifier, rule.Identifier)
+            If Not OpenRuleRulesEditors.TryGetValue(ident, found) Then
+                Dim identdesc As String = If(rule Is Nothing, RuleTree.Description, rule.Description)
+                found = New RuleTreeRuleCollectionEditorForm(identdesc, If(rule Is Nothing, Me.RuleTree.Rules, rule.Rules), DataViewCache)
+                AddHandler DirectCast(found, IRuleTreeRuleCollectionEditor).Changed, AddressOf IRuleTreeRuleCollectionEditorChanged
+                found.MdiParent = Me.ParentForm.MdiParent
+                OpenRuleRulesEditors.Add(ident, found)
+                found.Tag = ident
+                AddHandler found.FormClosing, AddressOf ruleRulesEditorFormClosed
+                found.Show()
+            Else
+                FormHelper.BringToFrontAndMakeTheDamnThingVisible(found)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Sub RefreshRuleRulesEditorForm(ByVal rule As Replay.RuleTreeRule)
         Try
             Dim ident As String

@@ -34,7 +34,6 @@ Partial Public Class TraceOutputForm
         End SyncLock
         _listener = New OutputListener(Me)
         TraceLog.AddListener(_listener)
-        Me.Text = "Trace (" & TraceLog.TraceDetail.ToString & ")"
     End Sub
 
     ''' <summary>

@@ -51,8 +51,8 @@ Partial Public Class TraceSettingsForm
             ' This only runs when no file is being logged, so it never replaces the name
             ' populateLogFile just set. The name has the form Replay plus the yyyyMMdd date
             ' plus .log, in the Personal folder.
-            Me.TraceFilenameTextBox.Text = Environment.GetFolderPath(Environment.SpecialFolder.Personal) + _
-            "\Replay" + Now.ToString("yyyyMMdd") + ".log"
+            Me.TraceFilenameTextBox.Text = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), _
+            "Replay" + Now.ToString("yyyyMMdd") + ".log")
         End If
     End Sub
 

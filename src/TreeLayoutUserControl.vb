@@ -113,7 +113,7 @@ Public Class TreeLayoutUserControl
         Public BorderLevelSize As Integer
         Public LayoutFlowDirection As LayoutFlowDirection
 
-        Private Levels As List(Of Level)
+        Private Levels As New List(Of Level)
         Private LevelSum() As Integer
         Private MinCoord As Single
 
@@ -525,6 +525,38 @@ Public Class TreeLayoutUserControl
             Return New Point(n.X + n.Control.Width, n.Y + n.Control.Height \ 2)
         End If
     End Function
+
+    ''' <summary>
+    ''' Draws a curve from the node to each of its children, then from each child down its own
+    ''' subtree. The curve leaves the parent and reaches the child along the flow direction, bending
+    ''' halfway across the gap between the levels.
+    ''' </summary>
+    Private Sub drawSplines(ByVal g As System.Drawing.Graphics, ByVal t As TreeLayout, ByVal n As TreeLayoutNode)
+        If n Is Nothing OrElse n.Control Is Nothing Then Exit Sub
+        Using p As New System.Drawing.Pen(Drawing.Color.Black, 2)
+            p.StartCap = System.Drawing.Drawing2D.LineCap.Round
+            p.EndCap = System.Drawing.Drawing2D.LineCap.Round
+            Dim start As Point = ParentAnchor(n, t.LayoutFlowDirection)
+            For Each nn As TreeLayoutNode In n.Nodes
+                If nn.Control Is Nothing Then Continue For
+                Dim finish As Point = ChildAnchor(nn, t.LayoutFlowDirection)
+                Dim c1, c2 As Point
+                If t.LayoutFlowDirection = replay.LayoutFlowDirection.Down Then
+                    Dim midY As Integer = (start.Y + finish.Y) \ 2
+                    c1 = New Point(start.X, midY)
+                    c2 = New Point(finish.X, midY)
+                Else
+                    Dim midX As Integer = (start.X + finish.X) \ 2
+                    c1 = New Point(midX, start.Y)
+                    c2 = New Point(midX, finish.Y)
+                End If
+                g.DrawBezier(p, start, c1, c2, finish)
+            Next
+        End Using
+        For Each nn As TreeLayoutNode In n.Nodes
+            drawSplines(g, t, nn)
+        Next
+    End Sub
 
     Private Sub drawSplines_safekeep(ByVal g As System.Drawing.Graphics, ByVal t As TreeLayout, ByVal n As TreeLayoutNode)
         Dim p As New System.Drawing.Pen(Drawing.Color.Black, 2)
