@@ -127,6 +127,26 @@ Public Class DataSeriesUserControl
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Edits the series' own rule tree over its source rows; an open editor is brought forward.
+    ''' </summary>
+    Private Sub launchDataViewFilterWindow()
+        If _filterForm IsNot Nothing Then
+            FormHelper.BringToFrontAndMakeTheDamnThingVisible(_filterForm)
+            Return
+        End If
+        If _ds.RuleTree Is Nothing Then _ds.RuleTree = New RuleTree
+        Dim editor As New RuleTreeSplineEditorUserControl(_ds.RuleTree, New RuleTreeDataViewController(SourceObject, _ds.RuleTree))
+        AddHandler CType(editor, IRuleTreeRuleEditor).Changed, AddressOf FilterChanged
+        _filterForm = New UserControlHostForm(_ds.VisualSettings.Legend & " Filter", editor)
+        _filterForm.MdiParent = ApplicationInfo.MainMDIWindow
+        AddHandler _filterForm.Closing, AddressOf FilterFormClosed
+        AddHandler _filterForm.FormClosed, AddressOf editor.ContainingFormClosed
+        RemoveHandler ParentForm.Closing, AddressOf ParentFormClosing
+        AddHandler ParentForm.Closing, AddressOf ParentFormClosing
+        _filterForm.Show()
+    End Sub
+
     Private Sub FilterFormClosed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         _filterForm = Nothing
         ' A filter with no rules is stored as no rule tree at all.

@@ -484,11 +484,11 @@ Public Class MainForm
                         If MessageBoxes.DefaultEncryptionClearUseExistingYN = MsgBoxResult.Yes Then
                             ChangeDefaultEncryptionSettingsModal()
                         End If
-                        ' Favorites are re-encrypted only when a default now exists. If the user
-                        ' declined both prompts, the new folder keeps its settings.
-                        If Not _rep.DefaultEncryptionSettings.IsEmpty Then
-                            UserFavoritesFolder.ChangeEncryptionSettingsToDefault(_rep)
-                        End If
+                    End If
+                    ' Favorites are re-encrypted only when a default now exists. If the user
+                    ' declined both prompts, the new folder keeps its settings.
+                    If Not _rep.DefaultEncryptionSettings.IsEmpty Then
+                        UserFavoritesFolder.ChangeEncryptionSettingsToDefault(_rep)
                     End If
                 End If
 
@@ -931,7 +931,7 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ShortcutFileOpenMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles MainFileMenuItem.Click
+    Private Sub ShortcutFileOpenMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim mi As MenuItem = CType(sender, MenuItem)
             ' Tag holds the DataSource set in buildOpenShortcutItems.

@@ -60,14 +60,20 @@ Public Class Repository
     Private Shared ReadOnly _serializerLock As New Object
 
     ''' <summary>
-    ''' The one serializer of repository objects, built on first use (it is slow to build): the root
-    ''' type is RepositoryObject and every concrete public subclass in this assembly is an extra type.
+    ''' The one serializer of repository objects, built on first use (it is slow to build). The root
+    ''' type is RepositoryObject; the extra types are every concrete RepositoryObject subclass of this
+    ''' assembly and, as objects hold members typed by other MustInherit classes (DataSourcePath,
+    ''' SqlExpression, RuleTreeCondition...), every concrete class below those too.
     ''' </summary>
     Public Shared ReadOnly Property Serializer() As XmlSerializer
         Get
             SyncLock _serializerLock
                 If _serializer Is Nothing Then
-                    _serializer = New XmlSerializer(GetType(RepositoryObject), RepositoryObjectTypes())
+                    Try
+                        _serializer = New XmlSerializer(GetType(RepositoryObject), ExtraTypes())
+                    Catch ex As InvalidOperationException
+                        _serializer = New XmlSerializer(GetType(RepositoryObject), SerializableTypes(ExtraTypes()))
+                    End Try
                 End If
                 Return _serializer
             End SyncLock
@@ -78,20 +84,43 @@ Public Class Repository
     ''' XmlSerializer takes only public types that it can construct, so Friend classes and classes
     ''' without a public parameterless constructor are left out (and can't be stored).
     ''' </summary>
-    Private Shared Function RepositoryObjectTypes() As Type()
+    Private Shared Function ExtraTypes() As Type()
+        Dim asm As Assembly = GetType(RepositoryObject).Assembly
         Dim all As Type()
         Try
-            all = GetType(RepositoryObject).Assembly.GetTypes()
+            all = asm.GetTypes()
         Catch ex As ReflectionTypeLoadException
             all = ex.Types
         End Try
         Dim l As New List(Of Type)
         For Each t As Type In all
-            If t IsNot Nothing AndAlso t.IsSubclassOf(GetType(RepositoryObject)) AndAlso Not t.IsAbstract _
-                AndAlso t.IsVisible AndAlso Not t.ContainsGenericParameters _
-                AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing Then
+            If t Is Nothing OrElse Not t.IsClass OrElse t.IsAbstract OrElse Not t.IsVisible _
+                OrElse t.ContainsGenericParameters OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
+            Dim ancestor As Type = t.BaseType
+            While ancestor IsNot Nothing
+                If ancestor.IsAbstract AndAlso ancestor.Assembly Is asm Then
+                    l.Add(t)
+                    Exit While
+                End If
+                ancestor = ancestor.BaseType
+            End While
+        Next
+        Return l.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The types XmlSerializer takes one by one: a class it rejects would otherwise stop every
+    ''' object from being stored. Those left out are logged, and storing one of them fails.
+    ''' </summary>
+    Private Shared Function SerializableTypes(ByVal types As Type()) As Type()
+        Dim l As New List(Of Type)
+        For Each t As Type In types
+            Try
+                Dim probe As New XmlSerializer(t)
                 l.Add(t)
-            End If
+            Catch ex As InvalidOperationException
+                TraceLog.Log(ex, t.FullName & " can't be stored in a repository")
+            End Try
         Next
         Return l.ToArray()
     End Function
@@ -112,12 +141,13 @@ Public Class Repository
     Private ReadOnly _ds As DataSource
 
     ''' <summary>
-    ''' Binds to the data source without touching its database, so it is cheap and can't fail on a
-    ''' connection; the first repository made in the process also builds the Serializer.
+    ''' Binds to the data source without touching its database, so it can't fail on a connection.
+    ''' The first repository made in the process builds the Serializer (MainForm_Load makes one
+    ''' early for just that); a failure to build it throws here.
     ''' </summary>
     Public Sub New(ByVal ds As DataSource)
         _ds = ds
-        If Serializer Is Nothing Then Throw New InvalidOperationException("No repository serializer")
+        Dim ser As XmlSerializer = Serializer
     End Sub
 
     Public ReadOnly Property DataSource() As DataSource
@@ -509,7 +539,7 @@ Public Class Repository
                     If kept.IndexOf(tree.Key) >= 0 Then Continue For
                     Dim referrers As DataTable = QueryByIds(txn, acc, _
                         "SELECT r.OBJ_ID FROM REP_REFERENCE r JOIN REP_OBJECT o ON o.OBJ_ID = r.OBJ_ID " & _
-                        "WHERE (o.OBJ_TYPE IS NULL OR o.OBJ_TYPE <> ?) AND r.REF_ID IN " & IdsMarker, tree.Value, folderType)
+                        "WHERE (o.OBJ_TYPE IS NULL OR o.OBJ_TYPE <> ? OR o.PASSPHRASE_ID = r.REF_ID) AND r.REF_ID IN " & IdsMarker, tree.Value, folderType)
                     For Each row As DataRow In referrers.Rows
                         If Not doomed.Contains(Text(row(0))) Then
                             kept.Add(tree.Key)

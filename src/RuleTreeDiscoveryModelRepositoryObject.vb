@@ -122,6 +122,7 @@ End Function
 #End Region
 
 #Region "IDataSourceMap"
+<System.Xml.Serialization.XmlIgnore()> _
 Public ReadOnly Property Sources() As List(Of DataSourceMapSource) Implements IDataSourceMap.Sources
     Get
         ' All ANSI objects in the tree are gathered under one entry with no source, which is the

@@ -610,7 +610,7 @@ Public Class RuleTreeSplineEditorUserControl
             Dim ident As String
             ident = If(rule Is Nothing, Me.RuleTree.Identifier, rule.Identifier)
             Dim lf As New List(Of Form)
-            Dim dl() As Dictionary(Of String, Form) = {OpenRuleAggregateEditors, OpenRuleDataForms, OpenRuleEditors, OpenRuleAddEditors}
+            Dim dl() As Dictionary(Of String, Form) = {OpenRuleAggregateEditors, OpenRuleDataForms, OpenRuleEditors, OpenRuleRulesEditors, OpenRuleAddEditors}
             For Each d As Dictionary(Of String, Form) In dl
                 For Each k As String In d.Keys
                     If ident = k Then lf.Add(d(k))
@@ -879,7 +879,7 @@ Public Class RuleTreeSplineEditorUserControl
     ''' </summary>
     Private Sub closeAllforms()
         Try
-            Dim dl() As Dictionary(Of String, Form) = {OpenRuleAggregateEditors, OpenRuleDataForms, OpenRuleEditors, OpenRuleAddEditors}
+            Dim dl() As Dictionary(Of String, Form) = {OpenRuleAggregateEditors, OpenRuleDataForms, OpenRuleEditors, OpenRuleRulesEditors, OpenRuleAddEditors}
             Dim l As New List(Of Form)
             For Each d As Dictionary(Of String, Form) In dl
                 For Each f As Form In d.Values
