@@ -4,9 +4,14 @@
 set -e
 cd "$(dirname "$0")/.."
 dotnet build tests/Replay.Tests -nologo -v q -clp:NoSummary
+# The Firebird server on 127.0.0.1:3050 (SYSDBA/masterkey) for the data source tests.
+if [ -x /usr/sbin/fbguard ] && ! (exec 3<>/dev/tcp/127.0.0.1/3050) 2>/dev/null; then
+  mkdir -p /run/firebird3.0 && chown firebird:firebird /run/firebird3.0
+  runuser -u firebird -- /usr/sbin/fbguard -daemon -forever
+  for i in $(seq 30); do (exec 3<>/dev/tcp/127.0.0.1/3050) 2>/dev/null && break; sleep 1; done
+fi
 runner=$(ls -d ~/.nuget/packages/nunit.consolerunner/3.16.3/tools)/nunit3-console.exe
 export HOME=$(mktemp -d) MONO_IOMAP=all
-export LD_LIBRARY_PATH=$(pwd)/src/lib${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 set +e
 xvfb-run -a mono "$runner" tests/Replay.Tests/bin/Debug/net48/Replay.Tests.dll --noresult "$@" | tee "$HOME/out.txt"
 rc=${PIPESTATUS[0]}
