@@ -118,8 +118,6 @@ Public Class AnsiMetaDataObject
     If [Catalog] = "" Then [Catalog] = Nothing
     If [Cluster] = "" Then [Cluster] = Nothing
 
-    Static dontCare As New AnsiMetaDataObject
-
     ' Scans outward from the level above ObjectType to Catalog, and at the first gap clears that
     ' part and everything broader. Example: Cluster "X", Catalog "", Schema "S", Object "T" ends
     ' as "S.T".

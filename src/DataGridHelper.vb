@@ -558,7 +558,7 @@ Public Class DataGridHelper
     End Sub
 
     Private Shared Sub copySelectedColumns(ByVal g As C1TrueDBGrid, ByVal outputDataCols As List(Of C1DataColumn), ByVal colSep As String, ByVal lineSep As String, ByVal sb As System.Text.StringBuilder)
-        For n As Integer = 0 To g.RowCount
+        For n As Integer = 0 To g.RowCount - 1
             copyRow(g, outputDataCols, n, colSep, sb)
             sb.Append(lineSep)
         Next

@@ -291,7 +291,7 @@ Public MustInherit Class DataSource
     ''' The exact runtime type must match, so the DirectCasts of o to the same interfaces cannot
     ''' fail. Port, password, connection type, role and charset are not compared.
     ''' </summary>
-    Public Overridable Overloads Function Equals(ByVal o As Object) As Boolean
+    Public Overrides Function Equals(ByVal o As Object) As Boolean
         If o Is Nothing Then Return False
         If o.GetType IsNot Me.GetType Then Return False
 

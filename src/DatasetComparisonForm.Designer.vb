@@ -345,6 +345,7 @@ Partial Class DatasetComparisonForm
         '
         'ComparisonListView
         '
+        Me.ComparisonListView.ContextMenu = Me.ComparisonGridContextMenu
         Me.ComparisonListView.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ComparisonListView.FullRowSelect = True
         Me.ComparisonListView.HideSelection = False

@@ -533,7 +533,7 @@ Public Class MainForm
                 Dim uchf As New UserControlHostForm("Search", New RepositorySearchPane(_rep))
                 uchf.MdiParent = Me
                 _searchForm = uchf
-                AddHandler uchf.Closed, AddressOf Me.searchClosed
+                AddHandler uchf.Closing, AddressOf Me.searchClosed
                 uchf.Show()
                 Try
                     Dim memento As ControlVisualPropertyMemento = UserVisualProperties.DefaultProperties.VisualProperties.GetMemento(DefaultSearchFormMementoIdentifier)
@@ -1107,7 +1107,7 @@ Public Class MainForm
                 Dim uchf As New UserControlHostForm("Recent Analysis", _recentControl)
                 uchf.MdiParent = Me
                 _recentForm = uchf
-                AddHandler uchf.Closed, AddressOf recentClosed
+                AddHandler uchf.Closing, AddressOf recentClosed
                 ' The subscription lives only while the recent window exists. recentClosed removes
                 ' it, so a closed window adds no handler and a reopened one adds exactly one.
                 AddHandler _rep.ObjectChanged, AddressOf RepositoryHasChangedSomethingUpdateRecent

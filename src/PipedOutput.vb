@@ -792,6 +792,13 @@ Public Class FirebirdSqlDialect
         Return "starts with '" + s + "'"
     End Function
 
+    ''' <summary>
+    ''' Firebird has no built-in ltrim or rtrim; its trim cuts both ends.
+    ''' </summary>
+    Public Overrides Function TrimSql(ByVal sourceExpression As String) As String
+        Return "trim(" & sourceExpression & ")"
+    End Function
+
 End Class
 
 Public Class DataTableSqlDialect

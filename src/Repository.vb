@@ -310,7 +310,8 @@ Public Class Repository
     Public Function GetObjects(ByVal hands As RepositoryObjectHandleCollection) As RepositoryObjectCollection
         Dim col As New RepositoryObjectCollection
         For Each hand As RepositoryObjectHandle In hands
-            col.Add(TryGetObject(hand))
+            Dim ro As RepositoryObject = TryGetObject(hand)
+            If ro IsNot Nothing Then col.Add(ro)
         Next
         Return col
     End Function
@@ -641,11 +642,12 @@ Public Class Repository
     End Function
 
     ''' <summary>
-    ''' The objects that refer to these, other than these themselves.
+    ''' The objects that refer to these, other than these themselves and the untyped rows stored
+    ''' under a typed parent (a result's data), which can't be opened and list blank.
     ''' </summary>
     Public Function CreateFolderForReferingObjects(ByVal hands As RepositoryObjectHandleCollection) As RepositoryFolder
         Dim rf As RepositoryFolder = folderByIds("Referring objects", _
-            "SELECT o.OBJ_ID, o.KIN_ID, o.DESCRIPTION FROM REP_REFERENCE r JOIN REP_OBJECT o ON o.OBJ_ID = r.OBJ_ID WHERE r.REF_ID IN " & IdsMarker, hands)
+            "SELECT o.OBJ_ID, o.KIN_ID, o.DESCRIPTION FROM REP_REFERENCE r JOIN REP_OBJECT o ON o.OBJ_ID = r.OBJ_ID WHERE o.OBJ_TYPE IS NOT NULL AND r.REF_ID IN " & IdsMarker, hands)
         For Each hand As RepositoryObjectHandle In hands
             If rf.Items.IndexOf(hand) >= 0 Then rf.Items.Remove(hand)
         Next

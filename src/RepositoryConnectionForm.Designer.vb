@@ -367,7 +367,6 @@ Partial Class RepositoryConnectionForm
         '
         'RepositoryConnectionForm
         '
-        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(552, 261)
         Me.Controls.Add(Me.RecentTabControl)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)

@@ -45,8 +45,13 @@ Public Class RepositorySearchPane
 
 
 	Private Sub SearchStringRichTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchStringRichTextBox.TextChanged
-		_s.ParseSearchString()
-		Me.changeTitle(Me.SearchStringRichTextBox.Text)
+		' The designer's starting text arrives before Load has made _s and before the pane sits on
+		' a form; Load retitles for it.
+		Try
+			_s.ParseSearchString()
+			Me.changeTitle(Me.SearchStringRichTextBox.Text)
+		Catch ex As Exception
+		End Try
 	End Sub
 
 	Public Sub changeTitle(ByVal s As String)

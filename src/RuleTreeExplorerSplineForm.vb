@@ -26,13 +26,16 @@ Public Class RuleTreeExplorerSplineForm
     End Sub
 
     ''' <summary>
-    ''' Wired by the constructors. The handle constructor points the empty model at its source.
-    ''' The editor fills the area below the toolbar, works over the source's rows, and any edit it
-    ''' reports marks the model as changed.
+    ''' Wired by the constructors. The handle constructor points the empty model at its source and
+    ''' names it after its tree. The editor fills the area below the toolbar, works over the
+    ''' source's rows, and any edit it reports marks the model as changed.
     ''' </summary>
     Private Sub RuleTreeSplineExplorerForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            If _initHand IsNot Nothing Then _rtd.SourceHandle = _initHand
+            If _initHand IsNot Nothing Then
+                _rtd.SourceHandle = _initHand
+                _rtd.Description = _rtd.RuleTree.Description
+            End If
             _rtd.Repository = _rep
             DataViewCache = New RuleTreeDataViewController(_rtd.SourceObject, _rtd.RuleTree)
             RuleTreeEditor = New RuleTreeSplineEditorUserControl(_rtd.RuleTree, DataViewCache)

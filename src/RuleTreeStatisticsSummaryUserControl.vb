@@ -435,6 +435,8 @@ Public Class RuleTreeStatisticsSummaryUserControl
             If LeftJustify Is Nothing Then
                 LeftJustify = CType(Drawing.StringFormat.GenericTypographic.Clone, Drawing.StringFormat)
                 LeftJustify.Trimming = Drawing.StringTrimming.EllipsisCharacter
+                ' Without LineLimit: Mono lays out no line in a cell only Font.Height high.
+                LeftJustify.FormatFlags = LeftJustify.FormatFlags And Not Drawing.StringFormatFlags.LineLimit
 
                 RightJustify = CType(LeftJustify.Clone, Drawing.StringFormat)
                 RightJustify.Alignment = Drawing.StringAlignment.Far

@@ -39,7 +39,6 @@ Partial Class UserControlHostOKCancelForm
 		'FormOKButton
 		'
 		Me.FormOKButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-		Me.FormOKButton.DialogResult = System.Windows.Forms.DialogResult.OK
 		Me.FormOKButton.Enabled = False
 		Me.FormOKButton.Location = New System.Drawing.Point(256, 256)
 		Me.FormOKButton.Name = "FormOKButton"
