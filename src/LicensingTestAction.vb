@@ -13,6 +13,9 @@ Imports System.Collections
 
         Public Overrides Sub Install(ByVal savedState As System.Collections.IDictionary)
             MyBase.Install(savedState)
+            ' An installer host loads this assembly from outside its own folder, so the assemblies
+            ' beside it (System.Resources.Extensions reads the form's resources) are found here.
+            AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf resolveBesideAssembly
 
             ' Runs before the dialog, so the image exists even when activation is cancelled.
             drawLogo()
@@ -51,6 +54,11 @@ Imports System.Collections
             End Try
 
         End Sub
+        Private Shared Function resolveBesideAssembly(ByVal sender As Object, ByVal args As ResolveEventArgs) As Assembly
+            Dim f As String = fullFilename(New AssemblyName(args.Name).Name & ".dll")
+            If File.Exists(f) Then Return Assembly.LoadFrom(f)
+            Return Nothing
+        End Function
         Public Shared Function fullFilename(ByVal f As String) As String
             Dim CurrentAssembly As Assembly
             CurrentAssembly = Assembly.GetExecutingAssembly()

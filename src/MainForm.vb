@@ -476,7 +476,13 @@ Public Class MainForm
                 ' whether that call rebuilt the favorites folder. A changed timestamp means the
                 ' folder is new and needs a default encryption passphrase.
                 Dim firstTimeCreate As DateTime = UserFavoritesFolder.LastCreateTime
-                Dim userFavoritesObjectFolder As RepositoryFolder = UserFavoritesFolder.Folder(_rep)
+                Try
+                    Dim userFavoritesObjectFolder As RepositoryFolder = UserFavoritesFolder.Folder(_rep)
+                Catch ex As Exception
+                    ' A wrong or cancelled passphrase for existing favorites must not stop the
+                    ' rest of the layout; ShowFavoritesFolder asks again.
+                    TraceLog.Log(ex)
+                End Try
                 If firstTimeCreate <> UserFavoritesFolder.LastCreateTime Then
                     'if the guts of user favorites were remade we have to make sure there's a default encryption password handle
                     CreateNewEncryptionKeyModal(True)

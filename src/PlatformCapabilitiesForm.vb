@@ -24,7 +24,9 @@ Public Class PlatformCapabilitiesForm
         ByVal sender As System.Object, _
         ByVal e As System.EventArgs _
         ) Handles FormOKButton.Click
-        ' Changes are committed on the copy before it replaces the shared platform settings.
+        ' Changes are committed on the copy before it replaces the shared platform settings; a
+        ' row still being added in the grid is ended first, or it would be dropped.
+        Me.BindingContext(_platform.DriverRestrictions).EndCurrentEdit()
         _platform.AcceptChanges()
         PlatformDriverManager.PlatformCapabilities = _platform
         Me.Close()

@@ -188,7 +188,8 @@ Public Class UITests
         Next
     End Sub
 
-    ' A selection is shown at the rows' places in each view, whatever its sort and filter.
+    ' A selection is shown at the rows' places in each view, whatever its sort and filter; a closed
+    ' view follows no more.
     <Test>
     Public Sub HighlightFollowsEachViewsSortAndFilter()
         Dim hand As New RepositoryObjectHandle(New RepositoryFolder)
