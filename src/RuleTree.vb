@@ -221,7 +221,7 @@ End Class
 #Region "Rules For the Rule Tree"
 
 
-<Serializable()> _
+<Serializable(), XmlInclude(GetType(RuleTreeConditionalRule)), XmlInclude(GetType(RuleTreeElseRule))> _
 Public Class RuleTreeRule
 
     Public Sub New()

@@ -1,4 +1,4 @@
-<Serializable()> Public MustInherit Class RuleTreeCondition
+<Serializable(), System.Xml.Serialization.XmlInclude(GetType(DataSourceValue()))> Public MustInherit Class RuleTreeCondition
 	Public Description As String
 
 	Public MustOverride ReadOnly Property Condition() As SqlExpression

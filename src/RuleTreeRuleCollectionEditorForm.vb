@@ -98,8 +98,8 @@ Public Class RuleTreeRuleCollectionEditorForm
         Try
             Dim rs As RuleTreeRuleCollection = DragDropHelper.TryGetRuleTreeRuleCollection(Clipboard.GetDataObject())
             If rs IsNot Nothing Then
-                ' With one or more items the index is 0, so pasted rules go in at the top.
-                Dim index As Integer = Math.Min(RulesListView.Items.Count - 1, 0)
+                ' Pasted rules go in at the top, also in an empty list.
+                Dim index As Integer = 0
                 PasteAt(rs, index)
             End If
         Catch ex As Exception
@@ -114,7 +114,8 @@ Public Class RuleTreeRuleCollectionEditorForm
                 Dim ag As RuleTreeRule = lvi.Tag
                 rc.AddClone(ag)
             Next
-            Clipboard.SetDataObject(rc)
+            ' Wrapped, as Mono's clipboard offers a bare object in no format.
+            Clipboard.SetDataObject(New DataObject(rc))
         Catch ex As Exception
 
         End Try
