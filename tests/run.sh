@@ -13,10 +13,10 @@ fi
 runner=$(ls -d ~/.nuget/packages/nunit.consolerunner/3.16.3/tools)/nunit3-console.exe
 export HOME=$(mktemp -d) MONO_IOMAP=all
 set +e
-xvfb-run -a mono "$runner" tests/Replay.Tests/bin/Debug/net48/Replay.Tests.dll --noresult "$@" | tee "$HOME/out.txt"
-rc=${PIPESTATUS[0]}
+xvfb-run -a mono "$runner" tests/Replay.Tests/bin/Debug/net48/Replay.Tests.dll --noresult --inprocess "$@" | tee "$HOME/out.txt"
 line=$(grep -m1 "Test Count:" "$HOME/out.txt")
 passed=$(echo "$line" | sed -n 's/.*Passed: \([0-9]*\).*/\1/p')
 failed=$(echo "$line" | sed -n 's/.*Failed: \([0-9]*\).*/\1/p')
 echo "${passed:-0} passed, ${failed:-0} failed"
-[ "$rc" -eq 0 ] && [ -n "$passed" ] && [ "$passed" -gt 0 ]
+# Judged by the summary: Mono may crash while the runner shuts down after it has printed it.
+[ "${failed:-1}" -eq 0 ] && [ "${passed:-0}" -gt 0 ]
