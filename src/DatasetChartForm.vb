@@ -70,6 +70,8 @@ Public Class DatasetChartForm
         ' hides the window.
         ThisFormClosing = True
         PropertiesForm.Close()
+        ' Close leaves a window that was never shown undisposed, with the panel's controls in it.
+        PropertiesForm.Dispose()
     End Sub
 
     Private Sub PropFormFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
@@ -701,6 +703,13 @@ Public Class DatasetChartForm
         Try
 
             ChartTreeView.BeginUpdate()
+            ' The replaced nodes' editors are disposed here, as nothing else holds them.
+            For Each tn As TreeNode In ChartTreeView.Nodes
+                For Each sn As TreeNode In tn.Nodes
+                    CType(sn.Tag, Control).Dispose()
+                Next
+                CType(tn.Tag, Control).Dispose()
+            Next
             ChartTreeView.Nodes.Clear()
             ' Keyed by Identifier, so a source whose handle was dropped more than once appears
             ' only once.
