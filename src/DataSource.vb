@@ -289,7 +289,8 @@ Public MustInherit Class DataSource
 
     ''' <summary>
     ''' The exact runtime type must match, so the DirectCasts of o to the same interfaces cannot
-    ''' fail. Port, password, connection type, role and charset are not compared.
+    ''' fail. Password, connection type, role and charset are not compared; the port is, as part of
+    ''' the NetworkAddress.
     ''' </summary>
     Public Overrides Function Equals(ByVal o As Object) As Boolean
         If o Is Nothing Then Return False
