@@ -524,11 +524,11 @@ Public Class RepositoryTests
     <Test>
     Public Sub RecentListHoldsEachRepositoryOnce()
         Dim file As String = Path.Combine(Path.GetTempPath(), "recent-" & Guid.NewGuid.ToString("N") & ".dwb")
-        Dim count As Integer = RepositoryMostRecentConnections.Connections.Count
+        RepositoryMostRecentConnections.Connections.Clear()
         RepositoryMostRecentConnections.MakeMostMRU(New FirebirdEmbeddedDataSource(file))
         RepositoryMostRecentConnections.MakeMostMRU(New FirebirdEmbeddedDataSource(file))
-        Assert.AreEqual(count + 1, RepositoryMostRecentConnections.Connections.Count)
-        RepositoryMostRecentConnections.Connections.RemoveAt(0)
+        Assert.AreEqual(1, RepositoryMostRecentConnections.Connections.Count)
+        RepositoryMostRecentConnections.Connections.Clear()
     End Sub
 
 #End Region
