@@ -91,25 +91,6 @@ Public Class AnalysisTests
         Return c
     End Function
 
-    ' Mono keeps the command line that Environment.GetCommandLineArgs returns; this replaces it.
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
-    ''' <summary>Shows the main window as the program starts it, on this repository file.</summary>
-    Private Shared Function StartProgram(ByVal file As String) As MainForm
-        Dim saved As String() = Environment.GetCommandLineArgs
-        mono_runtime_set_main_args(2, New String() {saved(0), file})
-        Try
-            Dim f As New MainForm
-            f.Show()
-            Pump(Function() f.MdiChildren.Length >= 3)
-            Return f
-        Finally
-            mono_runtime_set_main_args(saved.Length, saved)
-        End Try
-    End Function
-
     Private ReadOnly Property favorites() As Form()
         Get
             Return main.MdiChildren.Where(Function(f) f.Text.EndsWith("Favorites") OrElse f.Text = "Recent Analysis" OrElse f.Text = "Data Sources").ToArray
@@ -146,22 +127,7 @@ Public Class AnalysisTests
         Return h
     End Function
 
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(30)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Const AnyMember As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-
-    ''' <summary>A Friend control, field or property of a form or control.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, AnyMember)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType.GetField(name, AnyMember).GetValue(o)
-    End Function
 
     ''' <summary>Calls a private method of a form or control.</summary>
     Private Shared Function Invoke(ByVal o As Object, ByVal name As String, ByVal ParamArray args As Object()) As Object

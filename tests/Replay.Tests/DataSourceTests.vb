@@ -12,10 +12,6 @@ Public Class DataSourceTests
 
 #Region " Helpers "
 
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
     ''' <summary>Shows the main window as the program starts it on this repository file.</summary>
     Private Shared Function StartProgram(ByVal file As String) As MainForm
         Dim saved As String() = Environment.GetCommandLineArgs
@@ -33,25 +29,9 @@ Public Class DataSourceTests
 
     ''' <summary>A repository the main window opens without asking for a new passphrase.</summary>
     Private Shared Function NewRepository() As TestRepository
-        Dim t As New TestRepository
-        UserFavoritesFolder.Folder(t.Repository).ToString()
+        Dim t As TestRepository = TestProgram.NewRepository()
         DataSource.ClearPasswordCache()
         Return t
-    End Function
-
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(30)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, flags, Nothing, Nothing, Type.EmptyTypes, Nothing)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType.GetField(name, flags).GetValue(o)
     End Function
 
     Private Shared Function Run(ByVal o As Object, ByVal name As String, ByVal ParamArray args As Object()) As Object

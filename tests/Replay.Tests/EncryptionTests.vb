@@ -17,48 +17,6 @@ Public Class EncryptionTests
         Repository.PasswordProvider = New ListedPasswords()
     End Sub
 
-    ' Mono keeps the command line that Environment.GetCommandLineArgs returns; this replaces it.
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
-    ''' <summary>Shows the main window as the program starts it on this file.</summary>
-    Private Shared Function StartProgram(ByVal file As String) As MainForm
-        Dim saved As String() = Environment.GetCommandLineArgs
-        mono_runtime_set_main_args(2, New String() {saved(0), file})
-        Try
-            Dim f As New MainForm
-            f.Show()
-            Pump(Function() f.MdiChildren.Length >= 3)
-            Return f
-        Finally
-            mono_runtime_set_main_args(saved.Length, saved)
-        End Try
-    End Function
-
-    ''' <summary>A repository whose favorites exist, so the program asks for no new passphrase.</summary>
-    Private Shared Function NewRepository() As TestRepository
-        Dim t As New TestRepository
-        UserFavoritesFolder.Folder(t.Repository).ToString()
-        Return t
-    End Function
-
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(30)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
-    ''' <summary>A Friend control or field of a form.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType.GetField(name, flags).GetValue(o)
-    End Function
-
     Private Shared Function Find(Of T As Control)(ByVal c As Control, ByVal name As String) As T
         Return CType(c.Controls.Find(name, True)(0), T)
     End Function
@@ -70,10 +28,6 @@ Public Class EncryptionTests
             l.AddRange(FindAll(Of T)(child))
         Next
         Return l
-    End Function
-
-    Private Shared Function OpenForm(ByVal title As String) As Form
-        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
     End Function
 
     ''' <summary>The descriptions a folder window lists.</summary>

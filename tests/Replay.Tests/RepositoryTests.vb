@@ -568,28 +568,6 @@ Public Class RepositoryTests
         Return New CompactDataSetRepositoryObject(ds, parent)
     End Function
 
-    ' Mono keeps the command line that Environment.GetCommandLineArgs returns; this replaces it.
-    <Runtime.InteropServices.DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
-    ''' <summary>The main window as the program starts it with this file named.</summary>
-    Private Shared Function StartProgram(ByVal file As String) As MainForm
-        Dim saved As String() = Environment.GetCommandLineArgs
-        mono_runtime_set_main_args(2, {saved(0), file})
-        Try
-            Dim f As New MainForm
-            f.Show()
-            Dim until As Date = Now.AddSeconds(30)
-            While f.MdiChildren.Length < 3 AndAlso Now < until
-                Application.DoEvents()
-            End While
-            Return f
-        Finally
-            mono_runtime_set_main_args(saved.Length, saved)
-        End Try
-    End Function
-
     Private Shared Function Host(ByVal c As Control) As Form
         Dim f As New Form
         c.Dock = DockStyle.Fill

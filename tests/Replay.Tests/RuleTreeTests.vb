@@ -76,25 +76,9 @@ Public Class RuleTreeTests
 
 #Region "Helpers"
 
-    ' Mono keeps the command line that Environment.GetCommandLineArgs returns; this replaces it.
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
     ''' <summary>Starts the main window on the repository file, as "Replay.exe file" does.</summary>
     Private Sub StartProgram(ByVal file As String)
-        Dim saved As String() = Environment.GetCommandLineArgs
-        mono_runtime_set_main_args(2, {saved(0), file})
-        Try
-            main = New MainForm
-            main.Show()
-            Dim until As Date = Now.AddSeconds(30)
-            While main.MdiChildren.Length < 3 AndAlso Now < until
-                Application.DoEvents()
-            End While
-        Finally
-            mono_runtime_set_main_args(saved.Length, saved)
-        End Try
+        main = TestProgram.StartProgram(file)
         startForms = Application.OpenForms.Cast(Of Form)().ToList()
     End Sub
 

@@ -29,18 +29,6 @@ Public Class ToolsTests
 
 #Region " Helpers "
 
-    ''' <summary>A Friend control or field of a form.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType.GetField(name, flags).GetValue(o)
-    End Function
-
-    Private Shared Function OpenForm(ByVal title As String) As Form
-        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
-    End Function
-
     ''' <summary>Runs the action; the first window it opens is handed to onOpen, then closed.</summary>
     Private Shared Function CloseModal(ByVal action As Action, Optional ByVal onOpen As Action(Of Form) = Nothing) As Form
         Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray

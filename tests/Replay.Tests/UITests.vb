@@ -11,53 +11,6 @@ Public Class UITests
 
 #Region " Helpers "
 
-    ' Mono keeps the command line that Environment.GetCommandLineArgs returns; this replaces it.
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
-    End Function
-
-    ''' <summary>Shows the main window as the program starts it, with this command line.</summary>
-    Private Shared Function StartProgram(ByVal ParamArray args As String()) As MainForm
-        Dim saved As String() = Environment.GetCommandLineArgs
-        Dim cla As String() = New String() {saved(0)}.Concat(args).ToArray
-        mono_runtime_set_main_args(cla.Length, cla)
-        Try
-            Dim f As New MainForm
-            f.Show()
-            Pump(Function() f.MdiChildren.Length >= 3)
-            Return f
-        Finally
-            mono_runtime_set_main_args(saved.Length, saved)
-        End Try
-    End Function
-
-    ''' <summary>A repository the main window opens without asking for a new passphrase.</summary>
-    Private Shared Function NewRepository() As TestRepository
-        Dim t As New TestRepository
-        UserFavoritesFolder.Folder(t.Repository).ToString()
-        Return t
-    End Function
-
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(30)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
-    ''' <summary>A Friend control or field of a form.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType.GetField(name, flags).GetValue(o)
-    End Function
-
-    Private Shared Function OpenForm(ByVal title As String) As Form
-        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
-    End Function
-
     ''' <summary>Runs the action and closes the first modal window that it opens.</summary>
     Private Shared Function CloseModal(ByVal action As Action) As Form
         Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray
