@@ -4,7 +4,6 @@ Imports System.Xml.Serialization
 ''' Base for a rule that gives a grid cell its own colors. Subclasses decide in Matches, and this
 ''' class holds the shared colors, description and Enabled flag.
 ''' </summary>
-<XmlInclude(GetType(DataGridDBNullCellStyle)), XmlInclude(GetType(DataGridRegexMatchCellStyle)), XmlInclude(GetType(DataGridInvalidXMLCharCellStyle))> _
 Public MustInherit Class DataGridConditionalCellStyle
   Public Enabled As Boolean = True
   ' Provides a description of why these forecolors are applied to the cell

@@ -12,13 +12,6 @@ Imports Replay.Cerealizer
 ''' <summary>
 ''' quires a source on aggregate value on fields
 ''' </summary>
-''' <remarks>
-''' The repository serializer knows only RepositoryObject types, so the expression types that
-''' RowSource and Groupings hold are included here.
-''' </remarks>
-<XmlInclude(GetType(SqlMetaDataExpression)), XmlInclude(GetType(AsciiPatternSqlExpression)), _
- XmlInclude(GetType(StringToUpperSqlExpression)), XmlInclude(GetType(StringToLowerSqlExpression)), _
- XmlInclude(GetType(StringTrimSqlExpression))> _
 Public Class DataSourceAggregate
     Inherits DataSourceCommandBase
     Implements IRepositoryObjectExecutable
