@@ -43,9 +43,14 @@ Public Class FirebirdMonitorUserControl
 
     Private Sub updateStatus()
         Try
-            ' A new info object is built on each refresh and shown in the property grid.
+            ' A new info object is built on each refresh; its figures come from methods, so the
+            ' property grid is shown them gathered as properties.
             _status = New FbDatabaseInfo(_con)
-            Me.PropertyGrid.SelectedObject = _status
+            Me.PropertyGrid.SelectedObject = New With {.ServerVersion = _status.GetServerVersion,
+                .OdsVersion = _status.GetOdsVersion & "." & _status.GetOdsMinorVersion, .PageSize = _status.GetPageSize,
+                .Pages = _status.GetDatabaseSizeInPages, .ActiveUsers = String.Join(", ", _status.GetActiveUsers),
+                .Fetches = _status.GetFetches, .Reads = _status.GetReads, .Writes = _status.GetWrites,
+                .Marks = _status.GetMarks, .CurrentMemory = _status.GetCurrentMemory, .Connection = _con}
         Catch ex As Exception
         End Try
     End Sub

@@ -155,7 +155,9 @@ Partial Public Class RuleTreeNewRuleUserControl
                     Dim newRuleNodes As RuleTreeRuleCollection = RuleTreeRuleFactory.BuildSegmentedRuleTreeCondition(view, filterColumn)
 
                     For Each ruleNode As RuleTreeRule In newRuleNodes
-                        If AggInheritRadioButton.Checked Then
+                        If AggCountRadioButton.Checked Then
+                            ruleNode.DataAggregates.Add(New RuleTreeDataRowCountAggregate)
+                        ElseIf AggInheritRadioButton.Checked Then
                             ' create clone of existing aggregates
                             ruleNode.DataAggregates = RuleDataAggregates.DeepClone
                         End If

@@ -549,6 +549,8 @@ Partial Public Class SqlCommandControl
         Set(ByVal Value As SetMemento)
             If TypeOf Value Is SqlCommandControlVisualPropertyMemento Then
                 _setState = DirectCast(Value, SqlCommandControlVisualPropertyMemento)
+                ' A memento that arrives after load is applied at once.
+                If Created Then PostLoadSetState(_setState)
             End If
         End Set
     End Property

@@ -135,6 +135,7 @@ Public Class SelectSqlStatement
             Else
                 ExecutedCommand = WhereClause.ToString(Me)
             End If
+            dt.CaseSensitive = True ' strings compare as SQL compares them
             ' The rendered order list becomes the DataView sort string. An empty list leaves
             ' rows unsorted.
             Return New DataView(dt, ExecutedCommand, CommaSeperate(Orderby), DataViewRowState.CurrentRows)

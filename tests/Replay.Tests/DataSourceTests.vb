@@ -461,6 +461,25 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
+    ' Job 66: the SQL text keeps the height the splitter gave it when the command opens again.
+    <Test>
+    Public Sub SqlTextHeightComesBackWithTheCommand()
+        Dim db As String = NewDatabase(False, 1)
+        Using t As TestRepository = NewRepository()
+            Dim cmd As New DataSourceTextCommand(Stored(t.Repository, New FirebirdEmbeddedDataSource(db)), "select * from CUSTOMERS")
+            cmd.Repository = t.Repository
+            cmd.Persist()
+            Dim f As MainForm = StartProgram(t.FileName)
+            Dim host As Form = EditorFormFactory.OpenDefaultEditor(Repository.DefaultRepository, cmd.CreateHandle)
+            CType(Member(host.Controls(0), "CommandRichTextBox"), RichTextBox).Height = 200
+            host.Close()
+            host = EditorFormFactory.OpenDefaultEditor(Repository.DefaultRepository, cmd.CreateHandle)
+            Assert.AreEqual(200, CType(Member(host.Controls(0), "CommandRichTextBox"), RichTextBox).Height)
+            CloseAll(f)
+        End Using
+        DeleteDatabases(db)
+    End Sub
+
     ' Job 25: Map and Execute re-runs a command against the target chosen for its source and keeps
     ' the copy; Execute runs it again on its own source.
     <Test>

@@ -221,11 +221,13 @@ Public Class RuleTreeTests
         Dim add As RuleTreeNewRuleUserControl = Opened(Of RuleTreeNewRuleUserControl)()
         Ctl(Of RadioButton)(add, "LOVRuleRadioButton").Checked = True
         Ctl(Of CheckBox)(add, "AddAsSeperateRulesCheckBox").Checked = True
+        Ctl(Of RadioButton)(add, "AggCountRadioButton").Checked = True
         Ctl(Of ListBox)(add, "DataColumnsListBox").ClearSelected()
         Ctl(Of ListBox)(add, "DataColumnsListBox").SelectedItem = "REGION"
         Ctl(Of ListBox)(add, "DataColumnsListBox").ContextMenu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = "Add Values Filter").PerformClick()
         Assert.AreEqual(5, ed.RuleTree.Rules.Count)
         Assert.AreEqual(3, ed.DataViewCache.RuleRowCount(Rule(ed.RuleTree.Rules, "REGION = North")))
+        Assert.IsInstanceOf(Of RuleTreeDataRowCountAggregate)(Rule(ed.RuleTree.Rules, "REGION = North").DataAggregates(0))
 
         Menu(Card(f, "New Segmentation"), "EditSubRulesToolStripMenuItem")
         Dim sub1 As RuleTreeRuleCollectionEditorForm = Opened(Of RuleTreeRuleCollectionEditorForm)()
@@ -390,6 +392,18 @@ Public Class RuleTreeTests
         Dim segments As RuleTreeRuleCollection = RuleTreeRuleFactory.BuildSegmentedRuleTreeCondition(Sales.Columns("PRODUCT"))
         Assert.AreEqual(4, segments.Count)
         Assert.AreEqual(10, segments.ToListOf.Sum(Function(r) Count(r)))
+    End Sub
+
+    ' Values that differ only in case make segments that each count only their own rows.
+    <Test>
+    Public Sub SegmentsOfValuesDifferingInCaseCountOnlyTheirOwnRows()
+        Dim cities As New DataTable
+        cities.Columns.Add("CITY")
+        For Each c As String In {"London", "London", "london"}
+            cities.Rows.Add(c)
+        Next
+        Dim counts As Dictionary(Of String, Integer) = RuleTreeRuleFactory.BuildSegmentedRuleTreeCondition(cities.Columns("CITY")).ToListOf.ToDictionary(Function(r) r.Description, Function(r) r.DataView(cities).Count)
+        Assert.AreEqual({2, 1}, {counts("CITY = London"), counts("CITY = london")})
     End Sub
 
     ' Export repeats a row for each exporting rule with its classification; the tree's filter keeps

@@ -80,7 +80,9 @@ Public Class UITests
             Dim mon As Control = host.Controls(0)
             Pump(Function() True)
             CType(Member(mon, "RefreshButton"), Button).PerformClick()
-            Assert.IsInstanceOf(Of FirebirdSql.Data.FirebirdClient.FbDatabaseInfo)(CType(Member(mon, "PropertyGrid"), PropertyGrid).SelectedObject)
+            Dim info As Object = CType(Member(mon, "PropertyGrid"), PropertyGrid).SelectedObject
+            Assert.AreEqual(4096, info.PageSize)
+            StringAssert.Contains("Firebird", info.ServerVersion)
             host.Close()
             f.Close()
         End Using
