@@ -132,7 +132,10 @@ Public Class LOVUserControl
             populateTupleArea()
             CountTupleCheckBox.Checked = _agg.PerformCountTuple
             ' The tab pages are rebuilt on every call. Pages added later are selected last, so the
-            ' Error page wins over Drilldown, and Drilldown wins over Aggregates.
+            ' Error page wins over Drilldown, and Drilldown wins over Aggregates. Focus in a page
+            ' (the clicked Duplicates option) goes to the tab control first: Mono moves it there
+            ' while removing that page, and the tab control's Enter then asks for the page gone.
+            If MainTabControl.ContainsFocus Then MainTabControl.Focus()
             MainTabControl.TabPages.Clear()
             MainTabControl.TabPages.Add(DuplicatesTabPage)
             populateCardinalityArea()

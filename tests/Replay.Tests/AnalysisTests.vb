@@ -594,12 +594,15 @@ Public Class AnalysisTests
     End Sub
 
     ' Job 45: in the aggregate editor, values that occur more than once, grouped on the trimmed
-    ' column (Firebird's own trim), run with Execute.
+    ' column (Firebird's own trim), run with Execute; the option clicked keeps the focus, and the
+    ' editor then shows the new rows.
     <Test>
     Public Sub AggregateEditorRunsTheChosenGrouping()
         BrowserMenu(Column("PEOPLE_A", "CITY"), "&Aggregates...")
         Dim lov As LOVUserControl = Hosted(Of LOVUserControl)().First
-        CType(Member(lov, "CardinalityDuplicateRadioButton"), RadioButton).Checked = True
+        Dim dup As RadioButton = CType(Member(lov, "CardinalityDuplicateRadioButton"), RadioButton)
+        dup.Focus()
+        dup.PerformClick()
         CType(Member(lov, "TupleListView"), ListView).Items(0).Selected = True
         Click(lov, "TupleTrimWhitespaceMenuItem")
         Click(lov, "ExecuteToolStripButton")
@@ -607,6 +610,8 @@ Public Class AnalysisTests
         Assert.IsNull(agg.ErrorText)
         Assert.AreEqual("CITY_Trim", agg.Result.Columns(0).ColumnName)
         Assert.AreEqual("NULL=2,Paris=3", Counts(agg.Result))
+        Assert.AreEqual(2, CType(Member(lov, "AggregateResultGrid"), C1TrueDBGrid).RowCount)
+        StringAssert.StartsWith("2/2 Rows", CType(Member(lov, "RowCountTextBox"), TextBox).Text)
     End Sub
 
     ' Job 46: Patterns counts the shapes of the values: capitals, small letters and digits.
