@@ -97,6 +97,18 @@ Partial Public Class RuleTreeNewRuleUserControl
         End If
     End Sub
 
+    ''' <summary>
+    ''' The host form's AutoScale runs after Load (under Mono, whose font is wider than the
+    ''' designer's, it widens the form by 1.28), so the size fixed there is scaled with the control.
+    ''' </summary>
+    Protected Overrides Sub ScaleCore(ByVal dx As Single, ByVal dy As Single)
+        MinimumSize = Nothing
+        MaximumSize = Nothing
+        MyBase.ScaleCore(dx, dy)
+        MinimumSize = Size
+        MaximumSize = Size
+    End Sub
+
     Private Sub populateForm()
 
         ' Errors are swallowed, so a missing DataViewCache or table just leaves the column list

@@ -237,6 +237,21 @@ Public Class RuleTreeTests
         Assert.IsFalse(All(Of RuleTreeStatisticsSummaryUserControl)(f).Any(Function(c) Ctl(Of TextBox)(c, "DescTextBox").Text = "Null"))
     End Sub
 
+    ' Job 40: the Add Sub Rule window holds all its controls, however its host scales it, and
+    ' Cancel closes it.
+    <Test>
+    Public Sub AddSubRuleWindowShowsAllItsControls()
+        Dim f As RuleTreeExplorerSplineForm = Segment()
+        Menu(Card(f, "New Segmentation"), "AddSubRuleToolStripMenuItem")
+        Dim add As RuleTreeNewRuleUserControl = Opened(Of RuleTreeNewRuleUserControl)()
+        Dim host As Form = add.ParentForm
+        For Each c As Control In add.Controls
+            Assert.IsTrue(add.ClientRectangle.Contains(c.Bounds), c.Name)
+        Next
+        Ctl(Of Button)(add, "CancelRuleTypeButton").PerformClick()
+        Assert.IsTrue(host.IsDisposed)
+    End Sub
+
     ' Job 41: Save stores the model; reopened, its rules, conditions and aggregates still hold.
     <Test>
     Public Sub SavedModelReopensWithItsRules()
