@@ -18,6 +18,15 @@ Public Class RepositorySearchPane
 	End Sub
 
 	Private Sub RepositorySearchPane_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		' Mono's calendar draws its day names and numbers with a LineLimit format in cells one font
+		' height tall, which a line of its font overflows by a pixel, so none showed. The Windows
+		' control has no such field.
+		Dim dayFormat As Reflection.FieldInfo = GetType(MonthCalendar).GetField("centered_format", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+		If dayFormat IsNot Nothing Then
+			Dim f As StringFormat = CType(dayFormat.GetValue(SearchMonthCalendar), StringFormat)
+			f.FormatFlags = f.FormatFlags And Not StringFormatFlags.LineLimit
+		End If
+
 		' The panel grows to the calendar's height when its client area is shorter.
 		Dim r As Rectangle = TopPanel.ClientRectangle
 		If (r.Height < SearchMonthCalendar.Height) Then

@@ -358,6 +358,41 @@ Public Class RepositoryTests
         End Using
     End Sub
 
+    ' Job 57: the search calendar draws its days; a day picked on it, then a range as a drag
+    ' picks, becomes the Modified condition and lists what was modified then.
+    <Test>
+    Public Sub SearchCalendarFindsObjectsModifiedInTheDaysPicked()
+        Using t As New TestRepository
+            t.NewFolder("Alpha")
+            Dim pane As New RepositorySearchPane(t.Repository)
+            Using f As New UserControlHostForm("Search", pane)
+                f.Show()
+                Application.DoEvents()
+                Dim cal As MonthCalendar = Find(Of MonthCalendar)(pane, "SearchMonthCalendar")
+                Dim ink As Integer = 0
+                Using b As New Drawing.Bitmap(cal.Width, cal.Height)
+                    cal.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, cal.Size))
+                    For x As Integer = 0 To b.Width - 1
+                        For y As Integer = 0 To b.Height - 1
+                            If b.GetPixel(x, y).GetBrightness < 0.3 AndAlso cal.HitTest(x, y).HitArea = MonthCalendar.HitArea.Date Then ink += 1
+                        Next
+                    Next
+                End Using
+                Assert.Greater(ink, 100, "day numbers drawn")
+
+                Dim text As RichTextBox = Find(Of RichTextBox)(pane, "SearchStringRichTextBox")
+                Dim found As RepositoryFolderControl = Find(Of RepositoryFolderControl)(pane, "WorkbookFolderControl")
+                Dim yesterday As Date = Today.AddDays(-1)
+                cal.SetDate(yesterday)
+                Assert.AreEqual("Modified ~ """ & yesterday.ToString("yyyy-MM-dd") & """", text.Text)
+                Assert.AreEqual(0, found.Folder.Items.Count)
+                cal.SelectionRange = New SelectionRange(yesterday, Today)
+                Assert.AreEqual("Modified >= """ & yesterday.ToString("yyyy-MM-dd") & """ Modified <= """ & Today.ToString("yyyy-MM-dd") & """", text.Text)
+                Assert.AreEqual({"Alpha"}, found.Folder.Items.Cast(Of RepositoryObjectHandle).Select(Function(h) h.Description).ToArray)
+            End Using
+        End Using
+    End Sub
+
     ' Job 58: Recent Analysis lists the user's objects, newest change first, without system
     ' objects or objects stored as another's child.
     <Test>
