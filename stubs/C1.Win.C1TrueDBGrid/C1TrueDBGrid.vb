@@ -44,6 +44,10 @@ Namespace C1.Win.C1TrueDBGrid
         Private _userChange As Boolean
         ' True while code moves the current cell: the view's selection stays as it is.
         Private _holdSelection As Boolean
+        ' True while this class rebuilds the view, whose current cell then comes and goes.
+        Private _binding As Boolean
+        ' True after the view dropped its current cell by itself (it does when it rebuilds its rows).
+        Private _cellLost As Boolean
 
         Public Sub New()
             _columns = New C1DataColumnCollection(Me)
@@ -125,7 +129,10 @@ Namespace C1.Win.C1TrueDBGrid
         ' to the source anew only when the source or a bound column is new, since rebinding
         ' a big list is slow.
         Friend Sub BindView()
+            Dim row As Integer = _row
+            Dim col As Integer = _col
             _quiet += 1
+            _binding = True
             Try
                 Dim source As Object = If(Manager() Is Nothing, Nothing, _dataSource)
                 Dim rebind As Boolean = MyBase.DataSource IsNot source OrElse MyBase.DataMember <> _dataMember
@@ -148,9 +155,11 @@ Namespace C1.Win.C1TrueDBGrid
                 End If
                 ApplySelection()
             Finally
+                _binding = False
                 _quiet -= 1
             End Try
-            CheckRowColChange()
+            ' The view makes its first cell current when it binds; the grid keeps its own.
+            RestoreCurrentCell(row, col)
         End Sub
 
         Private Function BoundField(ByVal c As C1DataColumn) As String
@@ -385,10 +394,27 @@ Namespace C1.Win.C1TrueDBGrid
             CheckRowColChange()
         End Sub
 
+        Private Sub RestoreCurrentCell(ByVal row As Integer, ByVal col As Integer)
+            _row = Math.Max(0, Math.Min(row, RowCount - 1))
+            _col = Math.Max(0, Math.Min(col, _columns.Count - 1))
+            MoveCurrentCell()
+        End Sub
+
+        ' When the view rebuilds its rows by itself (say, when a field of the source is renamed),
+        ' it drops its current cell and then makes a cell of the first column current: the grid
+        ' keeps its own current cell, as it does across a rebind.
         Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
+            If _binding Then Return
             Dim p As Point = CurrentCellAddress
-            If p.X >= 0 AndAlso p.Y >= 0 AndAlso p.Y < RowCount Then
+            If p.X < 0 Then
+                _cellLost = True
+            ElseIf _cellLost AndAlso _input = 0 Then
+                _cellLost = False
+                RestoreCurrentCell(_row, _col)
+                Return
+            ElseIf p.Y >= 0 AndAlso p.Y < RowCount Then
+                _cellLost = False
                 _row = p.Y
                 _col = p.X
             End If
@@ -396,6 +422,7 @@ Namespace C1.Win.C1TrueDBGrid
         End Sub
 
         Private Sub CheckRowColChange()
+            If _dataView = DataViewEnum.Form Then ShowRecord()
             If _row <> _lastRow OrElse _col <> _lastCol Then
                 _lastRow = _row
                 _lastCol = _col
@@ -429,6 +456,106 @@ Namespace C1.Win.C1TrueDBGrid
                 Return If(RowHeadersVisible, RowHeadersWidth, 0)
             End Get
         End Property
+
+#End Region
+
+#Region "New row"
+
+        ' Mono's view adds an item to the list as soon as its current cell enters the new-row
+        ' line, and again each time an edit in the row being added ends. Here the line adds
+        ' nothing until the user edits one of its cells: then the list gets a new item, shown in
+        ' a row above a fresh new-row line, and the edit goes to that row.
+        Protected Overrides Sub OnUserAddedRow(ByVal e As DataGridViewRowEventArgs)
+        End Sub
+
+        Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            Dim cm As CurrencyManager = Manager()
+            If e.RowIndex <> NewRowIndex OrElse cm Is Nothing Then
+                MyBase.OnCellBeginEdit(e)
+                Return
+            End If
+            e.Cancel = True
+            Dim item As Object
+            _binding = True
+            Try
+                MyBase.AllowUserToAddRows = False
+                cm.AddNew()
+                item = cm.Current
+                cm.EndCurrentEdit()
+                ' Mono's view shows an added item a second time once its addition is ended.
+                cm.Refresh()
+                MyBase.AllowUserToAddRows = True
+            Finally
+                _binding = False
+            End Try
+            CurrentCell = MyBase.Rows(cm.List.IndexOf(item)).Cells(e.ColumnIndex)
+            BeginEdit(True)
+        End Sub
+
+        ' Leaving the grid (for a button, say) ends the cell's edit, so its value is in the source
+        ' before the button's code commits it.
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            If IsCurrentCellInEditMode Then EndEdit(DataGridViewDataErrorContexts.LeaveControl)
+            MyBase.OnLeave(e)
+        End Sub
+
+#End Region
+
+#Region "Data view"
+
+        Private _dataView As DataViewEnum = DataViewEnum.Normal
+        ' The form view: a list of the current record's fields, and a scroll bar through the records.
+        Private _formView As Panel
+        Private _fields As ListView
+        Private _records As VScrollBar
+
+        ''' <summary>Normal shows the table; Form shows the current record as column name / value
+        ''' pairs and follows the current row. Hierarchical shows the table too: no source the
+        ''' program binds has relations, so there are no child rows to show.</summary>
+        Public Property DataView() As DataViewEnum
+            Get
+                Return _dataView
+            End Get
+            Set(ByVal value As DataViewEnum)
+                _dataView = value
+                ShowRecord()
+            End Set
+        End Property
+
+        Private Sub ShowRecord()
+            If _dataView <> DataViewEnum.Form Then
+                If _formView IsNot Nothing Then _formView.Visible = False
+                Return
+            End If
+            If _formView Is Nothing Then
+                _fields = New ListView With {.View = View.Details, .Dock = DockStyle.Fill, .FullRowSelect = True}
+                _fields.Columns.Add("Column", 150)
+                _fields.Columns.Add("Value", 300)
+                _records = New VScrollBar With {.Dock = DockStyle.Right, .LargeChange = 1}
+                AddHandler _records.ValueChanged, Sub() If _records.Value <> _row Then Row = _records.Value
+                _formView = New Panel()
+                _formView.Controls.AddRange(New Control() {_fields, _records})
+                Controls.Add(_formView)
+            End If
+            _fields.ContextMenu = ContextMenu
+            _fields.BeginUpdate()
+            _fields.Items.Clear()
+            For i As Integer = 0 To If(_row < RowCount, _columns.Count - 1, -1)
+                If _columns(i).Display.Visible Then _fields.Items.Add(New ListViewItem(New String() {_columns(i).Caption, CellText(_row, i)}))
+            Next
+            _fields.EndUpdate()
+            _records.Maximum = Math.Max(0, RowCount - 1)
+            _records.Value = Math.Min(_row, _records.Maximum)
+            _formView.Bounds = ClientRectangle
+            _formView.Visible = True
+            _formView.BringToFront()
+        End Sub
+
+        ' The view lays out no docked controls of its own, so the form view follows its size here.
+        Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            If _formView IsNot Nothing Then _formView.Bounds = ClientRectangle
+        End Sub
 
 #End Region
 
@@ -627,7 +754,6 @@ Namespace C1.Win.C1TrueDBGrid
         Public Property CellTips() As CellTipEnum
         Public Property GroupByCaption() As String = ""
         Public Property PropBag() As String = ""
-        Public Property DataView() As DataViewEnum = DataViewEnum.Normal
         Public ReadOnly Property Images() As New List(Of Image)
         Public ReadOnly Property PrintInfo() As New PrintInfo()
         Public ReadOnly Property PreviewInfo() As New PreviewInfo()

@@ -554,6 +554,22 @@ Public Class AnalysisTests
         Assert.AreEqual(13, merged.Select("created_date IS NOT NULL").Length)
     End Sub
 
+    ' Typing a name for the fourth output column, key by key, renames that column alone.
+    <Test>
+    Public Sub MergeColumnNameRenamesTheCurrentColumn()
+        FolderMenu("&Merge...", left, right)
+        Dim uc As DatasetMergeUserControl = Hosted(Of DatasetMergeUserControl)().First
+        CType(Member(uc, "ColumnsGrid"), C1TrueDBGrid).Col = 3
+        For i As Integer = 1 To "B_AMOUNT".Length
+            CType(Member(uc, "ColumnNameTextBox"), TextBox).Text = "B_AMOUNT".Substring(0, i)
+        Next
+        Click(uc, "GenerateButton")
+        Click(Newest(Of UserControlHostOKCancelForm)(), "FormOKButton")
+        rep.ClearCache()
+        Dim merged As DataTable = Stored(Of AnonimousDataset)().Last(Function(d) d.Description = "New Merge Set").Result
+        Assert.AreEqual("ID,NAME,CITY,B_AMOUNT", String.Join(",", merged.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)))
+    End Sub
+
     ' An output column takes, from each source, the column its mapping names: a source mapped to
     ' nothing gives nulls, and a value that doesn't fit the column's type is left out.
     <Test>

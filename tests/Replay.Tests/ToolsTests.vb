@@ -195,18 +195,21 @@ Public Class ToolsTests
 
 #Region " Connection options (18) "
 
-    ''' <summary>Shows the options, types a row into the grid's new row, then clicks the button.</summary>
-    Private Shared Sub EditOptions(ByVal button As String, ByVal ParamArray row As String())
+    ''' <summary>Shows the options, types rows into the grid's new-row line as the user does,
+    ''' leaving the last cell's edit open, then clicks the button.</summary>
+    Private Shared Sub EditOptions(ByVal button As String, ByVal ParamArray rows As String()())
         Dim f As New PlatformCapabilitiesForm
         f.Show()
         Dim grid As DataGridView = CType(Member(f, "RestrictionsGrid"), DataGridView)
-        grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(0)
-        For i As Integer = 0 To row.Length - 1
-            grid.CurrentCell = grid.CurrentRow.Cells(i)
-            grid.BeginEdit(True)
-            grid.EditingControl.Text = row(i)
-            grid.EndEdit()
+        For Each row As String() In rows
+            grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(0)
+            For i As Integer = 0 To row.Length - 1
+                grid.CurrentCell = grid.CurrentRow.Cells(i)
+                grid.BeginEdit(True)
+                grid.EditingControl.Text = row(i)
+            Next
         Next
+        CType(Member(f, button), Button).Select()
         CType(Member(f, button), Button).PerformClick()
     End Sub
 
@@ -215,7 +218,7 @@ Public Class ToolsTests
     Public Sub ConnectionOptionsRestrictTheDriversChosen()
         Dim ds As New FirebirdEmbeddedDataSource(Path.Combine(_folder, "x.fdb"))
         Try
-            EditOptions("FormOKButton", "Firebird", "any", DataSource.DriverTypeOle, "Provider")
+            EditOptions("FormOKButton", {"Firebird", "any", DataSource.DriverTypeOle, "Provider"})
             Assert.AreEqual("Provider", PlatformDriverManager.PlatformDriverName(ds, DataSource.DriverTypeOle))
             Assert.IsNull(PlatformDriverManager.PlatformDriverName(ds, DataSource.DriverTypeNative))
             Assert.IsNull(ds.AccessFactory())
@@ -230,21 +233,23 @@ Public Class ToolsTests
     Public Sub ConnectionOptionsCancelKeepsTheSettings()
         Dim before As PlatformManagerDataSet = PlatformDriverManager.PlatformCapabilities
         Dim rows As Integer = before.DriverRestrictions.Count
-        EditOptions("FormCancelButton", "Firebird", "any", DataSource.DriverTypeOle, "Provider")
+        EditOptions("FormCancelButton", {"Firebird", "any", DataSource.DriverTypeOle, "Provider"})
         Assert.AreSame(before, PlatformDriverManager.PlatformCapabilities)
         Assert.AreEqual(rows, before.DriverRestrictions.Count)
     End Sub
 
-    ' The choice is kept in My.Settings with the other application properties.
+    ' The choice is kept in My.Settings with the other application properties: exactly the rows
+    ' typed.
     <Test>
     Public Sub ConnectionOptionsAreKeptInTheUserSettings()
         Try
-            EditOptions("FormOKButton", "Firebird", "any", DataSource.DriverTypeNative, "Client")
+            EditOptions("FormOKButton", {"Firebird", "any", DataSource.DriverTypeNative, "Client"}, {"Oracle", "any", DataSource.DriverTypeOle, "Provider"})
             ApplicationProperties.Save()
             PlatformDriverManager.PlatformCapabilities = New PlatformManagerDataSet
             ApplicationProperties.Load()
             Dim ds As New FirebirdEmbeddedDataSource(Path.Combine(_folder, "x.fdb"))
             Assert.AreEqual("Client", PlatformDriverManager.PlatformDriverName(ds, DataSource.DriverTypeNative))
+            Assert.AreEqual("Firebird Client,Oracle Provider", String.Join(",", PlatformDriverManager.PlatformCapabilities.DriverRestrictions.Cast(Of PlatformManagerDataSet.DriverRestrictionsRow).Select(Function(r) r.SourceType & " " & r.DriverName)))
         Finally
             PlatformDriverManager.PlatformCapabilities = New PlatformManagerDataSet
             ApplicationProperties.Save()

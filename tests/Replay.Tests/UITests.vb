@@ -109,8 +109,15 @@ Public Class UITests
         Assert.AreEqual({"Grid", "Next Selection", "Quick Statistics", "Byte Array"}, menu.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray)
         Assert.AreEqual("PHOTO", menu(3).MenuItems(0).Text)
 
+        ' Form shows the current record as column name / value pairs; Normal the table again.
         menu(0).MenuItems(2).PerformClick()
-        Assert.AreEqual(C1.Win.C1TrueDBGrid.DataViewEnum.Form, g.DataView)
+        Dim fields As ListView = g.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.OfType(Of ListView)).Single
+        Dim record As Func(Of String) = Function() String.Join(",", fields.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "=" & i.SubItems(1).Text))
+        StringAssert.StartsWith("NAME=Ann,NOTE=note Ann", record())
+        g.Row = 1
+        StringAssert.StartsWith("NAME=Bob,NOTE=note Bob", record())
+        menu(0).MenuItems(0).PerformClick()
+        Assert.IsFalse(fields.Parent.Visible)
 
         UserSelects(g, 1, 3)
         g.Row = 3
