@@ -432,6 +432,7 @@ Public Class DatasetMergeUserControl
         End Sub
         Public Sub RemoveAllOutputColumns()
             Me.Columns.Clear()
+            Me.ColumnMapping.Rows.Clear()
             Me.ColumnMapping.Columns.Clear()
 
         End Sub

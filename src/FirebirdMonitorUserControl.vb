@@ -71,4 +71,8 @@ Public Class FirebirdMonitorUserControl
         updateStatus()
     End Sub
 
+    Private Sub SecondTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SecondTimer.Tick
+        updateStatus()
+    End Sub
+
 End Class

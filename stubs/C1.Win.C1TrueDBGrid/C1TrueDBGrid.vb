@@ -468,6 +468,15 @@ Namespace C1.Win.C1TrueDBGrid
         Protected Overrides Sub OnUserAddedRow(ByVal e As DataGridViewRowEventArgs)
         End Sub
 
+        ' Mono's view moves the list to the row it makes current, and follows the list when it
+        ' moves. The new-row line has no item: the list would stop at its last item and the view
+        ' follow it there, so the list is put on its last item first.
+        Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+            Dim cm As CurrencyManager = Manager()
+            If rowIndex >= 0 AndAlso rowIndex = NewRowIndex AndAlso cm IsNot Nothing AndAlso cm.Count > 0 Then cm.Position = cm.Count - 1
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
+
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             Dim cm As CurrencyManager = Manager()
             If e.RowIndex <> NewRowIndex OrElse cm Is Nothing Then

@@ -536,12 +536,15 @@ Public Class AnalysisTests
 
 #Region " Merge (job 28) "
 
-    ' Job 28: Merge... offers the columns common to both results; Generate with the execute date
-    ' opens the merged rows, and OK stores them.
+    ' Job 28: Merge... offers the columns common to both results (asked for again, still one
+    ' mapping row per source); Generate with the execute date opens the merged rows, and OK
+    ' stores them.
     <Test>
     Public Sub MergeStoresTheRowsOfBothResults()
         FolderMenu("&Merge...", left, right)
         Dim uc As DatasetMergeUserControl = Hosted(Of DatasetMergeUserControl)().First
+        ClickLink(Member(uc, "AddCommonColumnsLinkLabel"))
+        Assert.AreEqual(2, CType(Member(uc, "_merge"), DatasetMergeUserControl.RepositoryResultDataTableMerger).ColumnMapping.Rows.Count)
         CType(Member(uc, "AddExecuteDateCheckBox"), CheckBox).Checked = True
         Click(uc, "GenerateButton")
         Dim editor As UserControlHostOKCancelForm = Newest(Of UserControlHostOKCancelForm)()

@@ -239,7 +239,7 @@ Public Class ToolsTests
     End Sub
 
     ' The choice is kept in My.Settings with the other application properties: exactly the rows
-    ' typed.
+    ' typed, and a row typed into the options reopened is added to them.
     <Test>
     Public Sub ConnectionOptionsAreKeptInTheUserSettings()
         Try
@@ -247,9 +247,10 @@ Public Class ToolsTests
             ApplicationProperties.Save()
             PlatformDriverManager.PlatformCapabilities = New PlatformManagerDataSet
             ApplicationProperties.Load()
+            EditOptions("FormOKButton", {"Bogus", "junk", DataSource.DriverTypeOle, "Other"})
             Dim ds As New FirebirdEmbeddedDataSource(Path.Combine(_folder, "x.fdb"))
             Assert.AreEqual("Client", PlatformDriverManager.PlatformDriverName(ds, DataSource.DriverTypeNative))
-            Assert.AreEqual("Firebird Client,Oracle Provider", String.Join(",", PlatformDriverManager.PlatformCapabilities.DriverRestrictions.Cast(Of PlatformManagerDataSet.DriverRestrictionsRow).Select(Function(r) r.SourceType & " " & r.DriverName)))
+            Assert.AreEqual("Firebird Client,Oracle Provider,Bogus Other", String.Join(",", PlatformDriverManager.PlatformCapabilities.DriverRestrictions.Cast(Of PlatformManagerDataSet.DriverRestrictionsRow).Select(Function(r) r.SourceType & " " & r.DriverName)))
         Finally
             PlatformDriverManager.PlatformCapabilities = New PlatformManagerDataSet
             ApplicationProperties.Save()
