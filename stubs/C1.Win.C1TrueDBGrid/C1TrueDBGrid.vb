@@ -472,8 +472,10 @@ Namespace C1.Win.C1TrueDBGrid
         ' moves. The new-row line has no item: the list would stop at its last item and the view
         ' follow it there, so the list is put on its last item first.
         Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
-            Dim cm As CurrencyManager = Manager()
-            If rowIndex >= 0 AndAlso rowIndex = NewRowIndex AndAlso cm IsNot Nothing AndAlso cm.Count > 0 Then cm.Position = cm.Count - 1
+            If rowIndex >= 0 AndAlso rowIndex = NewRowIndex Then
+                Dim cm As CurrencyManager = Manager()
+                If cm IsNot Nothing AndAlso cm.Count > 0 Then cm.Position = cm.Count - 1
+            End If
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
 
