@@ -38,6 +38,7 @@ Public Class ADOMetaDataCachingProvider
         Try
             Return DataSource.AccessFactory.Connection
         Catch ex As Exception
+            TraceLog.Log(ex)
             Return Nothing
         End Try
     End Function
@@ -156,8 +157,8 @@ Public Class ADOMetaDataCachingProvider
     End Function
 
     Private Function GetRoot() As AnsiMetaDataObjectCollection
-        Dim hasCat As Boolean
-        Dim hasSchema As Boolean
+        Dim hasCat As Boolean = True
+        Dim hasSchema As Boolean = True
         Try
             Dim lo As New List(Of AnsiMetaDataObject)
             ' "TABLE" and "BASE TABLE" cover the two spellings providers use for user tables. Rows
@@ -197,12 +198,12 @@ Public Class ADOMetaDataCachingProvider
                     End If
                     tmd.Normalise()
                     lo.Add(tmd)
-                    hasCat = tmd.Catalog <> ""
-                    hasSchema = tmd.Schema <> ""
+                    hasCat = hasCat AndAlso tmd.Catalog <> ""
+                    hasSchema = hasSchema AndAlso tmd.Schema <> ""
                 End If
             Next
-            ' The tree starts at the highest level that has values: catalog, then schema, then the
-            ' objects themselves.
+            ' The tree starts at the highest level that every object has a value for: catalog,
+            ' then schema, then the objects themselves.
             If hasCat Then
                 Return CatalogTopLevel(lo)
             ElseIf hasSchema Then
