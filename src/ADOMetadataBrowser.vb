@@ -84,6 +84,7 @@ Public Class ADOMetadataBrowser
             dbConn.Close()
             schemaTable = _getSchema
         Catch ex As Exception
+            _getSchema = Nothing
             schemaTable = Nothing
         Finally
             ' dbConn is Nothing when NewConnection failed; this Try keeps that error inside
