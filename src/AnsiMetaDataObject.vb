@@ -81,7 +81,7 @@ Public Class AnsiMetaDataObject
   End Property
 
   Public Function IsSubObjectOf(ByVal parent As AnsiMetaDataObject) As Boolean
-    If String.Equals([Column], parent.Column) Then Return True
+    Return IsSubObject(parent)
   End Function
 
   Public Overrides Function ToString() As String
