@@ -103,7 +103,7 @@ Public Class ApplicationInfo
 
             Dim newLineBuilder As New System.Text.StringBuilder("NewLine: ")
             For Each newLineC As Char In System.Environment.NewLine.ToCharArray
-                newLineBuilder.Append(CInt(Char.GetNumericValue(newLineC)))
+                newLineBuilder.Append(AscW(newLineC))
                 newLineBuilder.Append(" ")
             Next
             strings.Add(newLineBuilder.ToString)
@@ -188,6 +188,7 @@ Public Class ApplicationProperties : Inherits RepositoryObject
             My.Settings.ApplicationProperties = s.ToString
             My.Settings.Save()
         Catch ex As Exception
+            TraceLog.Log(ex)
         Finally
             If s IsNot Nothing Then
                 s.Close()
