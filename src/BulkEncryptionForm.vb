@@ -32,6 +32,9 @@ Public Class BulkEncryptionForm
             Me.SourceRepositoryFolderControl.Folder = rf
 
         Catch ex As Exception
+            TraceLog.Log(ex)
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            ConvertButton.Enabled = False
         End Try
     End Sub
 
@@ -58,6 +61,8 @@ Public Class BulkEncryptionForm
                         _rep.ChangeEncryptionSettings(ro, es)
                     End If
                     count += 1
+                Catch ex As PasswordChallengeCancelledException
+                    Throw
                 Catch ex As Exception
                     'means that the object is not present in this repository.
                     TraceLog.LogError("Error converting" & r.Description & "(" & r.Identifier & ")")
@@ -71,8 +76,7 @@ Public Class BulkEncryptionForm
 
 
         Catch ex As PasswordChallengeCancelledException
-            ' Only exceptions raised outside the per-item loop reach here. Inside the loop, a
-            ' cancelled challenge is counted as a failure instead.
+            ' A cancelled challenge, inside or outside the per-item loop, ends the conversion here.
             MessageBoxes.PassphraseCanceled()
         Catch ex As Exception
             TraceLog.Log(ex)
