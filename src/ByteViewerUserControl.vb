@@ -115,9 +115,9 @@ Public Class ByteViewerUserControl
         Try
             If Not filename Is Nothing Then
                 _bv.SetFile(filename)
-                ' The title becomes the control's Name, not the file name. Without a parent form
+                ' The title becomes the file name. Without a parent form
                 ' this throws and the loaded file is cleared again.
-                Me.ParentForm.Text = Me.Name
+                Me.ParentForm.Text = filename
             End If
         Catch ex As Exception
             ClearViewer()
@@ -206,10 +206,11 @@ Public Class ByteViewerUserControl
     Private Sub saveFile()
         Try
             If SaveBytesFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                ' Write failures are swallowed, and the user gets no message.
+                ' Write failures are reported to the user in a message box.
                 _bv.SaveToFile(SaveBytesFileDialog.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
