@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Collections.Generic
 
 Public Class Cerealizer
     ''' <summary>
@@ -33,19 +34,20 @@ Public Class Cerealizer
 
         ' The layout of each table must match DeCerealize: row count, then one null bitmap per
         ' column, then the non-null values row by row.
-        ms.Write(dt.Rows.Count) 'The row count might be redunadnt, but I would prefer to include it here
+        Dim rows() As DataRow = liveRows(dt)
+        ms.Write(rows.Length) 'The row count might be redunadnt, but I would prefer to include it here
 
         writeNullBitmap(dt, ms)
 
         'build array of types that will occur in the columns of this table....
         Dim ta() As Type = columnTypeLookup(dt)
 
-        For i = 0 To dt.Rows.Count - 1
-            Dim k() = dt.Rows(i).ItemArray
+        For i = 0 To rows.Length - 1
+            Dim k() = rows(i).ItemArray
             For j = 0 To dt.Columns.Count - 1
                 ' Null cells write nothing at all. The reader finds them only through the bitmap,
                 ' so the bitmap and the values must agree.
-                If Not dt.Rows(i).IsNull(j) Then
+                If Not rows(i).IsNull(j) Then
                     Select Case ta(j)
                         Case GetType(Boolean)
                             ms.Write(CBool(k(j)))
@@ -102,23 +104,24 @@ Public Class Cerealizer
     End Sub
 
     Private Shared Sub writeNullBitmap(ByVal dt As DataTable, ByVal ms As BinaryWriter)
+        Dim rows() As DataRow = liveRows(dt)
         'a bitarray array, one for each column...
         Dim nullBits(dt.Columns.Count - 1) As BitArray
 
         'init these bitArrays
         For j = 0 To dt.Columns.Count - 1
-            nullBits(j) = New BitArray(dt.Rows.Count)
+            nullBits(j) = New BitArray(rows.Length)
         Next
 
         'populate bitset with vals for each row
-        For i = 0 To dt.Rows.Count - 1
+        For i = 0 To rows.Length - 1
             For j = 0 To dt.Columns.Count - 1
-                If dt.Rows(i).IsNull(j) Then nullBits(j).Set(i, True)
+                If rows(i).IsNull(j) Then nullBits(j).Set(i, True)
             Next
         Next
 
         'for reconstituting the bitset I need to know how many bytes it is encoded in.
-        Dim byteCount As Integer = CInt(System.Math.Ceiling(dt.Rows.Count / 8))
+        Dim byteCount As Integer = CInt(System.Math.Ceiling(rows.Length / 8))
 
         For j = 0 To dt.Columns.Count - 1
             'write a byte array for each.
@@ -173,7 +176,7 @@ Public Class Cerealizer
         For i = 0 To rowCount - 1
             Dim newRow(dt.Columns.Count - 1) As Object
             For j = 0 To dt.Columns.Count - 1
-                ' A null cell consumes no bytes and leaves newRow(j) as Nothing.
+                ' A null cell consumes no bytes and sets newRow(j) to DBNull.Value.
                 If Not nullBits(j).Get(i) Then
                     Select Case ta(j)
                         Case GetType(Boolean)
@@ -215,8 +218,10 @@ Public Class Cerealizer
                         Case GetType(UShort)
                             newRow(j) = ms.ReadUInt16
                         Case Else
-                            Throw New ArgumentException("Unknown type " & newRow(j).GetType.ToString)
+                            Throw New ArgumentException("Unknown type " & ta(j).ToString)
                     End Select
+                Else
+                    newRow(j) = DBNull.Value
                 End If
             Next
             dt.Rows.Add(newRow)
@@ -236,6 +241,14 @@ Public Class Cerealizer
             tar(i) = dt.Columns(i).DataType
         Next
         Return tar
+    End Function
+
+    Private Shared Function liveRows(ByVal dt As DataTable) As DataRow()
+        Dim rows As New List(Of DataRow)
+        For Each r As DataRow In dt.Rows
+            If r.RowState <> DataRowState.Deleted Then rows.Add(r)
+        Next
+        Return rows.ToArray
     End Function
 
 End Class

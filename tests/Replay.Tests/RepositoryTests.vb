@@ -443,6 +443,8 @@ Public Class RepositoryTests
             parent.Items.Add(New RepositoryObjectHandle("x", "Linked"))
             parent.EncryptionSettings = New EncryptionSettings(pass, CryptoProvider.AES)
             Dim child As CompactDataSetRepositoryObject = NewChild(parent)
+            child.DataSet.AcceptChanges()
+            child.DataSet.Tables(0).Rows(0).Delete()
             t.Repository.Persist(New RepositoryObjectCollection(parent, child))
             t.Repository.ReleaseDataSource()
 
@@ -457,7 +459,7 @@ Public Class RepositoryTests
                 Assert.AreEqual(PersistanceStatus.Unchanged, back.ObjectState)
                 Dim rows As CompactDataSetRepositoryObject = CType(rep.GetObject(child.Identifier), CompactDataSetRepositoryObject)
                 Assert.AreEqual(parent.Identifier, rows.ParentIdentifier)
-                Assert.AreEqual("b", rows.DataSet.Tables(0).Rows(1)(0))
+                Assert.AreEqual({"b"}, rows.DataSet.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0)))
             Finally
                 rep.ReleaseDataSource()
             End Try
