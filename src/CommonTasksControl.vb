@@ -13,9 +13,10 @@ Public Class CommonTasksControl
     Private Sub newConnection()
         ' Any failure creating or showing the dialog is swallowed, so the panel stays unchanged.
         Try
-            Dim dsf As New DataSourceTemplateForm(Nothing)
-            If dsf.ShowDialog = Windows.Forms.DialogResult.OK Then
-            End If
+            Using dsf As New DataSourceTemplateForm(Nothing)
+                If dsf.ShowDialog = Windows.Forms.DialogResult.OK Then
+                End If
+            End Using
 
         Catch ex As Exception
         End Try
