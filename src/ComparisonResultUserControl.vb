@@ -53,7 +53,7 @@ Public Class ComparisonResultUserControl
             GridRebind()
             ExecutionDateTextBox.Text = DateTimeHelper.ToLongDateTimeString(_diff.CreationDate)
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message, Text)
         End Try
     End Sub
 
