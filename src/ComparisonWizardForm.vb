@@ -100,20 +100,30 @@ Public Class ComparisonWizardForm
                 End If
             Next
         Catch ex As Exception
+            TraceLog.Log(ex)
         Finally
             ' Runs in Finally so the form always closes, even when a command fails; comparisons
             ' built before the failure are still shown. Invoke blocks this thread until WakeUp
             ' returns.
-            Me.Invoke(New ThreadStart(AddressOf WakeUp)) 'the rest must be done on the main thread
+            Try
+                Me.Invoke(New ThreadStart(AddressOf WakeUp)) 'the rest must be done on the main thread
+            Catch ex As ObjectDisposedException
+                TraceLog.Log(ex)
+            Catch ex As InvalidOperationException
+                TraceLog.Log(ex)
+            End Try
         End Try
     End Sub
 
     Private Sub WakeUp()
         Try
             For Each dc In _comps
-                EditorFormFactory.OpenDefaultEditor(dc) 'display the difference
+                Try
+                    EditorFormFactory.OpenDefaultEditor(dc) 'display the difference
+                Catch ex As Exception
+                    TraceLog.Log(ex)
+                End Try
             Next
-        Catch ex As Exception
         Finally
             Me.Close()
         End Try
