@@ -162,6 +162,7 @@ Public Class ControlResizeBorder
         Set(ByVal Value As Color)
             _outerEdgeColour = Value
             ' Painting uses the brush, not the colour field, so both must change together.
+            BorderOuterBrush.Dispose()
             BorderOuterBrush = New SolidBrush(Value)
         End Set
     End Property
@@ -173,15 +174,21 @@ Public Class ControlResizeBorder
         End Get
         Set(ByVal Value As Color)
             _innerEdgeColour = Value
+            BorderInnerBrush.Dispose()
             BorderInnerBrush = New SolidBrush(Value)
         End Set
     End Property
+
+    Private Sub ControlResizeBorder_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        BorderOuterBrush.Dispose()
+        BorderInnerBrush.Dispose()
+    End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If m.Msg = WM_NCHITTEST Then 'nc hit test
             Dim pos As Point
             ' LParam packs screen x in the low word and y in the high word.
-            pos = New Point(CInt(m.LParam))
+            pos = New Point(BitConverter.ToInt32(BitConverter.GetBytes(m.LParam.ToInt64()), 0))
             pos = PointToClient(pos)
             ' Corners are tested before edges, so where two strips overlap the diagonal handle
             ' wins.
