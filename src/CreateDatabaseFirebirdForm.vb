@@ -51,7 +51,8 @@ Public Class CreateDatabaseFirebirdForm
             ds.Description = Me.DatabaseTextBox.Text
             EditorFormFactory.OpenDefaultEditor(ds)
         Catch ex As Exception
-
+            TraceLog.Log(ex)
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Data Source Error")
         End Try
     End Sub
 
