@@ -93,7 +93,7 @@ Public Class NativeSqlServerCompactDataAccessFactory
   End Function
 
   Public Overrides Function StripParameterPlacemarkers(ByVal stmt As String) As String
-    ' Removes "@" plus a run of letters and digits, so "@a_b" leaves "_b" behind.
-    Return System.Text.RegularExpressions.Regex.Replace(stmt, "\@[a-zA-Z0-9]+", "")
+    ' Removes "@" plus a run of letters, digits and underscores, so "@a_b" is removed whole.
+    Return System.Text.RegularExpressions.Regex.Replace(stmt, "\@[a-zA-Z0-9_]+", "")
   End Function
 End Class

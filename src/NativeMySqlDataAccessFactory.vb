@@ -42,7 +42,7 @@ Public Class NativeMySqlDataAccessFactory
   End Sub
 
   Public Overrides Function StripParameterPlacemarkers(ByVal stmt As String) As String
-    ' Strips "@" plus a run of letters and digits; for example, "x = @id1" becomes "x = ".
-    Return System.Text.RegularExpressions.Regex.Replace(stmt, "\@[a-zA-Z0-9]+", "")
+    ' Strips "@" plus a run of letters, digits and underscores; "x = @id_1" becomes "x = ".
+    Return System.Text.RegularExpressions.Regex.Replace(stmt, "\@[a-zA-Z0-9_]+", "")
   End Function
 End Class

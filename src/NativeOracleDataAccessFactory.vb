@@ -51,10 +51,10 @@ Public Class NativeOracleDataAccessFactory
     End Sub
 
     ''' <summary>
-    ''' Removes each colon followed by letters or digits. For example, "where id = :p3" becomes
-    ''' "where id = ".
+    ''' Removes each colon followed by letters, digits or underscores. For example, "where id =
+    ''' :p3" becomes "where id = ".
     ''' </summary>
     Public Overrides Function StripParameterPlacemarkers(ByVal stmt As String) As String
-        Return Regex.Replace(stmt, "\:[a-zA-Z0-9]+", "")
+        Return Regex.Replace(stmt, "\:[a-zA-Z0-9_]+", "")
     End Function
 End Class

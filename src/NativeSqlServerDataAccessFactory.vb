@@ -36,6 +36,6 @@ Public Class NativeSqlServerDataAccessFactory
     End Function
 
     Public Overrides Function StripParameterPlacemarkers(ByVal stmt As String) As String
-        Return Regex.Replace(stmt, "\@[a-zA-Z0-9]+", "")
+        Return Regex.Replace(stmt, "\@[a-zA-Z0-9_]+", "")
     End Function
 End Class
