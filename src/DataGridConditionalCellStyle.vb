@@ -109,6 +109,10 @@ Public Class DataGridRegexMatchCellStyle
     If (o Is "Byte Array") Then
       Return False
     End If
+    ' A rule without a pattern yet matches nothing.
+    If Regex Is Nothing Then
+      Return False
+    End If
     ' Matches the value's ToString text and is not anchored: pattern "ab" matches "xaby".
     Return Text.RegularExpressions.Regex.IsMatch(o.ToString, Regex)
   End Function
@@ -135,9 +139,14 @@ Public Class DataGridInvalidXMLCharCellStyle
     End If
     Dim i As Integer
     Dim c As Char
+    Dim s As String = o.ToString
     ' Stops at the first disallowed character.
-    For Each c In o.ToString.ToCharArray
+    For j As Integer = 0 To s.Length - 1
+      c = s(j)
       i = Convert.ToInt32(c)
+      ' A well-formed surrogate pair stands for a character in 0x10000-0x10FFFF.
+      If Char.IsSurrogatePair(s, j) Then Continue For
+      If j > 0 AndAlso Char.IsLowSurrogate(c) AndAlso Char.IsSurrogatePair(s, j - 1) Then Continue For
       If i = 9 Then Continue For
       If i = 10 Then Continue For
       If i = 13 Then Continue For
