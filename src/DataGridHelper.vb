@@ -263,7 +263,7 @@ Public Class DataGridHelper
 
     Public Shared Function GetSelectedDataColumns(ByVal g As C1TrueDBGrid) As ArrayList
         Dim result As New ArrayList
-        Dim tbl As DataTable = g.DataSource
+        Dim tbl As DataTable = getTable(g)
         For Each c1col As C1DataColumn In g.SelectedCols
             Dim dataCol As DataColumn = tbl.Columns(c1col.DataField)
             ' Several grid columns can share one DataField; each table column is listed once.
