@@ -25,6 +25,7 @@ Public Class DataGridQuickStatsHelper
       f.Size = New System.Drawing.Size(640, 320)
       f.Show()
     Catch ex As Exception
+      MessageBox.Show(ex.Message, "Quick Statistics", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
   End Sub
 
