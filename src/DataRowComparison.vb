@@ -33,7 +33,7 @@ Public Class DataRowComparison
 		If TypeOf leftObj Is IComparable Then
 			Return CType(leftObj, IComparable).CompareTo(rightObj)
 		ElseIf TypeOf rightObj Is IComparable Then
-			Return CType(rightObj, IComparable).CompareTo(leftObj)
+			Return -Math.Sign(CType(rightObj, IComparable).CompareTo(leftObj))
 		Else
 			Return String.Compare(leftObj.ToString(), rightObj.ToString())
 		End If
