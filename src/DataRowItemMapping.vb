@@ -11,7 +11,7 @@ Public MustInherit Class DataRowItemMapping
 	Public MustOverride Sub Configure(ByVal dt As DataTable)
 
 	Public Function HasErrors() As Boolean
-		Return (Me.LastError = "")
+		Return (Me.LastError <> "")
 	End Function
 	Public Function Clone() As Object Implements System.ICloneable.Clone
 		Return MyBase.MemberwiseClone
@@ -21,7 +21,7 @@ Public MustInherit Class DataRowItemMapping
 	''' the test.
 	''' </summary>
 	Public Overrides Function Equals(ByVal o As Object) As Boolean
-		Return o.GetType() Is Me.GetType()
+		Return o IsNot Nothing AndAlso o.GetType() Is Me.GetType()
 	End Function
 
 End Class
