@@ -70,9 +70,10 @@ Public Class DataSeriesSourceUserControl
         'NOTE: the sender here is always the DataSeriesSourceusercontol.
         'we know this already, so it is a waste of code to send it
         Try
-            ' Exceptions thrown by AddSeries handlers stop here and are not logged.
+            ' Exceptions thrown by AddSeries handlers stop here and are logged.
             RaiseEvent AddSeries(Me)
         Catch ex As Exception
+            TraceLog.Log(ex)
         End Try
     End Sub
 
