@@ -56,11 +56,12 @@ Public Class DataSeriesUserControl
             Me.AddColorClearMenus()
             Me.populateVisualSettings()
 
-        Catch ex As System.Exception
-        Finally
-            ' This is set in Finally so the control still responds to edits even if loading failed
-            ' partway.
+            ' This is set only once loading has finished, so a partly loaded control takes no edits.
             _loaded = True
+
+        Catch ex As System.Exception
+            ' Loading failed, so the control is disabled rather than left editing a partly loaded series.
+            Me.Enabled = False
         End Try
 
     End Sub
