@@ -60,7 +60,7 @@ Public MustInherit Class DataSource
         ' With no type chosen, the first entry of SupportedDrivers that PlatformDriverManager
         ' reports a driver for wins. Array order is therefore the preference order. Nothing is
         ' returned when no entry has a driver.
-        If Me.ConnectionType Is Nothing Then
+        If String.IsNullOrEmpty(Me.ConnectionType) Then
             For Each type As String In SupportedDrivers
                 If PlatformDriverManager.PlatformDriverName(Me, type) IsNot Nothing Then
                     Return AccessFactory(type)
@@ -88,9 +88,9 @@ Public MustInherit Class DataSource
 
         Select Case driverType
             Case DriverTypeOle
-                Return "Provider=" & defaultValue & ";"
+                Return "Provider=" & driverName & ";"
             Case DriverTypeODBC
-                Return "Driver={" & defaultValue & "};"
+                Return "Driver={" & driverName & "};"
             Case Else
         End Select
 
@@ -250,12 +250,12 @@ Public MustInherit Class DataSource
         End Try
     End Function
     ''' <summary>
-    ''' Drops this instance's cached password so the next GetPassword prompts again. Any error from
-    ''' the removal is ignored.
+    ''' Drops the password cached for this source or an equal one, so the next GetPassword prompts
+    ''' again. Any error from the removal is ignored.
     ''' </summary>
     Public Sub AccessFactoryConnectionFailed(ByVal sender As Object)
         Try
-            _passwordCache.Remove(Me)
+            RemovePassword(Me)
         Catch ex As Exception
         End Try
     End Sub
