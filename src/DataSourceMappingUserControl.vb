@@ -361,7 +361,9 @@ Public Class DataSourceMappingUserControl
             If amd IsNot Nothing Then
                 deffect = DragDropEffects.Copy
                 'set the selected node here
-                Me.MetaDataObjectsTreeView.SelectedNode = TreeViewHelper.GetNodeAtPoint(Me.MetaDataObjectsTreeView, e)
+                If sender Is Me.MetaDataObjectsTreeView Then
+                    Me.MetaDataObjectsTreeView.SelectedNode = TreeViewHelper.GetNodeAtPoint(Me.MetaDataObjectsTreeView, e)
+                End If
             End If
             e.Effect = deffect
         Catch ex As System.Exception
