@@ -352,6 +352,7 @@ Public Class DataSourceObjectBrowserForm
                 ' clears the flag again.
                 _supressExpand = True
                 clickedOn.TreeView.SelectedNode = clickedOn
+                _supressExpand = False
                 setupContextMenu(clickedOn).Show(CType(sender, TreeView), New System.Drawing.Point(e.X, e.Y))
             End If
         Catch ex As Exception
@@ -413,6 +414,7 @@ Public Class DataSourceObjectBrowserForm
                 Me.expandingSearch(DataSourceTreeView.Nodes, selected)
             End If
         Catch ex As Exception
+            connectionFailPrompt(ex)
         Finally
             DataSourceTreeView.EndUpdate()
         End Try
@@ -445,6 +447,7 @@ Public Class DataSourceObjectBrowserForm
             Dim ds As New DataSourceTextCommand(_metaData.DataSource)
             EditorFormFactory.OpenDefaultEditor(ds)
         Catch ex As Exception
+            TraceLog.Log(ex)
             Return
         End Try
     End Sub
