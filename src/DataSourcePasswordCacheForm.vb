@@ -19,7 +19,7 @@ Public Class DataSourcePasswordCacheForm
             Next
             ListViewHelper.SetColumnWidths(Me.DataSourcesListView)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs even when filling fails, so the list is never left with redrawing suspended by
             ' BeginUpdate.
@@ -48,7 +48,8 @@ Public Class DataSourcePasswordCacheForm
                 Me.populateForm()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.populateForm()
         End Try
     End Sub
 
