@@ -241,7 +241,7 @@ Public Class DataSourceProfileWizardForm
                 rtf.Append("\fs18 Catalog : " + cat.ToString + "\par ")
             End If
             If obj.ToString <> "" Then
-                rtf.Append("\fs18 Database : " + obj.ToString + "\par ")
+                rtf.Append("\fs18 Object : " + obj.ToString + "\par ")
             End If
             If sch.ToString <> "" Then
                 rtf.Append("\fs18 Schema : " + sch.ToString + "\par ")
