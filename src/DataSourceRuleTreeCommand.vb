@@ -160,7 +160,8 @@ Public Class DataSourceRuleTreeCommand
             Me.Execute(unionCmd)
 
         Catch ex As Exception
-
+            TraceLog.Log(ex)
+            ErrorText = ex.Message
         End Try
 
 
