@@ -109,6 +109,7 @@ Public Class DataSourceTemplateForm
             configform.TopMost = True
             Me.Close()
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
