@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Globalization
 Public Class DataViewFilterHelper
 
   ''' <summary>Returns the Filter String for the DataTable.DefaultView.RowFilter that 
@@ -32,18 +33,18 @@ Public Class DataViewFilterHelper
 
   Public Shared Function Between(ByVal v1 As DateTime, ByVal v2 As DateTime, _
      ByVal dc As DataColumn) As String
-    ' Both ends are inclusive. Dates are written as #long date long time# literals in the current
-    ' culture's long formats.
+    ' Both ends are inclusive. Dates are written as #date time# literals in invariant
+    ' culture formats.
     Return String.Format("{0} >= #{1} {2}# and {0} <= #{3} {4}#", EscapedString(dc), _
-       v1.ToLongDateString, v1.ToLongTimeString, _
-       v2.ToLongDateString, v2.ToLongTimeString)
+       v1.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), v1.ToString("HH:mm:ss", CultureInfo.InvariantCulture), _
+       v2.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), v2.ToString("HH:mm:ss", CultureInfo.InvariantCulture))
   End Function
 
 
   Public Shared Function Between(ByVal v1 As Double, ByVal v2 As Double, _
      ByVal dc As DataColumn) As String
     ' Both ends are inclusive, with the bounds formatted by String.Format.
-    Return String.Format("{0} >= {1} and {0} <= {2}", _
+    Return String.Format(CultureInfo.InvariantCulture, "{0} >= {1} and {0} <= {2}", _
     EscapedString(dc), v1, v2)
   End Function
 
@@ -65,7 +66,7 @@ Public Class DataViewFilterHelper
   End Function
 
   ''' <summary>Returns an escaped version of a DataColumn name.</summary>
-  ''' <remarks>All single quotes, square brackets, parens are escaped with backslashes</remarks>
+  ''' <remarks>Square brackets and parens are escaped with backslashes</remarks>
   Public Shared Function EscapedString(ByVal dc As DataColumn) As String
     ' Trims the name and wraps it in brackets, e.g. Price becomes [Price].
     Dim sb As New StringBuilder(dc.ColumnName.Trim)
@@ -73,21 +74,17 @@ Public Class DataViewFilterHelper
     sb.Replace(")", "\)")
     sb.Replace("[", "\[")
     sb.Replace("]", "\]")
-    sb.Replace("'", "''")
     sb.Insert(0, "[")
     sb.Append("]")
     Return sb.ToString
   End Function
 
   ''' <summary>Returns an escaped version of the string provided.</summary>
-  ''' <remarks>All single quotes and Carraige Returns, Line Feeds, and
-  ''' backslashes are escaped with backslashes</remarks>
+  ''' <remarks>All single quotes are doubled; other characters are
+  ''' kept as they are</remarks>
   Public Shared Function EscapedString(ByVal s As String) As String
     Dim sb As New StringBuilder(s)
     sb.Replace("'", "''")
-    sb.Replace(vbCr, "\r")
-    sb.Replace(vbLf, "\n")
-    sb.Replace("\", "\\")
     Return sb.ToString
   End Function
 
@@ -127,7 +124,9 @@ Public Class DataViewFilterHelper
       If includeNull Then Return IsNull(dc)
       return nothing
     End If
-    Return Nothing
+    sb.Append(")")
+    If includeNull Then Return OrOperator(sb.ToString, IsNull(dc))
+    Return sb.ToString
   End Function
 
 
