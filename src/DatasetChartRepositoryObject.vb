@@ -54,7 +54,12 @@ Public Class DatasetChartRepositoryObject
             For Each hand As RepositoryObjectHandle In DataObjectHandles
                 ' Each handle overwrites Description, so the last handle's description wins.
                 Me.Description = hand.Description
-                Dim s As DataSeries = CreateHintedDataSeries(hand)
+                Dim s As DataSeries = Nothing
+                Try
+                    s = CreateHintedDataSeries(hand)
+                Catch ex As Exception
+                    TraceLog.Log(ex)
+                End Try
 
                 'If the result is a 'chart-hinted' dataset, create a default visible series from the first column.
                 If s IsNot Nothing Then
@@ -249,7 +254,7 @@ Public Class DatasetChartRepositoryObject
             For Each s As DataSeries In Me.Series
                 Dim dic As IDictionary = Me.GetXCategoricals(s)
 
-                If dic.Count > 0 Then
+                If dic IsNot Nothing AndAlso dic.Count > 0 Then
                     Dim keys As ICollection = dic.Keys
                     Dim count As Integer = keys.Count
                     Dim list As New Generic.List(Of String)
@@ -319,6 +324,7 @@ Public Class DatasetChartRepositoryObject
 
             Return dc
         Catch ex As Exception
+            TraceLog.Log(ex)
             Return Nothing
         End Try
     End Function
@@ -367,7 +373,7 @@ Public Class DatasetChartRepositoryObject
 
 
         Catch ex As Exception
-
+            TraceLog.Log(ex)
         End Try
     End Sub
 
@@ -390,7 +396,7 @@ Public Class DatasetChartRepositoryObject
                 Dim cds As ChartDataSeries = chart.ChartGroups(0).ChartData.SeriesList.AddNewSeries()
                 cds.PointData.Length = 1
                 If dv(index).Row.IsNull(s.YColumn.ColumnName) = False Then cds.Y(0) = CSng(dv(index).Row(s.YColumn.ColumnName))
-                cds.Label = CStr(dv(index).Row(s.XColumn.ColumnName))
+                If dv(index).Row.IsNull(s.XColumn.ColumnName) = False Then cds.Label = CStr(dv(index).Row(s.XColumn.ColumnName)) Else cds.Label = "NULL"
                 cds.Display = CType(3, C1.Win.C1Chart.SeriesDisplayEnum)
             Next
             Exit Sub
@@ -414,7 +420,11 @@ Public Class DatasetChartRepositoryObject
                         ' differ from Me.Series indexes.
                         Dim cds As ChartDataSeries = chart.ChartGroups(0).ChartData.SeriesList.AddNewSeries()
                         Me.populateVisualSettings(series.VisualSettings, cds)
-                        Me.PopulatePointData(series, cds)
+                        Try
+                            Me.PopulatePointData(series, cds)
+                        Catch ex As Exception
+                            TraceLog.Log(ex)
+                        End Try
                         cds.Display = CType(3, C1.Win.C1Chart.SeriesDisplayEnum)
                     End If
                 End If
@@ -444,7 +454,7 @@ Public Class DatasetChartRepositoryObject
 
             End Select
         Catch ex As Exception
-
+            TraceLog.Log(ex)
         End Try
     End Sub
 
@@ -576,7 +586,7 @@ Public Class DatasetChartRepositoryObject
                         daxn(index) = 0
                     Else
                         Dim xval As String
-                        xval = CType(dr(xc), String)
+                        xval = dr(xc).ToString
                         If Me.XCategoricalNullLableIndex < 0 Then
                             daxn(index) = Array.IndexOf(Me.XCategoricalLables, xval.ToString)
                         Else

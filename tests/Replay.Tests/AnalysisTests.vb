@@ -358,6 +358,11 @@ Public Class AnalysisTests
         Assert.AreEqual("Ann,Bob,Fay,Gus", Sorted(dsc.BuildRule(chart, az, s).DataView(left.Result).ToTable, "NAME"))
         az.LowerExtent = 1.5 : az.UpperExtent = 2.5
         Assert.AreEqual("Bob", Sorted(dsc.BuildRule(chart, az, s).DataView(left.Result).ToTable, "NAME"))
+        ' As a pie, every row is a slice, the null category among them.
+        dsc.ChartType = ChartType.Pie
+        Dim pie As New C1Chart
+        dsc.Render(pie)
+        Assert.AreEqual(left.Result.Rows.Count, pie.ChartGroups(0).ChartData.SeriesList.Count)
     End Sub
 
 #End Region
