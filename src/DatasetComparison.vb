@@ -139,6 +139,9 @@ Partial Public Class DatasetComparison
 
 	Private Function PersistResultSet(ByVal resSet As ResultSet) As RepositoryObject
 		Dim Table As DataTable = BuildResultSet(resSet)
+		If Table Is Nothing Then
+			Throw New InvalidOperationException("Unable to build result set " & resSet.ToString())
+		End If
 		Dim dsro As DatasetComparisonResultSetRepositoryObject = New DatasetComparisonResultSetRepositoryObject(Table, Me, Me.ResultHandles(resSet), resSet)
 		dsro.Persist()
 		Return dsro
@@ -507,6 +510,8 @@ Partial Public Class DatasetComparison
 			'output results
 			Me.ResultLeft = matchedLeft
 			Me.ResultRight = matchedRight
+			Me._resultLeftInner = Nothing
+			Me._resultRightInner = Nothing
 			Me.ResultLeftOuter = leftOuter
 			Me.ResultRightOuter = rightOuter
 

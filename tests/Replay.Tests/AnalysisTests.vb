@@ -494,11 +494,16 @@ Public Class AnalysisTests
     ' first row of its run.
     <Test>
     Public Sub ComparisonIgnoringDuplicatesMatchesRuns()
-        Dim dc As DatasetComparison = Compared(Keys("1", "1", "2", Nothing), Keys(Nothing, "3", "2", "1", "2"), True, New DataRowComparison("K", "K"))
+        Dim a As AnonimousDataset = Keys("1", "1", "2", Nothing)
+        Dim dc As DatasetComparison = Compared(a, Keys(Nothing, "3", "2", "1", "2"), True, New DataRowComparison("K", "K"))
         Assert.AreEqual({0, 4, 4, 1}, dc.Progress.ResultCount)
         Assert.AreEqual({"", ",1,1,2", ",1,2,2", "3"}, SetKeys(dc))
         Assert.AreEqual({0, 0, 2, 3}, dc.ResultLeftInner)
         Assert.AreEqual({0, 2, 3, 2}, dc.ResultRightInner)
+        ' Run again on another right side, the pairs follow the new run.
+        dc.SourceRight = New RepositoryObjectHandle(Keys("2"))
+        dc.Execute()
+        Assert.AreEqual({2}, dc.ResultLeftInner)
     End Sub
 
     ' Each side's value goes through its mapping function before matching; a condition on a
