@@ -284,7 +284,11 @@ Public Class DatasetComparisonForm
         Finally
             ' This is in Finally so the UI is always re-enabled, even when Execute throws. Invoke
             ' runs wakeUp on the UI thread.
-            Invoke(New System.Threading.ThreadStart(AddressOf wakeUp))
+            Try
+                If Not IsDisposed Then Invoke(New System.Threading.ThreadStart(AddressOf wakeUp))
+            Catch ex As ObjectDisposedException
+            Catch ex As InvalidOperationException
+            End Try
         End Try
     End Sub
 
@@ -496,6 +500,9 @@ Public Class DatasetComparisonForm
             ComparisonListView.Columns.Add("Condition", -1, HorizontalAlignment.Left)
             ' The comparison list is rebuilt, so cached editors are dropped, and _lastUc is
             ' cleared so no removed control is hidden later.
+            For Each m As ComparisonMappingUserControl In _mappingControls.Values
+                m.Dispose()
+            Next
             ComparisonEditorPanel.Controls.Clear()
             _mappingControls.Clear()
             _lastUc = Nothing
@@ -784,12 +791,13 @@ Public Class DatasetComparisonForm
 
             g.ResetClip()
 
-            Dim p As New Pen(Color.Black)
+            Using p As New Pen(Color.Black)
             p.DashStyle = Drawing2D.DashStyle.Dash
 
             g.DrawLine(p, sThirdWidth, 0, sThirdWidth, dHeight)
             g.DrawLine(p, sHalfWidth, 0, sHalfWidth, dHeight)
             g.DrawLine(p, (sThirdWidth * 2), 0, (sThirdWidth * 2), dHeight)
+            End Using
 
             ' While a run is in progress (timer enabled), the live counts of _comp are shown;
             ' otherwise the counts of the executed _origComp.

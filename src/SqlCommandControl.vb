@@ -194,7 +194,11 @@ Partial Public Class SqlCommandControl
         Finally
             ' Runs even when Execute or Persist throws, so threadFinished always runs on the UI
             ' thread and re-enables the controls.
-            Me.Invoke(New System.Threading.ThreadStart(AddressOf threadFinished))
+            Try
+                If Not IsDisposed Then Me.Invoke(New System.Threading.ThreadStart(AddressOf threadFinished))
+            Catch ex As ObjectDisposedException
+            Catch ex As InvalidOperationException
+            End Try
         End Try
     End Sub
 
