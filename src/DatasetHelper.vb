@@ -408,8 +408,10 @@ Public Class DatasetHelper
      ByVal dv As DataView, ByVal dc As DataColumn, ByVal agg As DataColumnAggregate) As Object
     Dim s As String = Nothing
     If Not dv Is Nothing Then s = dv.RowFilter
-    ' The enum name becomes the function, e.g. StDev on Amount gives "StDev(Amount)". The view
+    ' Static, so one dialect instance is shared by every call.
+    Static K As New OleTextSqlDialect
+    ' The enum name becomes the function, e.g. StDev on Amount gives "StDev(<quoted Amount>)". The view
     ' only supplies the filter, and rows come from dc's table.
-    Return dc.Table.Compute(String.Format("{0}({1})", agg.ToString, dc.ColumnName), s)
+    Return dc.Table.Compute(String.Format("{0}({1})", agg.ToString, K.QuoteIdentifier(dc.ColumnName)), s)
   End Function
 End Class
