@@ -52,7 +52,6 @@ Public Class EditorFormFactory
                     ' CreateDefaultEditorControl also returns Nothing.
                     Throw New ArgumentException("Unable to open editor for " & ro.Identifier)
                 End If
-                ManageEditorForm(ro.Identifier, frm)
                 frm.MdiParent = ApplicationInfo.MainMDIWindow()
                 frm.Show()
 
@@ -92,6 +91,7 @@ Public Class EditorFormFactory
             frm.MdiParent = ApplicationInfo.MainMDIWindow()
             frm.Show()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
