@@ -38,6 +38,9 @@ Public Class FirebirdMonitorUserControl
             _con = New FbConnection(cs)
             _con.Open()
         Catch ex As Exception
+            If _con IsNot Nothing Then _con.Dispose()
+            _con = Nothing
+            MessageBox.Show(ex.Message, "Connection failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
