@@ -138,10 +138,10 @@ Public Class FormHelper
     Public Shared Sub CenterFormInCurrentScreen(ByVal f As Form)
         Try
             Dim scr As Screen = Screen.FromControl(f)
-            ' Integer division: a working area 1920 wide and a form 800 wide give Left 560. Any
-            ' exception is swallowed.
-            f.Left = (scr.WorkingArea.Width - f.Width) \ 2
-            f.Top = (scr.WorkingArea.Height - f.Height) \ 2
+            ' Integer division: a working area 1920 wide and a form 800 wide give Left 560 past the
+            ' area's left edge. Any exception is swallowed.
+            f.Left = scr.WorkingArea.Left + (scr.WorkingArea.Width - f.Width) \ 2
+            f.Top = scr.WorkingArea.Top + (scr.WorkingArea.Height - f.Height) \ 2
         Catch ex As Exception
             '   eat it
         End Try
