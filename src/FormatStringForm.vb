@@ -66,7 +66,7 @@ Public Class FormatStringForm
         Try
             Dim x As ContextMenu = New ContextMenu
             For Each thisPrefab As String In New String() {"yyyyMMddHHmmss", "yyyyMMdd", "yyyyMM", "MMdd", "yyyy", "d", "T", "t"}
-                Dim newItem As MenuItem = New MenuItem(thisPrefab & " -> " & String.Format(thisPrefab, Now()), AddressOf changeFormatMask)
+                Dim newItem As MenuItem = New MenuItem(thisPrefab & " -> " & Now().ToString(thisPrefab), AddressOf changeFormatMask)
                 ' Tag keeps the bare mask so the click handler can put it into the text box
                 ' without the caption text.
                 newItem.Tag = thisPrefab
