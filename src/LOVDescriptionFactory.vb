@@ -9,7 +9,7 @@ Public Class LOVDescriptionFactory
             Return "Unique Values"
         End If
         If gt > 0 AndAlso lt > 0 Then
-            If gt = lt + 2 Then
+            If lt = gt + 2 Then
                 Return "Values with exactly " & (gt + 1).ToString & " occurrences"
             End If
             Return "Values with more than " & gt.ToString & " and less than " & lt.ToString & " occurrences"

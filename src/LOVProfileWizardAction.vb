@@ -47,7 +47,7 @@ Public Class LOVProfileWizardAction
             Return Column.ToString & " List of Values where there is only one row for each value"
         End If
         If Me.CardinalityGreaterThan > 0 AndAlso Me.CardinalityLessThan > 0 Then
-            If Me.CardinalityGreaterThan = Me.CardinalityLessThan + 2 Then
+            If Me.CardinalityLessThan = Me.CardinalityGreaterThan + 2 Then
                 Return Column.ToString & " List of Values with exactly " & (Me.CardinalityGreaterThan + 1).ToString & " occurrences"
             End If
             Return Column.ToString & " List of Values with greater than " & Me.CardinalityGreaterThan.ToString & " and less than " & Me.CardinalityLessThan.ToString & " occurrences"
