@@ -87,8 +87,9 @@ Public Class LOVProfileWizardAnalyzingAction
     Public Overrides Function Execute(ByVal args As ProfileWizardActionExecutionContext) As RepositoryObject
         Dim ct As Long = DataSourceAggregate.GetCountUnique(Me.DataSource, Me.Column)
         If ct <= Me.MaxDistinct Then
+            Dim ret As RepositoryObject = MyBase.Execute(args)
             args.rtf.Append("\pard List of values generated.\par \par ")
-            Return MyBase.Execute(args)
+            Return ret
         End If
         ' A skipped column still gets its heading, so the note is not left without one.
         ColumnTitle(args, Column)
