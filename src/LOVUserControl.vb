@@ -394,9 +394,15 @@ Public Class LOVUserControl
     Private Sub workerThreadStart()
         Try
             _agg.Execute()
-            Me.Invoke(New Threading.ThreadStart(AddressOf workerThreadEnd))
         Catch ex As Exception
             TraceLog.Log(ex)
+        Finally
+            Try
+                Me.Invoke(New Threading.ThreadStart(AddressOf workerThreadEnd))
+            Catch ex As InvalidOperationException
+                ' The editor has been closed; there is nothing to refresh.
+                TraceLog.Log(ex)
+            End Try
         End Try
     End Sub
 
@@ -587,7 +593,12 @@ Public Class LOVUserControl
             TraceLog.Log(ex)
         Finally
             ' Always call back into UI thread to open the drilldown
-            Me.Invoke(New DrillInNewThreadCompleteDelegate(AddressOf DrillInNewThreadComplete), New Object() {d})
+            Try
+                Me.Invoke(New DrillInNewThreadCompleteDelegate(AddressOf DrillInNewThreadComplete), New Object() {d})
+            Catch ex As InvalidOperationException
+                ' The editor has been closed; the drilldown is not opened.
+                TraceLog.Log(ex)
+            End Try
         End Try
     End Sub
 
