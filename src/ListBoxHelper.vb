@@ -91,8 +91,8 @@ Public Class ListBoxHelper
                 For i = 0 To lb.Items.Count - 1
                     lb.SetSelected(i, True)
                 Next
+                e.Handled = True
             End If
-            e.Handled = True
         Catch ex As Exception
             '   eat it
         End Try
