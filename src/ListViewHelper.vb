@@ -94,7 +94,7 @@ Public Class ListViewHelper
     Public Shared Function SelectItemUnderMouse(ByVal lv As ListView) As Object
         Dim lvi As ListViewItem = ListViewHelper.GetItemUnderMouse(lv)
         ListViewHelper.SelectSingleItem(lv, lvi)
-        Return lv
+        Return lvi
     End Function
 
     'selects the item uner the mouse on a right mouse down
