@@ -436,6 +436,7 @@ Public Class MainForm
             ' source is still held.
             SaveVisualSettings()
             _rep.ReleaseDataSource()
+            _rep = Nothing
             System.Diagnostics.Trace.Flush()
         Catch ex As Exception
             _rep = Nothing
