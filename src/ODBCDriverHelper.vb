@@ -10,6 +10,7 @@ Public Class ODBCDriverHelper
         ' Installed drivers are the value names of this key, not its subkeys, giving one row per
         ' value.
         Dim subKeyNames() As String = myKey.GetValueNames()
+        myKey.Close()
 
         Dim i As Integer
         For i = 0 To subKeyNames.Length - 1
