@@ -27,7 +27,7 @@ Public Class OLEDbMetaDataCachingProvider
     End Function
 
     Private Function GetRoot() As AnsiMetaDataObjectCollection
-        Dim one, two As Boolean
+        Dim one As Boolean = True, two As Boolean = True
         Dim cn As IDbConnection = Nothing
         Try
             cn = DataSource.AccessFactory.OpenConnection
@@ -54,8 +54,8 @@ Public Class OLEDbMetaDataCachingProvider
                     If Not row.IsNull(tableCol) Then newamd.Object = row(tableCol)
                     newamd.Normalise()
                     allTabs.Add(newamd)
-                    one = newamd.Catalog <> ""
-                    two = newamd.Schema <> ""
+                    one = one AndAlso newamd.Catalog <> ""
+                    two = two AndAlso newamd.Schema <> ""
                 Next
             Next
 
