@@ -25,13 +25,20 @@ Public Class OleDriverHelper
                 Dim row As DataRow = drivers.NewRow
                 Dim valueNames() As String = subKey.GetValueNames
                 ' The ProgID is read using the name of the first value under "OLE DB Provider".
-                row.Item(column0) = activeKey.OpenSubKey("ProgID", False).GetValue(valueNames(0))
+                Dim progIdKey As RegistryKey = activeKey.OpenSubKey("ProgID", False)
+                If progIdKey IsNot Nothing Then
+                    If valueNames.Length > 0 Then row.Item(column0) = progIdKey.GetValue(valueNames(0))
+                    progIdKey.Close()
+                End If
                 valueNames = subKey.GetValueNames
-                row.Item(column1) = subKey.GetValue(valueNames(0))
+                If valueNames.Length > 0 Then row.Item(column1) = subKey.GetValue(valueNames(0))
                 drivers.Rows.Add(row)
+                subKey.Close()
             End If
+            activeKey.Close()
 
         Next i
+        myKey.Close()
 
         ' Rows are marked unchanged so callers get the table with no pending changes.
         drivers.AcceptChanges()
