@@ -34,7 +34,8 @@ Public Class OleExplorer
 
             Me.Text = Me.Text & " (" & _ds.Description & ")"
         Catch ex As Exception
-
+            TraceLog.Log(ex)
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Unable to retrieve data source meta data")
         End Try
     End Sub
 

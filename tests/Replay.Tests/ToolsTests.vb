@@ -186,7 +186,12 @@ Public Class ToolsTests
         Dim ds As New AccessDataSource
         ds.Description = "Access"
         Dim o As New OleExplorer(ds)
+        ' The form is new too, so the Community Edition message is picked as the modal one.
+        Dim tm As New Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)?.Close()
+        tm.Start()
         o.Show()
+        tm.Dispose()
         Assert.AreEqual(0, CType(Member(o, "SchemaRequestTypeListBox"), ListBox).Items.Count)
         Assert.IsFalse(o.Text.Contains("(Access)"))
     End Sub
