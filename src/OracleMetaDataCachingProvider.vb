@@ -48,11 +48,11 @@ Public Class OracleMetaDataCachingProvider
 
             Dim dal As DataAccessFactory = DataSource.AccessFactory
             Dim pSchema As DataAccessFactory.ParameterPlaceholder = dal.NewParameter()
-            ' Names are upper-cased because the data dictionary stores unquoted identifiers in
-            ' upper case.
-            dal.SetParam(pSchema, obj.Schema.ToUpper)
+            ' Names are passed as they came from the data dictionary, which stores quoted
+            ' identifiers with their exact case.
+            dal.SetParam(pSchema, obj.Schema)
             Dim pObject As DataAccessFactory.ParameterPlaceholder = dal.NewParameter()
-            dal.SetParam(pObject, obj.Object.ToUpper)
+            dal.SetParam(pObject, obj.Object)
             Dim cmd As String = "select COLUMN_NAME, DATA_TYPE, DATA_PRECISION, DATA_SCALE, CHAR_COL_DECL_LENGTH from all_tab_columns where OWNER = " _
                                 + pSchema.CommandToken + " and TABLE_NAME = " + pObject.CommandToken _
                                 + " order by COLUMN_ID"
@@ -78,7 +78,7 @@ Public Class OracleMetaDataCachingProvider
     Private Function GetAnsiObjects(ByVal obj As AnsiMetaDataObject) As AnsiMetaDataObjectCollection
         Try
             Dim dal As DataAccessFactory = DataSource.AccessFactory
-            Dim pSchema As DataAccessFactory.ParameterPlaceholder = dal.NewParameterValue(obj.Schema.ToUpper)
+            Dim pSchema As DataAccessFactory.ParameterPlaceholder = dal.NewParameterValue(obj.Schema)
             Dim coll As New AnsiMetaDataObjectCollection
             ' Only all_tables is read, so views are not listed.
             Dim results As DataSet = DataSource.AccessFactory.ExecuteCommand("select table_name from all_tables where owner = " + pSchema.CommandToken + " order by table_name", pSchema)
