@@ -72,6 +72,7 @@ Public Class PieChartData
 			Loop
 			dt.AcceptChanges()
 		Catch
+			If dsChartData IsNot Nothing Then Throw
 
 		End Try
 		Return dt
@@ -126,6 +127,7 @@ Public Class PieChartData
 			Loop
 			dt.AcceptChanges()
 		Catch
+			Throw
 
 		End Try
 		Return dt
@@ -163,6 +165,7 @@ Public Class PieChartData
 			Loop
 			dt.AcceptChanges()
 		Catch
+			If dsChartData IsNot Nothing Then Throw
 
 		End Try
 		Return dt
