@@ -557,7 +557,7 @@ Public Class OleTextSqlDialect
 
             ' Replace rewrites every ".txt" in the name, not only the suffix.
             If identifier.EndsWith(".txt") Then
-                Return "[" & GlobalQuoteIdentifier(identifier.Replace(".txt", "#txt")) & "]"
+                Return GlobalQuoteIdentifier(identifier.Replace(".txt", "#txt"))
             Else
                 Return "[" & identifier.Trim() & "]"
             End If
