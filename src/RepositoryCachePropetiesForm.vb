@@ -20,7 +20,7 @@ Partial Public Class RepositoryCachePropetiesForm
 
     ''' <summary>
     ''' Every button works through _rep. After the parameterless constructor _rep is Nothing,
-    ''' and the calls fail inside the empty catches.
+    ''' and the calls fail inside the catches.
     ''' </summary>
     Public Sub New(ByVal rep As Repository)
 
@@ -64,7 +64,7 @@ Partial Public Class RepositoryCachePropetiesForm
             End If
 
         Catch ex As Exception
-
+            MsgBox("The Object Cache could not be flushed: " & ex.Message, MsgBoxStyle.Exclamation, "Flush Cache")
         End Try
     End Sub
 
