@@ -136,6 +136,7 @@ Public Class RepositoryConnectionForm
                     rep = StandardRepositoryFactory.OpenRepository(OpenStandardRepFileDialog.FileName)
                 Catch ex As Exception
                     TraceLog.Log(ex)
+                    If System.IO.File.Exists(OpenStandardRepFileDialog.FileName) Then Throw
                     If MessageBoxes.RepositoryNotExistCreateYN = vbYes Then
                         rep = New StandardRepositoryFactory(OpenStandardRepFileDialog.FileName).CreateRepository
                     End If
