@@ -625,7 +625,7 @@ Public Class RepositoryFolderControl
     Private Sub ShowComparison_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             Dim hlist As RepositoryObjectHandleCollection = Me.CloneSelectedHandles
-            Dim form As New ComparisonWizardForm(Replay.Repository.DefaultRepository, hlist)
+            Dim form As New ComparisonWizardForm(Me.Repository, hlist)
             form.MdiParent = ParentForm.MdiParent
             form.Show()
         Catch ex As Exception
@@ -665,7 +665,7 @@ Public Class RepositoryFolderControl
             ' A single handle uses the shared source-objects view. Several handles open the search
             ' form over all of them.
             If Me.SelectedObjectHandles.Count = 1 Then
-                Dim sourceForm As Form = RepositoryObjectPasswordSearchForm.ShowSourceObjects(Me.SelectedObjectHandles.Item(0), Replay.Repository.DefaultRepository, ApplicationInfo.MainMDIWindow)
+                Dim sourceForm As Form = RepositoryObjectPasswordSearchForm.ShowSourceObjects(Me.SelectedObjectHandles.Item(0), Me.Repository, ApplicationInfo.MainMDIWindow)
             ElseIf Me.SelectedObjectHandles.Count > 1 Then
                 Dim form As New RepositoryObjectPasswordSearchForm(Me.Repository, Me.SelectedObjectHandles)
                 form.MdiParent = ParentForm.MdiParent
@@ -887,6 +887,9 @@ Public Class RepositoryFolderControl
             '_f.Repository.ObjectChanged should call this, but it seems more reliable to do this directly in this instance
             RefreshFolder()
         Catch ex As Exception
+            TraceLog.Log(ex)
+            MessageBox.Show("Unable to save changes to the folder." & Environment.NewLine & ex.Message, "Save Folder", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            RefreshFolder()
         End Try
     End Sub
 
@@ -1204,8 +1207,9 @@ Public Class RepositoryFolderControl
         Try
             Dim index As Integer = ListViewHelper.GetIndexUnderMouse(FolderListView)
             ' bug 101566: protect drop into folders in index
-            Dim dropIntoFolder As Boolean = index >= 0 AndAlso LookupClassType(_f.Items.Item(index)) Is GetType(RepositoryFolder)
+            Dim dropIntoFolder As Boolean = index >= 0 AndAlso LookupClassType(CType(FolderListView.Items.Item(index).Tag, RepositoryObjectHandle)) Is GetType(RepositoryFolder)
             If _FolderListViewItemDrag Then
+                If Not _allowEdits Then Exit Sub
                 If dropIntoFolder Then
                     moveHandleToSubFolder(index)
                 Else
@@ -1250,7 +1254,7 @@ Public Class RepositoryFolderControl
     Private Sub moveHandleToSubFolder(ByVal index As Integer)
         ' if there is only a single subfolder involved, allow drag drop to move between folders
         Try
-            Dim rhf As RepositoryObjectHandle = _f.Items.Item(index)
+            Dim rhf As RepositoryObjectHandle = CType(FolderListView.Items.Item(index).Tag, RepositoryObjectHandle)
             Dim rf As RepositoryFolder = CType(_f.Repository.GetObject(rhf), RepositoryFolder)
             ' Dropping onto the row for this same folder does nothing.
             If rf.Identifier = Me._f.Identifier Then Exit Sub
@@ -1259,7 +1263,7 @@ Public Class RepositoryFolderControl
             For Each i As Integer In FolderListView.SelectedIndices
                 ' The target folder is never moved into itself, even if it is selected.
                 If i <> index Then
-                    Dim rho As RepositoryObjectHandle = _f.Items.Item(i)
+                    Dim rho As RepositoryObjectHandle = CType(FolderListView.Items.Item(i).Tag, RepositoryObjectHandle)
                     colSelected.Add(rho)
                 End If
             Next
@@ -1282,7 +1286,7 @@ Public Class RepositoryFolderControl
     Private Sub addHandlesToSubFolder(ByVal index As Integer, ByVal e As System.Windows.Forms.DragEventArgs)
         ' if there is only a single subfolder involved, allow drag drop to copy between folders
         Try
-            Dim rhf As RepositoryObjectHandle = _f.Items.Item(index)
+            Dim rhf As RepositoryObjectHandle = CType(FolderListView.Items.Item(index).Tag, RepositoryObjectHandle)
             Dim rf As RepositoryFolder = CType(_f.Repository.GetObject(rhf), RepositoryFolder)
             If rf.Identifier = Me._f.Identifier Then Exit Sub
             Dim rhc As RepositoryObjectHandleCollection = DragDropHelper.TryGetRepositoryObjectHandleCollection(e.Data)
