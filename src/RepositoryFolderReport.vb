@@ -95,7 +95,7 @@ Public Class RepositoryFolderReport
         ' columns the output is "A,B,C".
         Dim colCount As Integer = dt.Columns.Count
         For Each dc As DataColumn In dt.Columns
-            _repCsv.Append(dc.ColumnName)
+            _repCsv.Append(csvField(dc.ColumnName))
             colCount -= 1
             If colCount > 0 Then
                 _repCsv.Append(",")
@@ -108,7 +108,7 @@ Public Class RepositoryFolderReport
             For Each value As Object In dr.ItemArray
                 Dim val As Object = value
                 ' DBNull.ToString returns an empty string, so null fields come out as empty.
-                _repCsv.Append(val.ToString)
+                _repCsv.Append(csvField(val.ToString))
                 colCount -= 1
                 If colCount > 0 Then
                     _repCsv.Append(",")
@@ -119,8 +119,20 @@ Public Class RepositoryFolderReport
 
     End Sub
 
+    Private Function csvField(ByVal text As String) As String
+        If text.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then
+            Return text
+        End If
+        Return """" & text.Replace("""", """""") & """"
+    End Function
+
     Public Sub CreateXLSReport(ByVal filename As String)
         _xlb = New C1.C1Excel.C1XLBook()
+        _headingStyle = Nothing
+        _keyStyle = Nothing
+        _valueStyle = Nothing
+        _columnHeadingStyle = Nothing
+        _dataStyle = Nothing
 
         ' Clears the sheets so the workbook holds only the one sheet per item added below.
         _xlb.Sheets.Clear()
