@@ -176,6 +176,11 @@ Public MustInherit Class RepositoryObject
         myClone.Owner = GetCurrentUsername()
         myClone.KinIdentifier = KinIdentifier
         myClone.ObjectState = PersistanceStatus.Added
+        If RepositoryAttributes IsNot Nothing Then
+            myClone.RepositoryAttributes = New RepositoryObjectAttributes
+            myClone.RepositoryAttributes.System = RepositoryAttributes.System
+            myClone.RepositoryAttributes.Version = RepositoryAttributes.Version
+        End If
         Return myClone
     End Function
 
