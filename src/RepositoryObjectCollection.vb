@@ -101,7 +101,7 @@ Public Class RepositoryObjectCollection
     ''' ItemDeleted carries the removed item and its former index.
     ''' </summary>
     Protected Overrides Sub OnRemoveComplete(ByVal index As Integer, ByVal value As Object)
-        MyBase.OnInsertComplete(index, value)
+        MyBase.OnRemoveComplete(index, value)
 
         RaiseEvent ListChanged(Me, New ExtendedListChangedEventArgs(ListChangedType.ItemDeleted, index, value))
     End Sub
