@@ -50,6 +50,8 @@ Public Class RepositoryObjectDescUserControl
         End Get
     End Property
 
+    Private _mnu As ContextMenu
+
     ''' <summary>
     ''' Any exception during drag or menu display is swallowed.
     ''' </summary>
@@ -61,8 +63,9 @@ Public Class RepositoryObjectDescUserControl
                     DoDragDrop(New RepositoryObjectHandleCollection(hand), DragDropEffects.Copy)
                 End If
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
-                Dim mnu As ContextMenu = generateObjectContextMenu()
-                mnu.Show(DescLabel, New Point(e.X, e.Y))
+                If _mnu IsNot Nothing Then _mnu.Dispose()
+                _mnu = generateObjectContextMenu()
+                _mnu.Show(DescLabel, New Point(e.X, e.Y))
             End If
         Catch ex As Exception
 
@@ -84,6 +87,7 @@ Public Class RepositoryObjectDescUserControl
             ' For an object still Added the handle passed is Nothing.
             MainFormFactoryClass.ShowKinForm([Object].Repository, ObjectHandle)
         Catch ex As Exception
+            TraceLog.Log(ex)
 
         End Try
     End Sub
@@ -92,6 +96,7 @@ Public Class RepositoryObjectDescUserControl
         Try
             MainFormFactoryClass.ShowKinFormPropertiesForm([Object].Repository, ObjectHandle)
         Catch ex As Exception
+            TraceLog.Log(ex)
 
         End Try
     End Sub
@@ -100,6 +105,7 @@ Public Class RepositoryObjectDescUserControl
 
     Private Sub DescTextBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DescTextBox.Leave
         Dim val As String
+        Dim oldDesc As String = Nothing
 
         Try
             val = DescTextBox.Text.Trim()
@@ -109,6 +115,7 @@ Public Class RepositoryObjectDescUserControl
                 Exit Sub
             End If
 
+            oldDesc = _ro.Description
             _ro.Description = val
 
             ' Only objects that have left the Added state are renamed in the repository; others
@@ -116,10 +123,12 @@ Public Class RepositoryObjectDescUserControl
             If AllowDragAndRename Then
                 _ro.Repository.RenameRepositoryObject(_ro.Identifier, val)
             End If
+            oldDesc = Nothing
 
             RaiseEvent DescriptionChanged(Me, New RepositoryObjectDescriptionChangeEventArgs(_ro))
         Catch ex As Exception
             TraceLog.Log(ex)
+            If oldDesc IsNot Nothing Then _ro.Description = oldDesc
             DescTextBox.Text = _ro.Description
         End Try
 
