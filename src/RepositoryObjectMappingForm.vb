@@ -283,7 +283,7 @@ Public Class RepositoryObjectMappingForm
                     Dim pntn As TreeNode = tn.Parent
                     ' Walks up the ancestors so a reference cycle does not recurse forever.
                     While pntn Is Nothing = False
-                        If (pntn.Tag Is reference) Then Return
+                        If (pntn.Tag Is reference) Then Continue For
                         pntn = pntn.Parent
                     End While
                     Dim tn_r = TreeViewHelper.CreateTreeNode(reference.Description, reference, ReferencedObjectImageIndex(reference))
@@ -328,6 +328,7 @@ Public Class RepositoryObjectMappingForm
 #End Region
 
     Private Sub ExecuteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExecuteButton.Click
+        ExecuteButton.Enabled = False
         Execute()
     End Sub
 
@@ -403,11 +404,16 @@ Public Class RepositoryObjectMappingForm
 
         Finally
             ' Invoke blocks this thread until the result tab has been built on the UI thread.
-            Invoke(New Threading.ThreadStart(AddressOf AddExecutionResultTab))
+            Try
+                Invoke(New Threading.ThreadStart(AddressOf AddExecutionResultTab))
+            Catch ex As InvalidOperationException
+                ' The form has been closed; there is no tab to add.
+            End Try
         End Try
     End Sub
 
     Private Sub AddExecutionResultTab()
+        If (_jfdi = False) Then ExecuteButton.Enabled = True
         Try
 
 
