@@ -43,6 +43,8 @@ Public Class RepositoryObjectPropertiesUserControl
 
             populateStatusbar()
         Catch ex As Exception
+            TraceLog.Log(ex)
+            MessageBox.Show(ex.Message, "Repository object properties", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
