@@ -26,8 +26,8 @@ Public MustInherit Class ApplicationPropertiesBase
     Public ReadOnly Property PropertiesRepositoryObject(ByVal rep As Repository) As RespositoryStringPropertySet
         Get
             Dim o As RespositoryStringPropertySet = getPropertiesRepositoryObject(rep)
-            ' A missing object, or a failed lookup, yields a new object with repository and
-            ' identifier set; it is not cached here, so each call builds a fresh one.
+            ' A missing object yields a new object with repository and identifier set; a failed
+            ' lookup throws. It is not cached here, so each call builds a fresh one.
             If o Is Nothing Then
                 o = New RespositoryStringPropertySet
                 o.Repository = rep
@@ -39,9 +39,9 @@ Public MustInherit Class ApplicationPropertiesBase
 
     Private Function getPropertiesRepositoryObject(ByVal rep As Repository) As RespositoryStringPropertySet
         Try
-            Return rep.GetObject(PropertyRepositoryID)
+            Return rep.TryGetObject(PropertyRepositoryID)
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
