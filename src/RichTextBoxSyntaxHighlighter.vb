@@ -120,6 +120,7 @@ Public Class RichTextBoxSyntaxHighlighter
             Select Case _c
                 Case vbNullChar
                     _currentToken.TokenType = TokenType.StopToken
+                    _currentToken.StartOffset = _position
                     _currentToken.EndOffset = _position
                     Exit While
                 Case "+"c, "<"c, "="c, ">"c
@@ -215,6 +216,9 @@ Public Class RichTextBoxSyntaxHighlighter
     End Sub
 
     Private Sub parseStreamComment(ByRef value As StringBuilder)
+        value.Append(_c)
+        _currentToken.EndOffset = _position
+        NextChar()
         While _c <> vbNullChar
             value.Append(_c)
             _currentToken.EndOffset = _position
@@ -257,7 +261,8 @@ Public Class RichTextBoxSyntaxHighlighter
               Or _c = "_"c _
               Or _c = "$"c _
               Or _c = "."c _
-              Or _c = "#"c
+              Or _c = "#"c _
+              Or _c = Chr(128)
             value.Append(_c)
             _currentToken.EndOffset = _position
             NextChar()
@@ -344,9 +349,13 @@ Public Class RichTextBoxSyntaxHighlighter
         renderDisplay()
     End Sub
 
+    ' Made once and never disposed: the box may keep drawing with the font it was given.
+    Private _normalFont As Font
+
     Private Sub renderDisplay()
         Dim oldSelection As Integer = ManagedRichTextBox.SelectionStart
-        Dim normalFont As New Font(ManagedRichTextBox.Font, FontStyle.Regular)
+        If _normalFont Is Nothing Then _normalFont = New Font(ManagedRichTextBox.Font, FontStyle.Regular)
+        Dim normalFont As Font = _normalFont
         Dim oldColor As New Color
         ' Colouring moves the selection for each token. The old caret is put back afterwards, and
         ' Finally keeps EndUpdate paired with BeginUpdate if a step throws.
@@ -544,7 +553,7 @@ Public Class RichTextBoxSyntaxHighlighter
 
 
     Private Sub replaceText(ByVal t As Token, ByVal s As String)
-        ManagedRichTextBox.Select(t.StartOffset, t.EndOffset - t.StartOffset + 1)
+        ManagedRichTextBox.Select(t.StartOffset, t.EndOffset - t.StartOffset)
         ' Setting SelectedText raises TextChanged, which re-parses and re-colours the whole text.
         ManagedRichTextBox.SelectedText = s
     End Sub

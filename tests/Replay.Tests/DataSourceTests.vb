@@ -428,6 +428,9 @@ Public Class DataSourceTests
             Dim dragged As New DataObject(New AnsiMetaDataObject With {.Object = "Order Lines"})
             Run(sql, "CommandRichTextBox_DragDrop", box, New DragEventArgs(dragged, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
             StringAssert.StartsWith("select ""Order Lines""NAME from", box.Text)
+            ' A character that starts an identifier is highlighted, not looped on.
+            box.Text = "select " & Chr(128) & " from CUSTOMERS"
+            StringAssert.EndsWith("CUSTOMERS", box.Text)
             t.Repository.ClearCache()
             Assert.AreEqual(2, CType(t.Repository.GetObject(first.Identifier), DataSourceTextCommand).Result.Rows.Count)
             Assert.AreEqual(failed.ErrorText, CType(t.Repository.GetObject(failed.Identifier), DataSourceTextCommand).ErrorText)
