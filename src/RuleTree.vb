@@ -99,7 +99,7 @@ Public Class RuleTree
             If r.ExportRows Then
                 exportedRules.Add(r)
                 Dim dv As DataView = r.DataView(source)
-                For i As Integer = 0 To dv.Count - 1
+                For i As Integer = 0 To If(dv Is Nothing, -1, dv.Count - 1)
                     Dim row As DataRow = dv.Item(i).Row
                     Dim newRow As DataRow = dest.NewRow()
                     For c As Integer = 0 To fromColCount
