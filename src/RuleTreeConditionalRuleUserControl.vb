@@ -34,7 +34,7 @@ Public Class RuleTreeConditionalRuleUserControl
     Public Overloads Sub Refresh(ByVal navigateToLastTab As Boolean)
         Try
             Refresh()
-            Me.ConditionsTabControl.SelectedIndex = Me.ConditionsTabControl.TabCount - 1
+            If navigateToLastTab Then Me.ConditionsTabControl.SelectedIndex = Me.ConditionsTabControl.TabCount - 1
         Catch ex As Exception
 
         End Try
@@ -50,6 +50,11 @@ Public Class RuleTreeConditionalRuleUserControl
             Me.ClassificationTextBox.Text = _rule.ExportClassificationDescription
 
 
+            Do While Me.ConditionsTabControl.TabPages.Count > 0
+                Dim oldPage As TabPage = Me.ConditionsTabControl.TabPages(Me.ConditionsTabControl.TabPages.Count - 1)
+                Me.ConditionsTabControl.TabPages.Remove(oldPage)
+                oldPage.Dispose()
+            Loop
             Me.ConditionsTabControl.TabPages.Clear()
             If TypeOf _rule Is RuleTreeConditionalRule Then
                 buildRuleTabPage(_rule)
