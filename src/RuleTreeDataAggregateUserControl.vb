@@ -228,13 +228,20 @@ Public Class RuleTreeDataAggregateUserControl
     End Sub
 
     ''' <summary>
-    ''' Measures are inserted consecutively from index, keeping their collection order.
+    ''' Measures are inserted consecutively from index, keeping their collection order. A row
+    ''' count measure goes to the top, and only when none is present yet.
     ''' </summary>
     Private Sub PasteAt(ByVal aggs As RuleTreeDataAggregateCollection, ByVal index As Integer)
         Dim agg As RuleTreeDataAggregate
         For Each agg In aggs
-            createAggregateItem(index, agg)
-            index += 1
+            If TypeOf agg Is RuleTreeDataRowCountAggregate Then
+                Dim countBefore As Integer = AggregatesListView.Items.Count
+                addAggregateToList(agg)
+                If AggregatesListView.Items.Count > countBefore Then index += 1
+            Else
+                createAggregateItem(index, agg)
+                index += 1
+            End If
         Next
     End Sub
 
