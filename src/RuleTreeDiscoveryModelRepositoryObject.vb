@@ -89,6 +89,8 @@ Public Function CloneAndExecute(ByVal context As RepositoryObjectExecutionContex
 
     result.Description = context.DescriptionMapping(Me)
 
+    result.RuleTree = Me.RuleTree.DeepClone()
+
     '    Change the data source of the unmapped sources to that specified in the mapping
     For Each m As DataSourceMapping In context.DataSourceMappings
         If m.Source Is Nothing Then
@@ -100,8 +102,6 @@ Public Function CloneAndExecute(ByVal context As RepositoryObjectExecutionContex
     ' Assigning through the property also clears the cached source object, so the clone resolves
     ' the new handle instead of the original's.
     result.SourceHandle = context.CloneClonedObjectHandle(Me.SourceHandle)
-
-    result.RuleTree = Me.RuleTree.DeepClone()
 
     ' Persist runs after the handle and tree are assigned so the identifier is computed from the
     ' clone's own state.
@@ -342,7 +342,7 @@ Public Sub Execute()
 
         Persist()
     Catch ex As Exception
-
+        Throw
     End Try
 End Sub
 
@@ -560,9 +560,13 @@ Public Class RuleTreeDataColumnAggregateSubSetRatio
                 rowFilter = .RowFilter
 
                 Dim aggExpr As String = Me.aggregateExpression()
-                Dim x As Double = CType(dt.Compute(aggExpr, rowFilter), Double)
+                Dim xValue As Object = dt.Compute(aggExpr, rowFilter)
                 ' A Nothing filter makes Compute use every row of the table.
-                Dim total As Double = CType(dt.Compute(aggExpr, Nothing), Double)
+                Dim totalValue As Object = dt.Compute(aggExpr, Nothing)
+                If IsDBNull(xValue) OrElse IsDBNull(totalValue) Then Return 0.0
+                Dim x As Double = CType(xValue, Double)
+                Dim total As Double = CType(totalValue, Double)
+                If total = 0 Then Return 0.0
                 Return x / total
             End With
         Else
