@@ -65,7 +65,8 @@ Partial Public Class RuleTreeGridController
             SourceObject = SourceObject
             buildSelectedRuleGridDataSource()
         Catch ex As Exception
-
+            TraceLog.Log(ex)
+            BindError = ex.Message
         End Try
     End Sub
 
@@ -85,9 +86,10 @@ Partial Public Class RuleTreeGridController
         Dim dv As DataView = Nothing
         Dim selectedDataRowIndicies() As Integer
         Try
-            ' While suspended no rebuild happens. ResumeUpdates only rebinds CurrentView; it does
-            ' not rebuild it.
+            ' While suspended no rebuild happens. ResumeUpdates runs a skipped rebuild; otherwise it
+            ' only rebinds CurrentView.
             If Suspended Then
+                _rebuildPending = True
                 Return
             End If
             Try
@@ -111,7 +113,8 @@ Partial Public Class RuleTreeGridController
                 DataGridHelper.IHighlightRowsSelectRows(_grid, selectedDataRowIndicies, True)
             End If
         Catch ex As Exception
-
+            TraceLog.Log(ex)
+            BindError = ex.Message
         End Try
 
     End Sub
@@ -289,12 +292,17 @@ Partial Public Class RuleTreeGridController
 
     Public Sub ResumeUpdates()
         Try
-            ' Cleared first, so grid rebuilds are allowed again when rebindGrid runs.
+            ' Cleared first, so grid rebuilds are allowed again when the rebuild or rebindGrid runs.
             Suspended = False
             If _managedRuleTreeForm IsNot Nothing Then
                 applyManagedFormMemento()
             End If
-            rebindGrid()
+            If _rebuildPending Then
+                _rebuildPending = False
+                buildSelectedRuleGridDataSource()
+            Else
+                rebindGrid()
+            End If
         Catch ex As Exception
         Finally
         End Try
@@ -304,6 +312,8 @@ Partial Public Class RuleTreeGridController
     ''' When True, buildSelectedRuleGridDataSource returns without touching the grid.
     ''' </summary>
     Public Suspended As Boolean
+
+    Private _rebuildPending As Boolean
 
 #End Region
 
