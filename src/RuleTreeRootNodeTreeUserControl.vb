@@ -36,6 +36,7 @@ Public Class RuleTreeRootNodeTreeUserControl
             Dim rootNode As New RuleTreeRootNodeUserControl(Me.RuleTree, _sourceObject)
             rootNode.Dock = DockStyle.Fill
             Me.Controls.Add(rootNode)
+            rootNode.BringToFront()
         Catch ex As Exception
 
         End Try

@@ -33,6 +33,7 @@ Public Class RuleTreeRuleTreeNodeUserControl
             Dim uc As UserControl = buildRuleEditor(_rtr)
             uc.Dock = DockStyle.Fill
             Me.Controls.Add(uc)
+            uc.BringToFront()
         Catch ex As Exception
         End Try
     End Sub
