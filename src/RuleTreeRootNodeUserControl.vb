@@ -52,6 +52,7 @@ Public Class RuleTreeRootNodeUserControl
         Try
             EditorFormFactory.OpenDefaultEditor(_sourceObject)
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Open Editor", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
