@@ -186,6 +186,7 @@ Public Class RuleTreeRuleFactory
 			Next
 			If selectNull Then
 				rtir = New RuleTreeInListCondition(DataTableSqlDialect.MetaDataObject(dc), al, True)
+				rtir.SetAllRuleDomain(False)
 				rtir.Description = "Null"
 				result(i) = rtir
 			End If
