@@ -136,6 +136,7 @@ Public Class RuleTreeRuleResultUserControl
             newForm.MdiParent = Me.ParentForm.MdiParent
             newForm.Show()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
