@@ -54,6 +54,7 @@ Public Class RuleTreeRuleTreeNodeUserControl
                 Return uc
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Return Nothing
         End Try
     End Function
