@@ -66,23 +66,27 @@ Public Class RuleTreeRuleUserControl
 
     Private Sub DescriptionTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DescriptionTextBox.TextChanged
         Try
+            If Not Me._loaded Then Exit Sub
+
             Dim description As String = Me.DescriptionTextBox.Text.Trim
 
             ' Blank or whitespace-only text is ignored, so clearing the box keeps the old
-            ' description. Text equal to the stored value raises nothing, so populate causes no
-            ' Changed event.
+            ' description. Text equal to the stored value raises nothing, and text set by populate
+            ' is skipped, so populate causes no Changed event.
             If description <> "" AndAlso description <> Me._rule.Description Then
                 Me._rule.Description = description
                 RaiseEvent Changed(Me, New RuleTreeRuleEditorChangedArgs(Me._rule, False))
             End If
 
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
     Private Sub ClassificationTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClassificationTextBox.TextChanged
         Try
+            If Not Me._loaded Then Exit Sub
+
             Dim classification As String = Me.ClassificationTextBox.Text.Trim
 
             ' Same rules as the description: blank text is ignored and unchanged trimmed text
@@ -92,7 +96,7 @@ Public Class RuleTreeRuleUserControl
                 RaiseEvent Changed(Me, New RuleTreeRuleEditorChangedArgs(Me._rule, False))
             End If
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
