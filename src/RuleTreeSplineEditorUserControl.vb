@@ -579,6 +579,7 @@ Public Class RuleTreeSplineEditorUserControl
             If rule Is Nothing Then
                 Dim choice = MessageBoxes.DeleteAllRulesOKCancel()
                 If choice <> MsgBoxResult.Ok Then Exit Sub
+                CloseOpenEditors(Nothing)
                 Me.RuleTree.Rules.Clear()
                 ' The layout is cleared directly because the root node stays while its children
                 ' go.
