@@ -395,7 +395,9 @@ Public Class RuleTreeStatisticsSummaryUserControl
     End Sub
 
     Private Sub paintAggregates()
-        paintAggregates(AggPanel.CreateGraphics(), AggPanel.Size)
+        Using panelGraphics As Drawing.Graphics = AggPanel.CreateGraphics()
+            paintAggregates(panelGraphics, AggPanel.Size)
+        End Using
     End Sub
 
     Private Sub AggPanel_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles AggPanel.Paint
@@ -412,7 +414,9 @@ Public Class RuleTreeStatisticsSummaryUserControl
             ' Drawn off-screen into a bitmap the size of the panel, then copied in one step, so
             ' the panel is never seen half drawn.
             destImage = New Drawing.Bitmap(S.Width, S.Height, g)
-            paintHiddenAggregates(Drawing.Graphics.FromImage(destImage))
+            Using hiddenGraphics As Drawing.Graphics = Drawing.Graphics.FromImage(destImage)
+                paintHiddenAggregates(hiddenGraphics)
+            End Using
             g.DrawImageUnscaled(destImage, 0, 0)
         Catch ex As Exception
             ' ignore
