@@ -55,7 +55,7 @@ Public Class SearchTermFactory
         For Each v As KnownKeyTerms In [Enum].GetValues(GetType(KnownKeyTerms))
             l.Add(KeyTerm(v))
         Next
-        For Each v As KnownKeyTerms In [Enum].GetValues(GetType(KnownKeyDateTerms))
+        For Each v As KnownKeyTerms In KnownDateKeyTerms
             For Each d As KnownKeyDateTerms In [Enum].GetValues(GetType(KnownKeyDateTerms))
                 l.Add(KeyTerm(v, d))
             Next
