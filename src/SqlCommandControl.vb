@@ -32,7 +32,7 @@ Partial Public Class SqlCommandControl
             ' 2: the source moves to 14 before it is removed.
             If i <= Start Then
                 Start += text.Length
-            Else : i += text.Length
+            Else : i -= text.Length
             End If
             ' This removes text.Length characters, so it matches the dragged selection only when
             ' the dropped text is the dragged text.
@@ -134,7 +134,7 @@ Partial Public Class SqlCommandControl
 
             ToolStripHelper.ManageExpandingToolStripItem(RepositoryObjectDescriptionToolStripItem)
         Catch ex As Exception
-
+            TraceLog.Log(ex)
         End Try
 
     End Sub
@@ -162,11 +162,12 @@ Partial Public Class SqlCommandControl
                 _executeThreadCloned = False
             End If
 
+            Dim oldCommandText As String = DisplayedCommand.CommandText
             cmd.CommandText = CommandRichTextBox.Text
             Dim descr As String = RepositoryObjectDescriptionToolStripItem.Description
             ' A description that is blank, or equal to the default derived from the displayed
             ' command's text, counts as not set by the user. It is regenerated from the new text.
-            If descr Is Nothing OrElse descr.Trim = "" OrElse descr = DataSourceCommandBase.DefaultDescription(DisplayedCommand.CommandText) Then
+            If descr Is Nothing OrElse descr.Trim = "" OrElse descr = DataSourceCommandBase.DefaultDescription(oldCommandText) Then
                 cmd.Description = DataSourceCommandBase.DefaultDescription(cmd.CommandText)
             Else
                 cmd.Description = descr
@@ -195,9 +196,10 @@ Partial Public Class SqlCommandControl
             ' Runs even when Execute or Persist throws, so threadFinished always runs on the UI
             ' thread and re-enables the controls.
             Try
-                If Not IsDisposed Then Me.Invoke(New System.Threading.ThreadStart(AddressOf threadFinished))
-            Catch ex As ObjectDisposedException
+                Me.Invoke(New System.Threading.ThreadStart(AddressOf threadFinished))
             Catch ex As InvalidOperationException
+                ' The editor has been closed; there are no controls to re-enable.
+                TraceLog.Log(ex)
             End Try
         End Try
     End Sub
@@ -313,10 +315,12 @@ Partial Public Class SqlCommandControl
     Private Sub cacheDisplayedCommandText()
         Try
             With DisplayedCommand
-                ' Text is cached only when it differs from the stored command. The cursor position
-                ' is always cached.
+                ' Text is cached only when it differs from the stored command; otherwise any cached
+                ' text is dropped. The cursor position is always cached.
                 If .CommandText <> CommandRichTextBox.Text Then
                     _modifiedCommandTextCache.Item(.Identifier) = CommandRichTextBox.Text
+                Else
+                    _modifiedCommandTextCache.Remove(.Identifier)
                 End If
                 _modifiedCommandCursorPosCache.Item(.Identifier) = CommandRichTextBox.SelectionStart
             End With
