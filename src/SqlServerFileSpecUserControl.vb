@@ -86,14 +86,13 @@ Public Class SqlServerFileSpecUserControl
 
     Private Sub ChangeDirButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeDirButton.Click
         Try
-            ' Any exception, for example from an empty or invalid Filename, is swallowed and the
-            ' dialog is not shown.
-            Dim dirname As String = IO.Path.GetDirectoryName(_fs.Filename)
-            FolderBrowserDialog.SelectedPath = dirname
+            ' Any exception, for example from an invalid Filename, is swallowed and the dialog is
+            ' not shown.
+            If _fs.Filename <> "" Then FolderBrowserDialog.SelectedPath = IO.Path.GetDirectoryName(_fs.Filename)
             If FolderBrowserDialog.ShowDialog() = DialogResult.OK Then
                 ' Only the folder changes and the file name is kept. For example, "C:\Data\db.mdf"
                 ' with "D:\Sql" picked becomes "D:\Sql\db.mdf".
-                _fs.Filename = IO.Path.Combine(FolderBrowserDialog.SelectedPath, IO.Path.GetFileName(_fs.Filename))
+                _fs.Filename = IO.Path.Combine(FolderBrowserDialog.SelectedPath, If(IO.Path.GetFileName(_fs.Filename), String.Empty))
             End If
             ' Copies the new Filename into the text box. This also runs when the dialog is
             ' cancelled.
