@@ -74,7 +74,7 @@ Public Class SqlServerRepositoryBuilder
                  al.Add("name = " + Name)
              End If
 
-             al.Add("filename = '" + Filename + "'")
+             al.Add("filename = '" + (Filename & "").Replace("'", "''") + "'")
 
              If SizeMb > 0 Then
                  al.Add("size = " + (SizeMb.ToString + "Mb"))
