@@ -90,8 +90,8 @@ Public Class SelectSqlStatement
             Else
                 Dim DAO As DataAccessFactory = DataAccessFactory
                 ' Rendering fills Parameters, so the text must exist before ParamList reads
-                ' it. Parameters is not cleared here, so each further render of this statement
-                ' appends another set of placeholders.
+                ' it. ToString clears Parameters first, so each render holds one set of
+                ' placeholders.
                 Dim query As String = ToString()
                 ExecutedCommand = query
                 Return DAO.ExecuteCommand(query, DAO.ParamList(Parameters))
@@ -148,6 +148,7 @@ Public Class SelectSqlStatement
 
     Public Overrides Function ToString() As String
 
+        Parameters.Clear()
         Dim where As String = Nothing
         If Not WhereClause Is Nothing Then
             where = WhereClause.ToString(Me)
@@ -187,10 +188,11 @@ Public Class UnionAllSqlStatement
     Public Overrides Function Execute() As System.Data.DataSet
 
         Try
-            ' Parameters is rebuilt on each run. It is filled from each sub-select before
-            ' ToString renders them, so it holds only placeholders from earlier renders of
-            ' those sub-selects.
+            ' Parameters is rebuilt on each run. It is filled from each sub-select after
+            ' ToString renders them, so it holds the placeholders of this render.
             If SubSelects.Count < 1 Then Throw New ArgumentException("Union all statement has no sub selects")
+            Dim DAO As DataAccessFactory = DataAccessFactory
+            Dim query As String = ToString()
             Parameters.Clear()
             ' Every entry in SubSelects must be a SelectSqlStatement. Any other statement type
             ' throws InvalidCastException here.
@@ -200,8 +202,6 @@ Public Class UnionAllSqlStatement
                 Next
             Next
 
-            Dim DAO As DataAccessFactory = DataAccessFactory
-            Dim query As String = ToString()
             ExecutedCommand = query
             Return DAO.ExecuteCommand(query, DAO.ParamList(Parameters))
         Catch ex As Exception
