@@ -58,7 +58,7 @@ Public Class StringHelper
 
 
     Public Shared Function ReplaceNonPrintingChars(ByVal s As String) As String
-        Return ReplaceNonPrintingChars(s, s.Length)
+        Return ReplaceNonPrintingChars(s, If(s Is Nothing, 0, s.Length))
     End Function
 
     ''' <summary>
