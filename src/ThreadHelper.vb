@@ -10,28 +10,31 @@ Public Class ThreadHelper
     ''' removed again, and c.Invoke waits for d on c's thread.
     ''' </summary>
     Public Shared Sub StartThread(ByVal ts As ThreadStart, ByVal c As Control, ByVal d As [Delegate])
+        Dim t As Thread = Nothing
         Try
-            Dim t As New Thread(ts)
+            t = New Thread(ts)
             SyncLock _executingThreads
                 _executingThreads.Add(t)
             End SyncLock
             ts.Invoke()
             c.Invoke(d)
+        Catch ex As Exception
+            ' An exception from ts or d is logged and rethrown; the removal below still runs.
+            TraceLog.Log(ex)
+            Throw
+        Finally
             SyncLock _executingThreads
                 _executingThreads.Remove(t)
             End SyncLock
-        Catch ex As Exception
-            ' An exception from ts or d skips the removal above and is logged, not rethrown.
-            TraceLog.Log(ex)
         End Try
     End Sub
     Public Delegate Sub SimpleSubDelegate()
     ''' <summary>
-    ''' AsReadOnly wraps the live list rather than copying it.
+    ''' Returns a read-only wrapper around a copy of the list taken under the lock.
     ''' </summary>
     Public Function ExecutingThreads() As ReadOnlyCollection(Of Thread)
         SyncLock _executingThreads
-            Return _executingThreads.AsReadOnly
+            Return New List(Of Thread)(_executingThreads).AsReadOnly
         End SyncLock
     End Function
 End Class
