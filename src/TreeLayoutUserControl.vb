@@ -201,6 +201,8 @@ Public Class TreeLayoutUserControl
             node.Modifier = 0
             node.Ancestor = node
             node.Thread = Nothing
+            node.Change = 0
+            node.Shift = 0
             UpdateLevel(node, levelIndex)
             ' A collapsed node reports no children, so it is placed like a leaf here.
             If node.ChildCount = 0 Then
@@ -348,6 +350,7 @@ Public Class TreeLayoutUserControl
                 Me.MinCoord = Math.Min(CSng(v.Y), Me.MinCoord)
             End If
 
+            If v.IsCollapsed Then Exit Sub
             For Each t As TreeLayoutNode In v.Nodes
                 SecondWalk(t, CInt(modifier + v.Modifier), levelIndex + 1)
             Next
@@ -443,6 +446,7 @@ Public Class TreeLayoutUserControl
         RemoveHandler wn.Control.Resize, AddressOf NodeControlResize
         AddHandler wn.Control.Resize, AddressOf NodeControlResize
 
+        If wn.IsCollapsed Then Exit Sub
         For Each t As TreeLayoutNode In wn.Nodes
             showControls(t, nodeControls)
         Next
@@ -453,9 +457,11 @@ Public Class TreeLayoutUserControl
     End Sub
 
     Private Sub ClearBackground(ByVal c As Control)
-        Dim brush As New SolidBrush(c.BackColor)
-        Dim g As Drawing.Graphics = c.CreateGraphics
-        g.FillRectangle(brush, 0, 0, c.Width, c.Height)
+        Using brush As New SolidBrush(c.BackColor)
+            Using g As Drawing.Graphics = c.CreateGraphics
+                g.FillRectangle(brush, 0, 0, c.Width, c.Height)
+            End Using
+        End Using
     End Sub
 
     ''' <summary>
@@ -485,7 +491,9 @@ Public Class TreeLayoutUserControl
         ' The flag is cleared before drawing, because drawSplines returns while it is set.
         Me.SuspendEvents = False
         Me.ResumeLayout()
-        Me.drawSplines(Me, Me.CreateGraphics)
+        Using g As Drawing.Graphics = Me.CreateGraphics
+            Me.drawSplines(Me, g)
+        End Using
     End Sub
 
     Private Sub PaintSplines(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
@@ -532,7 +540,7 @@ Public Class TreeLayoutUserControl
     ''' halfway across the gap between the levels.
     ''' </summary>
     Private Sub drawSplines(ByVal g As System.Drawing.Graphics, ByVal t As TreeLayout, ByVal n As TreeLayoutNode)
-        If n Is Nothing OrElse n.Control Is Nothing Then Exit Sub
+        If n Is Nothing OrElse n.Control Is Nothing OrElse n.IsCollapsed Then Exit Sub
         Using p As New System.Drawing.Pen(Drawing.Color.Black, 2)
             p.StartCap = System.Drawing.Drawing2D.LineCap.Round
             p.EndCap = System.Drawing.Drawing2D.LineCap.Round
