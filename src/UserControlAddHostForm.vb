@@ -22,11 +22,12 @@ Public Class UserControlAddHostForm
 			Return Me._uc
 		End Get
 		Set(ByVal Value As UserControl)
-			' Clears every control in the panel before adding the new one. Docking to fill is done
-			' only in Load.
+			' Clears every control in the panel before adding the new one. The new control is
+			' docked to fill the panel.
 			UCPanel.Controls.Clear()
 			_uc = Value
 			UCPanel.Controls.Add(_uc)
+			If _uc IsNot Nothing Then _uc.Dock = DockStyle.Fill
 		End Set
 	End Property
 
