@@ -2,11 +2,11 @@ Public Class UserControlHostOKCancelForm
 	Implements IUserControlHostClosing, IUserControlHostOKCancel
 
 	''' <summary>
-	''' Both default to False, so the two-argument constructor leaves OK and Cancel disabled after
-	''' Load.
+	''' OK defaults to False and Cancel to True, so the two-argument constructor leaves OK disabled
+	''' and Cancel enabled after Load.
 	''' </summary>
 	Private _initFormOKButtonEnabled As Boolean
-	Private _initFormCancelButtonEnabled As Boolean
+	Private _initFormCancelButtonEnabled As Boolean = True
 	Private _title As String
 	Private _uc As UserControl
 
