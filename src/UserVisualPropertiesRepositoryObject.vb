@@ -323,7 +323,7 @@ Public Class SetPropertyMementoCollection : Inherits System.Collections.Collecti
     End Sub
 
     Public Sub Remove(ByVal oldObj As SetMemento)
-        List.Remove(oldObj)
+        If List.Contains(oldObj) Then List.Remove(oldObj)
     End Sub
 
     Public Sub RemoveRange(ByVal index As Integer, ByVal count As Integer)
