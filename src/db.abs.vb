@@ -319,9 +319,13 @@ Public MustInherit Class DataAccessFactory
         Dim cnn As IDbConnection
 
         cnn = OpenConnection()
-        cmd = cnn.CreateCommand()
-        cmd.CommandText = commandText
-        Return ExecuteCommand(cmd, params)
+        Try
+            cmd = cnn.CreateCommand()
+            cmd.CommandText = commandText
+            Return ExecuteCommand(cmd, params)
+        Finally
+            cnn.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -343,7 +347,7 @@ Public MustInherit Class DataAccessFactory
             Next
         End If
 
-        Return cmd.ExecuteReader()
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
     Public Function ExecuteCommand(ByVal txn As IDbTransaction, ByVal commandText As String, ByVal p1 As ParameterPlaceholder) As DataSet
@@ -538,7 +542,7 @@ Public MustInherit Class DataAccessFactory
                 'in which case there would be no number of elements to distribute between colmns and no type is known
             Else
                 a = CType(dr(sourceDc), Array)
-                For i = l To u
+                For i = l To Math.Min(u, a.GetUpperBound(0))
                     targetDc = newDcList(i)
 
                     o = a.GetValue(i)
@@ -580,8 +584,11 @@ Public MustInherit Class DataAccessFactory
         End If
 
         cnn = txn.Connection
-        txn.Rollback()
-        cnn.Close()
+        Try
+            txn.Rollback()
+        Finally
+            cnn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -854,7 +861,7 @@ Public MustInherit Class DataAccessFactory
                 separatorIndex = stringValue.IndexOf("."c)
                 If separatorIndex > 0 Then precision -= CType(1, Byte)
                 param.DataParameter.Precision = precision
-                If separatorIndex >= 0 Then param.DataParameter.Scale = CType(separatorIndex + 1, Byte)
+                If separatorIndex >= 0 Then param.DataParameter.Scale = CType(stringValue.Length - separatorIndex - 1, Byte)
 
             Case Else
         End Select
