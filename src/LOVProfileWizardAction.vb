@@ -47,7 +47,7 @@ Public Class LOVProfileWizardAction
             Return Column.ToString & " List of Values where there is only one row for each value"
         End If
         If Me.CardinalityGreaterThan > 0 AndAlso Me.CardinalityLessThan > 0 Then
-            If Me.CardinalityGreaterThan = Me.CardinalityLessThan + 2 Then
+            If Me.CardinalityLessThan = Me.CardinalityGreaterThan + 2 Then
                 Return Column.ToString & " List of Values with exactly " & (Me.CardinalityGreaterThan + 1).ToString & " occurrences"
             End If
             Return Column.ToString & " List of Values with greater than " & Me.CardinalityGreaterThan.ToString & " and less than " & Me.CardinalityLessThan.ToString & " occurrences"
@@ -87,8 +87,9 @@ Public Class LOVProfileWizardAnalyzingAction
     Public Overrides Function Execute(ByVal args As ProfileWizardActionExecutionContext) As RepositoryObject
         Dim ct As Long = DataSourceAggregate.GetCountUnique(Me.DataSource, Me.Column)
         If ct <= Me.MaxDistinct Then
+            Dim ret As RepositoryObject = MyBase.Execute(args)
             args.rtf.Append("\pard List of values generated.\par \par ")
-            Return MyBase.Execute(args)
+            Return ret
         End If
         ' A skipped column still gets its heading, so the note is not left without one.
         ColumnTitle(args, Column)

@@ -33,6 +33,7 @@ Public Class RuleTreeRuleTreeNodeUserControl
             Dim uc As UserControl = buildRuleEditor(_rtr)
             uc.Dock = DockStyle.Fill
             Me.Controls.Add(uc)
+            uc.BringToFront()
         Catch ex As Exception
         End Try
     End Sub
@@ -53,6 +54,7 @@ Public Class RuleTreeRuleTreeNodeUserControl
                 Return uc
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             Return Nothing
         End Try
     End Function
