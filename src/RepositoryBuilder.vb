@@ -22,7 +22,7 @@ Public MustInherit Class RepositoryBuilder
     ''' The whole text of the embedded script "&lt;assembly name&gt;.scriptName".
     ''' </summary>
     Protected Shared Function RepositoryScriptSql(ByVal scriptName As String) As String
-        Using reader As TextReader = aaa(scriptName)
+        Using reader As TextReader = OpenEmbeddedResourceReader(scriptName)
             Return reader.ReadToEnd()
         End Using
     End Function

@@ -9,10 +9,9 @@ Public Class ResourceHelper
     ''' Opens the embedded resource "&lt;assembly name&gt;.&lt;resName&gt;", and the caller owns the
     ''' reader. An unknown name gives a Nothing stream, and StreamReader throws on it.
     ''' </summary>
-    Protected Shared Function aaa(ByVal resName As String) As TextReader
+    Protected Shared Function OpenEmbeddedResourceReader(ByVal resName As String) As TextReader
         Dim asm As Assembly = Assembly.GetExecutingAssembly
         Dim s As Stream = asm.GetManifestResourceStream(asm.GetName.Name & "." & resName)
-        Dim sr As New StreamReader(s)
-        Return sr
+        Return New StreamReader(s)
     End Function
 End Class
