@@ -7,7 +7,7 @@ Public Class PasswordCache
     Private _passwordCache As New ArrayList()
     Private _passwordProvider As IPasswordProvider
 
-    Public ReadOnly Property dm() As ArrayList
+    Public ReadOnly Property Entries() As ArrayList
         Get
             Return _passwordCache
         End Get
@@ -22,7 +22,7 @@ Public Class PasswordCache
 
     Protected Function GetPassword(ByVal o As Object) As String
         Dim de As DictionaryEntry
-        For Each de In dm
+        For Each de In Entries
             ' Matching uses o.Equals, so a Nothing o throws.
             If (o.Equals(de.Key)) Then
                 Return CType(de.Value, String)
@@ -34,7 +34,7 @@ Public Class PasswordCache
             ' PasswordProvider must be set before any cache miss. Whatever it returns, Nothing
             ' included, is cached. If it throws, nothing is cached.
             Dim pwd As String = PasswordProvider.RequestPassword(o.ToString(), Nothing)
-            dm.Add(New DictionaryEntry(o, pwd))
+            Entries.Add(New DictionaryEntry(o, pwd))
             Return pwd
         Catch ex As Exception
             Throw ex

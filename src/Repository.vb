@@ -1096,13 +1096,13 @@ Public Class Repository
         End Function
 
         Public Sub Remember(ByVal hand As RepositoryObjectHandle, ByVal password As String)
-            dm.Add(New DictionaryEntry(New PassphraseKey(hand), password))
+            Entries.Add(New DictionaryEntry(New PassphraseKey(hand), password))
         End Sub
 
         Public Sub Forget(ByVal hand As RepositoryObjectHandle)
             Dim key As New PassphraseKey(hand)
-            For i As Integer = dm.Count - 1 To 0 Step -1
-                If key.Equals(CType(dm(i), DictionaryEntry).Key) Then dm.RemoveAt(i)
+            For i As Integer = Entries.Count - 1 To 0 Step -1
+                If key.Equals(CType(Entries(i), DictionaryEntry).Key) Then Entries.RemoveAt(i)
             Next
         End Sub
     End Class
