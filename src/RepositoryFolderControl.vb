@@ -287,14 +287,14 @@ Public Class RepositoryFolderControl
         Try
             Dim selectedHandles As RepositoryObjectHandleCollection = Me.SelectedObjectHandles
             If e.Button = Windows.Forms.MouseButtons.Right AndAlso selectedHandles.Count > 0 Then
-                Dim cm As ContextMenu = Me.setupContextMenu2(selectedHandles)
+                Dim cm As ContextMenu = Me.setupContextMenu(selectedHandles)
                 cm.Show(CType(sender, ListView), New Point(e.X, e.Y))
             End If
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Function setupContextMenu2(ByVal rhc As RepositoryObjectHandleCollection) As ContextMenu
+    Private Function setupContextMenu(ByVal rhc As RepositoryObjectHandleCollection) As ContextMenu
         Dim cm As New ContextMenu
         Dim deleteItem As MenuItem
         With cm.MenuItems

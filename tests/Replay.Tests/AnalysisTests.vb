@@ -106,7 +106,7 @@ Public Class AnalysisTests
         For Each lvi As ListViewItem In lv.Items
             lvi.Selected = ids.Contains(CType(lvi.Tag, RepositoryObjectHandle).Identifier)
         Next
-        Dim cm As ContextMenu = CType(Invoke(rfc, "setupContextMenu2", rfc.SelectedObjectHandles), ContextMenu)
+        Dim cm As ContextMenu = CType(Invoke(rfc, "setupContextMenu", rfc.SelectedObjectHandles), ContextMenu)
         MenuItem(cm, text).PerformClick()
         Application.DoEvents()
     End Sub

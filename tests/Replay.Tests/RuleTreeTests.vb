@@ -188,7 +188,7 @@ Public Class RuleTreeTests
     Public Sub SegmentOpensExplorerOverStoredResult()
         Dim rfc As RepositoryFolderControl = All(Of RepositoryFolderControl)(main.MdiChildren.First(Function(c) c.Text = "Recent Analysis"))(0)
         Ctl(Of ListView)(rfc, "FolderListView").Items.Cast(Of ListViewItem)().First(Function(i) i.Text = cmd.Description).Selected = True
-        Dim menu As ContextMenu = CType([Call](rfc, "setupContextMenu2", [Call](rfc, "CloneSelectedHandles")), ContextMenu)
+        Dim menu As ContextMenu = CType([Call](rfc, "setupContextMenu", [Call](rfc, "CloneSelectedHandles")), ContextMenu)
         menu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = "&Segment...").PerformClick()
         Dim f As RuleTreeExplorerSplineForm = Opened(Of RuleTreeExplorerSplineForm)()
         Assert.AreEqual("New Segmentation", f.Text)
