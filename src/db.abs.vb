@@ -415,7 +415,7 @@ Public MustInherit Class DataAccessFactory
     Public Sub ExpandArrayColumns(ByVal ds As DataSet)
         Dim dt As DataTable
         For Each dt In ds.Tables
-            ExpandArrayColumns2(dt)
+            ExpandArrayColumns(dt)
         Next
     End Sub
 
@@ -426,7 +426,7 @@ Public MustInherit Class DataAccessFactory
     ''' element columns are visited later, so an element column that is itself an array gets split
     ''' again.
     ''' </summary>
-    Public Sub ExpandArrayColumns2(ByVal dt As DataTable)
+    Public Sub ExpandArrayColumns(ByVal dt As DataTable)
         Dim i As Integer
         Dim sourceDc As DataColumn
         Dim newDc() As DataColumn
