@@ -155,10 +155,10 @@ Public Class SerializationHelper
         ' The prefix is matched ignoring case. An unknown prefix throws, and so do too few
         ' parts or non-numeric parts.
         Dim format As ColorFormat = CType([Enum].Parse(GetType(ColorFormat), parts(0), True), ColorFormat)
-        Dim a As Integer
-        Dim b As Integer
-        Dim c As Integer
-        Dim d As Integer
+        Dim alpha As Integer
+        Dim green As Integer
+        Dim red As Integer
+        Dim blue As Integer
 
         Select Case format
             Case ColorFormat.NamedColor
@@ -167,11 +167,11 @@ Public Class SerializationHelper
             Case ColorFormat.ARGBColor
                 ' Parts are alpha, red, green, blue in that order. They are passed on in read
                 ' order, and any value outside 0 to 255 makes FromArgb throw.
-                a = Integer.Parse(parts(1))
-                c = Integer.Parse(parts(2))
-                b = Integer.Parse(parts(3))
-                d = Integer.Parse(parts(4))
-                Return Color.FromArgb(a, c, b, d)
+                alpha = Integer.Parse(parts(1))
+                red = Integer.Parse(parts(2))
+                green = Integer.Parse(parts(3))
+                blue = Integer.Parse(parts(4))
+                Return Color.FromArgb(alpha, red, green, blue)
             Case Else
                 Return Color.Empty
         End Select
