@@ -8,36 +8,36 @@ Public Class Cerealizer
     ''' </summary>
     Public Shared Function Cerealize(ByVal ds As DataSet) As Byte()
         Dim ms As New MemoryStream
-        Dim bw As New BinaryWriter(ms)
-        Cerealize(ds, bw)
-        bw.Flush()
+        Dim writer As New BinaryWriter(ms)
+        Cerealize(ds, writer)
+        writer.Flush()
         Return ms.ToArray
     End Function
 
     '''<summary>cerialize the contents of a dataset</summary>
-    Public Shared Sub Cerealize(ByVal ds As DataSet, ByVal ms As BinaryWriter)
+    Public Shared Sub Cerealize(ByVal ds As DataSet, ByVal writer As BinaryWriter)
 
         Dim sw As New StringWriter
         ds.WriteXmlSchema(sw)
         Dim datasetSchema As String = sw.ToString
         ' The schema goes first as a length-prefixed string. DeCerealize rebuilds the tables from
         ' it and reads the table data in the same order the schema lists them.
-        ms.Write(datasetSchema)
+        writer.Write(datasetSchema)
 
         For Each table As DataTable In ds.Tables
-            Cerealize(table, ms)
+            Cerealize(table, writer)
         Next
 
     End Sub
 
-    Private Shared Sub Cerealize(ByVal dt As DataTable, ByVal ms As BinaryWriter)
+    Private Shared Sub Cerealize(ByVal dt As DataTable, ByVal writer As BinaryWriter)
 
         ' The layout of each table must match DeCerealize: row count, then one null bitmap per
         ' column, then the non-null values row by row.
         Dim rows() As DataRow = liveRows(dt)
-        ms.Write(rows.Length) 'The row count might be redunadnt, but I would prefer to include it here
+        writer.Write(rows.Length) 'The row count might be redunadnt, but I would prefer to include it here
 
-        writeNullBitmap(dt, ms)
+        writeNullBitmap(dt, writer)
 
         'build array of types that will occur in the columns of this table....
         Dim ta() As Type = columnTypeLookup(dt)
@@ -50,49 +50,49 @@ Public Class Cerealizer
                 If Not rows(i).IsNull(j) Then
                     Select Case ta(j)
                         Case GetType(Boolean)
-                            ms.Write(CBool(k(j)))
+                            writer.Write(CBool(k(j)))
                         Case GetType(Byte())
                             Dim ba() As Byte = CType(k(j), Byte())
                             ' Arrays carry an Int32 length prefix so the reader knows how many
                             ' bytes to take.
-                            ms.Write(ba.Length)
-                            ms.Write(ba)
+                            writer.Write(ba.Length)
+                            writer.Write(ba)
                         Case GetType(Byte)
-                            ms.Write(CByte(k(j)))
+                            writer.Write(CByte(k(j)))
                         Case GetType(Char())
                             Dim ca() As Char = CType(k(j), Char())
-                            ms.Write(ca.Length)
-                            ms.Write(ca)
+                            writer.Write(ca.Length)
+                            writer.Write(ca)
                         Case GetType(Char)
-                            ms.Write(CChar(k(j)))
+                            writer.Write(CChar(k(j)))
                         Case GetType(Date)
                             Dim dd As Date = CDate(k(j))
                             ' Ticks alone would lose whether the date was Local, Utc or
                             ' Unspecified, so Kind is stored as an Int32 after it.
-                            ms.Write(dd.Ticks)
-                            ms.Write(CInt(dd.Kind))
+                            writer.Write(dd.Ticks)
+                            writer.Write(CInt(dd.Kind))
                         Case GetType(Decimal)
-                            ms.Write(CDec(k(j)))
+                            writer.Write(CDec(k(j)))
                         Case GetType(Double)
-                            ms.Write(CDbl(k(j)))
+                            writer.Write(CDbl(k(j)))
                         Case GetType(Integer)
-                            ms.Write(CInt(k(j)))
+                            writer.Write(CInt(k(j)))
                         Case GetType(Long)
-                            ms.Write(CLng(k(j)))
+                            writer.Write(CLng(k(j)))
                         Case GetType(SByte)
-                            ms.Write(CSByte(k(j)))
+                            writer.Write(CSByte(k(j)))
                         Case GetType(Short)
-                            ms.Write(CShort(k(j)))
+                            writer.Write(CShort(k(j)))
                         Case GetType(Single)
-                            ms.Write(CSng(k(j)))
+                            writer.Write(CSng(k(j)))
                         Case GetType(String)
-                            ms.Write(CStr(k(j)))
+                            writer.Write(CStr(k(j)))
                         Case GetType(UInteger)
-                            ms.Write(CUInt(k(j)))
+                            writer.Write(CUInt(k(j)))
                         Case GetType(ULong)
-                            ms.Write(CULng(k(j)))
+                            writer.Write(CULng(k(j)))
                         Case GetType(UShort)
-                            ms.Write(CUShort(k(j)))
+                            writer.Write(CUShort(k(j)))
                         Case Else
                             ' Any type added here needs a matching case in DeCerealize that reads
                             ' the same bytes in the same order.
@@ -103,7 +103,7 @@ Public Class Cerealizer
         Next
     End Sub
 
-    Private Shared Sub writeNullBitmap(ByVal dt As DataTable, ByVal ms As BinaryWriter)
+    Private Shared Sub writeNullBitmap(ByVal dt As DataTable, ByVal writer As BinaryWriter)
         Dim rows() As DataRow = liveRows(dt)
         'a bitarray array, one for each column...
         Dim nullBits(dt.Columns.Count - 1) As BitArray
@@ -131,26 +131,26 @@ Public Class Cerealizer
             nullBits(j).CopyTo(ba, 0)
             ' The count is repeated for every column even though it is the same for all, because
             ' the reader reads one count before each bitmap.
-            ms.Write(byteCount)
-            ms.Write(ba)
+            writer.Write(byteCount)
+            writer.Write(ba)
         Next
     End Sub
 
     Public Shared Function DeCerealize(ByVal bytes() As Byte) As DataSet
         Dim ms As New MemoryStream(bytes)
-        Dim bw As New BinaryReader(ms)
-        Dim ds As DataSet = DeCerealize(bw)
-        bw.Close()
+        Dim reader As New BinaryReader(ms)
+        Dim ds As DataSet = DeCerealize(reader)
+        reader.Close()
         Return ds
     End Function
 
-    Public Shared Function DeCerealize(ByVal ms As BinaryReader) As DataSet
-        Dim schema As String = ms.ReadString
+    Public Shared Function DeCerealize(ByVal reader As BinaryReader) As DataSet
+        Dim schema As String = reader.ReadString
         Dim sr As New StringReader(schema)
         Dim ds As New DataSet
         ds.ReadXmlSchema(sr)
         For Each td As DataTable In ds.Tables
-            DeCerealize(td, ms)
+            DeCerealize(td, reader)
         Next
         Return ds
     End Function
@@ -159,16 +159,16 @@ Public Class Cerealizer
     ''' dt must already have the schema's columns in order. The rows are appended to any rows it
     ''' already holds.
     ''' </summary>
-    Public Shared Sub DeCerealize(ByVal dt As DataTable, ByVal ms As BinaryReader)
-        Dim rowCount As Integer = ms.ReadInt32
+    Public Shared Sub DeCerealize(ByVal dt As DataTable, ByVal reader As BinaryReader)
+        Dim rowCount As Integer = reader.ReadInt32
 
         'need this to correctly retrieve values for null database fields...
         Dim nullBits(dt.Columns.Count - 1) As BitArray
         For j = 0 To dt.Columns.Count - 1
             'read the byte array for each.
-            Dim byteCount As Integer = ms.ReadInt32
+            Dim byteCount As Integer = reader.ReadInt32
             ' The bitmap holds byteCount * 8 bits. Bits past rowCount are zero and never read.
-            nullBits(j) = New BitArray(ms.ReadBytes(byteCount))
+            nullBits(j) = New BitArray(reader.ReadBytes(byteCount))
         Next
 
         Dim ta() As Type = columnTypeLookup(dt)
@@ -180,43 +180,43 @@ Public Class Cerealizer
                 If Not nullBits(j).Get(i) Then
                     Select Case ta(j)
                         Case GetType(Boolean)
-                            newRow(j) = ms.ReadBoolean
+                            newRow(j) = reader.ReadBoolean
                         Case GetType(Byte())
-                            Dim byteCount As Integer = ms.ReadInt32
-                            newRow(j) = ms.ReadBytes(byteCount)
+                            Dim byteCount As Integer = reader.ReadInt32
+                            newRow(j) = reader.ReadBytes(byteCount)
                         Case GetType(Byte)
-                            newRow(j) = ms.ReadByte
+                            newRow(j) = reader.ReadByte
                         Case GetType(Char())
-                            Dim charCount As Integer = ms.ReadInt32
-                            newRow(j) = ms.ReadChars(charCount)
+                            Dim charCount As Integer = reader.ReadInt32
+                            newRow(j) = reader.ReadChars(charCount)
                         Case GetType(Char)
-                            newRow(j) = ms.ReadChar
+                            newRow(j) = reader.ReadChar
                         Case GetType(Date)
-                            Dim t As Long = ms.ReadInt64
-                            Dim k As Integer = ms.ReadInt32
+                            Dim t As Long = reader.ReadInt64
+                            Dim k As Integer = reader.ReadInt32
                             newRow(j) = New DateTime(t, CType(k, DateTimeKind))
                         Case GetType(Decimal)
-                            newRow(j) = ms.ReadDecimal
+                            newRow(j) = reader.ReadDecimal
                         Case GetType(Double)
-                            newRow(j) = ms.ReadDouble
+                            newRow(j) = reader.ReadDouble
                         Case GetType(Integer)
-                            newRow(j) = ms.ReadInt32
+                            newRow(j) = reader.ReadInt32
                         Case GetType(Long)
-                            newRow(j) = ms.ReadInt64
+                            newRow(j) = reader.ReadInt64
                         Case GetType(SByte)
-                            newRow(j) = ms.ReadSByte
+                            newRow(j) = reader.ReadSByte
                         Case GetType(Short)
-                            newRow(j) = ms.ReadInt16
+                            newRow(j) = reader.ReadInt16
                         Case GetType(Single)
-                            newRow(j) = ms.ReadSingle
+                            newRow(j) = reader.ReadSingle
                         Case GetType(String)
-                            newRow(j) = ms.ReadString
+                            newRow(j) = reader.ReadString
                         Case GetType(UInteger)
-                            newRow(j) = ms.ReadUInt32
+                            newRow(j) = reader.ReadUInt32
                         Case GetType(ULong)
-                            newRow(j) = ms.ReadUInt64
+                            newRow(j) = reader.ReadUInt64
                         Case GetType(UShort)
-                            newRow(j) = ms.ReadUInt16
+                            newRow(j) = reader.ReadUInt16
                         Case Else
                             Throw New ArgumentException("Unknown type " & ta(j).ToString)
                     End Select

@@ -106,8 +106,8 @@ Public Class SerializationHelper
         ' would hit the binary block before the XML.
         If method = SerializationMethod.XMLCompactDataSet Then
 
-            Dim bw As BinaryReader = New BinaryReader(reader)
-            Dim ds As DataSet = Cerealizer.DeCerealize(bw)
+            Dim dataSetReader As BinaryReader = New BinaryReader(reader)
+            Dim ds As DataSet = Cerealizer.DeCerealize(dataSetReader)
             ' The XML is read from the same reader, directly after the binary data set block.
             result = ser.Deserialize(reader)
             ' This cast throws if ser yields anything other than a
