@@ -552,7 +552,7 @@ Public Class DataSourceAggregateDrilldown
             ' One OR branch per tuple, each an AND over all groupings. Groupings city and size
             ' with tuples (Paris, 3) and (Rome, NULL) give (city = p1 AND size = p2) OR (city
             ' = p3 AND size IS NULL).
-            Dim nestedAndEXp As SqlOrExpression = New SqlOrExpression()
+            Dim tupleMatchExp As SqlOrExpression = New SqlOrExpression()
 
             For Each dr As DataRow In DrillDownTupleDataSet.Tables(0).Rows
 
@@ -580,9 +580,9 @@ Public Class DataSourceAggregateDrilldown
                     andExp.Expressions.Add(tupleCompare)
                 Next
 
-                nestedAndEXp.Expressions.Add(andExp)
+                tupleMatchExp.Expressions.Add(andExp)
             Next
-            sel.WhereClause = nestedAndEXp
+            sel.WhereClause = tupleMatchExp
             ExecutionStart = Now
             Dim ds As DataSet = sel.Execute()
             ExecutionEnd = Now
