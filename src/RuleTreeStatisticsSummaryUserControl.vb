@@ -145,7 +145,7 @@ Public Class RuleTreeStatisticsSummaryUserControl
                 resp = If(Rule Is Nothing, rtda.Calculate(RuleTreeDataViews.DataTable), rtda.Calculate(RuleTreeDataViews.GetDataView(Rule)))
             Catch ex As Exception
                 ' A failing aggregate shows as "n/a" instead of stopping the remaining rows.
-                resp = New FuckedAggregateValue()
+                resp = New FailedAggregateValue()
             End Try
             AggregateValues.Add(resp)
             dt.Rows.Add(LabelText, resp)
@@ -378,7 +378,7 @@ Public Class RuleTreeStatisticsSummaryUserControl
     Private Sub PasteSubTree()
     End Sub
 
-    Private Class FuckedAggregateValue
+    Private Class FailedAggregateValue
         ' a unique value to post into aggregates instead of raising an event for aggregates that raise exceptions
         ' during evaluation
         Public Overrides Function ToString() As String
@@ -528,7 +528,7 @@ Public Class RuleTreeStatisticsSummaryUserControl
 
             ' FormatString is a composite format applied to the value, so "{0:0.00}" turns 0.5
             ' into "0.50". An empty format or an n/a value falls back to ToString.
-            Dim s As String = If(TypeOf resp Is FuckedAggregateValue Or rtda.FormatString = "", resp.ToString, String.Format(rtda.FormatString, resp))
+            Dim s As String = If(TypeOf resp Is FailedAggregateValue Or rtda.FormatString = "", resp.ToString, String.Format(rtda.FormatString, resp))
             AggregateStrings.Add(s)
 
             valueWidth = Math.Max(valueWidth, TextRenderer.MeasureText(s, f).Width)
