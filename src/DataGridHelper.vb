@@ -56,14 +56,14 @@ Public Class DataGridHelper
         SetWidths(dg, MaxCellCount)
     End Sub
 
-    Public Shared Sub SetupDefaultLipstick(ByVal dg As C1TrueDBGrid)
+    Public Shared Sub SetupDefaultAppearance(ByVal dg As C1TrueDBGrid)
         SetFormatDateTimeFieldsLong(dg)
         SetDataTableColumnCaptions(dg)
         SetWidths(dg, MaxCellCount)
         HighlightGridCells(dg)
     End Sub
 
-    Public Shared Sub SetupDefaultLipstick(ByVal dg As C1TrueDBGrid, ByVal dv As DataView)
+    Public Shared Sub SetupDefaultAppearance(ByVal dg As C1TrueDBGrid, ByVal dv As DataView)
         ' Binding comes first so the added unbound columns exist before the column loops below
         ' format, caption, size and highlight them.
         bindGrid(dg, dv)

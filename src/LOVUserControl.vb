@@ -190,15 +190,16 @@ Public Class LOVUserControl
         AggregateResultGrid.Dock = DockStyle.Fill
         ' add blob + stats menu items after default context menu items.
         AggregateResultsGridContextMenu.MenuItems.Add("-")
-        setupGridButOnlyDoItOncePreGridOnLoadYouPlank(AggregateResultGrid, AggregateResultsGridContextMenu)
+        setupResultGrid(AggregateResultGrid, AggregateResultsGridContextMenu)
 
         DrilldownResultGrid.Dock = DockStyle.Fill
-        setupGridButOnlyDoItOncePreGridOnLoadYouPlank(DrilldownResultGrid, DrilldownResultGridContextMenu)
+        setupResultGrid(DrilldownResultGrid, DrilldownResultGridContextMenu)
 
         ErrorRichTextBox.Dock = DockStyle.Fill
     End Sub
 
-    Private Sub setupGridButOnlyDoItOncePreGridOnLoadYouPlank(ByVal dg As C1TrueDBGrid, ByVal gridCm As ContextMenu)
+    ' Run once per grid, before the grid loads: each call adds the menu items again.
+    Private Sub setupResultGrid(ByVal dg As C1TrueDBGrid, ByVal gridCm As ContextMenu)
         DataGridHelper.SetupDefaultGrid(dg)
         DataGridHelper.BuildGridDataViewSubMenu(dg, gridCm.MenuItems)
         DataGridHelper.AddNavigateNextSelection(dg, gridCm.MenuItems)
@@ -319,7 +320,7 @@ Public Class LOVUserControl
         Try
 
             AggregateResultGrid.DataSource = _agg.AggregateResult
-            DataGridHelper.SetupDefaultLipstick(AggregateResultGrid)
+            DataGridHelper.SetupDefaultAppearance(AggregateResultGrid)
             AggregateResultDrilldownMenuItem.Enabled = (_drill() Is Nothing)
         Catch ex As Exception
         End Try

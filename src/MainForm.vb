@@ -83,7 +83,7 @@ Public Class MainForm
 
             'make the expensive call that spins-up the circular transformer stuff now instead of when we can't afford the time
             Try
-                Dim tackySpinupAnchor As New Repository(New DataTableDataSource)
+                Dim warmUpRepository As New Repository(New DataTableDataSource)
             Catch ex As Exception
                 TraceLog.Log(ex)
                 MsgBox("can't build repository serializer?")

@@ -513,23 +513,23 @@ Public Class RepositoryFolderControl
         End Try
     End Sub
 
-    Private Sub ExecuteSelectedObjects(ByVal jfdi As Boolean)
+    Private Sub ExecuteSelectedObjects(ByVal executeAtOnce As Boolean)
         Try
-            ' jfdi is True from Execute and False from Map and Execute.
-            Dim form As New RepositoryObjectMappingForm(_f.Repository, Me.CloneSelectedHandles, jfdi)
+            ' executeAtOnce is True from Execute and False from Map and Execute.
+            Dim form As New RepositoryObjectMappingForm(_f.Repository, Me.CloneSelectedHandles, executeAtOnce)
             form.MdiParent = ParentForm.MdiParent
             form.Show()
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub ExecuteFolder(ByVal jfdi As Boolean)
+    Private Sub ExecuteFolder(ByVal executeAtOnce As Boolean)
         Try
             ' Executing the whole folder applies only to stored folders. For generator-driven
             ' folders it does nothing.
             If FolderGenerator Is Nothing Then
                 Dim rhc As New RepositoryObjectHandleCollection(_f)
-                Dim form As New RepositoryObjectMappingForm(_f.Repository, rhc, jfdi)
+                Dim form As New RepositoryObjectMappingForm(_f.Repository, rhc, executeAtOnce)
                 form.MdiParent = ParentForm.MdiParent
                 form.Show()
             End If

@@ -77,12 +77,12 @@ Public Class RepositoryObjectMappingForm
         InitialTransientObject = tansientObject
     End Sub
 
-    Private _jfdi As Boolean
+    Private _executeAtOnce As Boolean
 
-    Public Sub New(ByVal rep As Repository, ByVal rhc As RepositoryObjectHandleCollection, ByVal jfdi As Boolean)
+    Public Sub New(ByVal rep As Repository, ByVal rhc As RepositoryObjectHandleCollection, ByVal executeAtOnce As Boolean)
         Me.New(rep, rhc)
 
-        _jfdi = jfdi
+        _executeAtOnce = executeAtOnce
 
     End Sub
 
@@ -91,7 +91,7 @@ Public Class RepositoryObjectMappingForm
         Try
             ' The shared list is built from RepositoryFolderControl's own images, so the indices
             ' from GetImageIndexForTypeDescription match.
-            DependenciesTreeView.ImageList = RobbedImageList()
+            DependenciesTreeView.ImageList = SharedFolderImageList()
             ' Only one constructor sets each initial field; if both are Nothing the tree and
             ' source tabs stay empty.
             If (InitalMapHandles Is Nothing = False) Then
@@ -103,9 +103,9 @@ Public Class RepositoryObjectMappingForm
             ' MergedDataSourceMaps during that walk.
             buildSourceEditors()
             DependenciesTreeView.ExpandAll()
-            ' With the jfdi flag the mapping is run at once, with the default targets and no
-            ' chance to edit.
-            If (_jfdi = True) Then
+            ' With the executeAtOnce flag the mapping is run at once, with the default targets
+            ' and no chance to edit.
+            If (_executeAtOnce = True) Then
                 ExecuteButton.Enabled = False
                 Execute()
             End If
@@ -300,20 +300,20 @@ Public Class RepositoryObjectMappingForm
         End Try
     End Sub
 
-    Private Shared ch As ImageList
+    Private Shared _folderImages As ImageList
     ''' <summary>
     ''' Shared and built once for every instance of the form; the images are cloned from a new
     ''' RepositoryFolderControl.
     ''' </summary>
-    Private Shared Function RobbedImageList() As ImageList
-        If ch Is Nothing Then
-            ch = New ImageList
+    Private Shared Function SharedFolderImageList() As ImageList
+        If _folderImages Is Nothing Then
+            _folderImages = New ImageList
             Dim rfc As New RepositoryFolderControl
             For idx As Int32 = 0 To rfc.ImageList16.Images.Count - 1
-                ch.Images.Add(CType(rfc.ImageList16.Images.Item(idx).Clone, Drawing.Image))
+                _folderImages.Images.Add(CType(rfc.ImageList16.Images.Item(idx).Clone, Drawing.Image))
             Next
         End If
-        Return ch
+        Return _folderImages
     End Function
     Private Function ReferencedObjectImageIndex(ByVal ro As RepositoryObject) As Integer
         Try
@@ -413,7 +413,7 @@ Public Class RepositoryObjectMappingForm
     End Sub
 
     Private Sub AddExecutionResultTab()
-        If (_jfdi = False) Then ExecuteButton.Enabled = True
+        If (_executeAtOnce = False) Then ExecuteButton.Enabled = True
         Try
 
 

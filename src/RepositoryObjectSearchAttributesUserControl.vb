@@ -67,7 +67,7 @@ Public Class RepositoryObjectSearchAttributesUserControl
 
             Dim dt As DataTable = PropertiesTrueDBGrid.DataSource
 
-            SetupDefaultLipstick(PropertiesTrueDBGrid)
+            SetupDefaultAppearance(PropertiesTrueDBGrid)
 
         Catch ex As Exception
             TraceLog.Log(ex)

@@ -335,7 +335,7 @@ Public Class RuleTreeDataAggregateUserControl
         End Try
 
     End Sub
-    Private Sub ParentFormClosed(ByVal kermitTheFrog As Object, ByVal kissMyBigHairyArgs As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub ParentFormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         CloseOwnedForms()
     End Sub
     Private Sub CloseOwnedForms()

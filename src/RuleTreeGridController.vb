@@ -126,12 +126,12 @@ Partial Public Class RuleTreeGridController
     Private Sub bindGrid(ByVal dv As DataView)
         ' CurrentView is set before GridRebind so that handlers and RowCountText see the new view.
         CurrentView = dv
-        DataGridHelper.SetupDefaultLipstick(_grid, dv)
+        DataGridHelper.SetupDefaultAppearance(_grid, dv)
         RaiseEvent GridRebind()
     End Sub
 
     Private Sub rebindGrid()
-        DataGridHelper.SetupDefaultLipstick(_grid, CurrentView)
+        DataGridHelper.SetupDefaultAppearance(_grid, CurrentView)
         RaiseEvent GridRebind()
     End Sub
 

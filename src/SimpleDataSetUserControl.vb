@@ -59,7 +59,7 @@ Public Class SimpleDataSetUserControl
     ''' </summary>
     Private Sub bindGrid()
         Try
-            DataGridHelper.SetupDefaultLipstick(Grid, _dv)
+            DataGridHelper.SetupDefaultAppearance(Grid, _dv)
             If _blobMenuItem IsNot Nothing Then
                 GridContextMenu.MenuItems.Remove(_blobMenuItem)
                 _blobMenuItem = Nothing
