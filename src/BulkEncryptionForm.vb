@@ -21,7 +21,7 @@ Public Class BulkEncryptionForm
         Me.New(rep)
         _initrhc = rhc
     End Sub
-    Private Sub BulkEncryption_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BulkEncryptionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             TargetRepositoryObjectEncryptionSettingsPropertiesUserControl.PopulateForm(_rep)
 

@@ -86,7 +86,7 @@ Public Class ComparisonMappingUserControl
     Private Sub ComparisonMappingUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     End Sub
 
-    Private Sub UserControlTiledForm_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
+    Private Sub ComparisonMappingUserControl_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
         If Me._processLayout = False Then
             Return
         End If

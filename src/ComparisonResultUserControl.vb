@@ -22,7 +22,7 @@ Public Class ComparisonResultUserControl
 
 #Region "Form Events"
 
-    Private Sub SimpleDataSetUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ComparisonResultUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' All setup shares one Try, so an exception in any step skips every later step, including
         ' populateForm.
         Try

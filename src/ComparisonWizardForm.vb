@@ -28,7 +28,7 @@ Public Class ComparisonWizardForm
 
 #Region "Handlers"
 
-	Private Sub DiffWizzardForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+	Private Sub ComparisonWizardForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 		' Keeps the form from growing beyond its size at load.
 		Me.MaximumSize = Me.Size
 		populateForm()

@@ -3,7 +3,7 @@ Public Class CreateDatabaseSqlServerForm
     Private _dataFs As SqlServerDatabaseBuilder.FileSpec
     Private _logFs As SqlServerDatabaseBuilder.FileSpec
 
-    Private Sub SqlServerCreateDatabaseForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CreateDatabaseSqlServerForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim databaseName As String = "new_database"
         DatabaseTextBox.Text = databaseName
 

@@ -17,7 +17,7 @@ Public Class DataRowItemMappingUserControl
         _dt = dt
     End Sub
 
-    Private Sub ComparisonMappingUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DataRowItemMappingUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         populateForm()
     End Sub
 

@@ -352,7 +352,7 @@ Public Class DataSourceConfigurationForm
         End Try
     End Sub
 
-    Private Sub NewConnectionForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub DataSourceConfigurationForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     End Sub
 
 

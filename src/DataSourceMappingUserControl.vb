@@ -39,7 +39,7 @@ Public Class DataSourceMappingUserControl
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub DataSourceMappingControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DataSourceMappingUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The order matters. populateSource reads MapResult.Source. Selecting a combo entry
             ' raises SelectedIndexChanged, which overwrites MapResult.Target before the tree is

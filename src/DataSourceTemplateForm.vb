@@ -20,7 +20,7 @@ Public Class DataSourceTemplateForm
 
     Private ListCommunityGroup As New ListViewGroup("Community", "Community Edition")
 
-    Private Sub NewConnectionForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DataSourceTemplateForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Locks the minimum to the size at load, which replaces the designer's smaller minimum.
         Me.MinimumSize = Me.Size
         populateConnectionList()
@@ -134,7 +134,7 @@ Public Class DataSourceTemplateForm
         acceptSelection()
     End Sub
 
-    Private Sub NewConnectionForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub DataSourceTemplateForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     End Sub
 
     Private Sub ConnectionsListView_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectionsListView.SelectedIndexChanged

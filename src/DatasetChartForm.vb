@@ -133,7 +133,7 @@ Public Class DatasetChartForm
 
 #Region "Form Initialisation and Closing sequence"
 
-    Private Sub DataSetGraphForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub DatasetChartForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         Try
 

@@ -85,7 +85,7 @@ Public Class DatasetComparisonForm
 
 #Region "Form-level events"
 
-    Private Sub DatasetDiffForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub DatasetComparisonForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
 
             _fh = New FormHelper()

@@ -36,7 +36,7 @@ Public Class FolderColumnsUserControl
     ''' Columns are rebuilt here with width -1, so each sizes to its longest item. _cols must be set
     ''' by this point or populateForm fails.
     ''' </summary>
-    Private Sub ListChooserUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub FolderColumnsUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles MyBase.Load
 
         LeftListView.Columns.Clear()

@@ -50,7 +50,7 @@ Public Class RepositoryFolderControl
         End Try
     End Sub
 
-    Private Sub WorkbookFolderControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub RepositoryFolderControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             Me.FolderListView.Dock = DockStyle.Fill
             ' now the toolstrip

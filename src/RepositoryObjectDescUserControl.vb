@@ -5,7 +5,7 @@ Public Class RepositoryObjectDescUserControl
     ''' Centres each child vertically using integer division: height 25 and child height 20 give Top
     ''' 2.
     ''' </summary>
-    Private Sub DescriptionUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RepositoryObjectDescUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim c As Control
 
         For Each c In Controls

@@ -40,7 +40,7 @@ Public Class RepositoryObjectHandleDragUserControl
     End Property
 
 
-    Private Sub DescriptionUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RepositoryObjectHandleDragUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
     End Sub

@@ -40,7 +40,7 @@ Public Class RepositoryObjectSearchAttributesUserControl
         End Set
     End Property
 
-    Private Sub ObjectSearchAttributesUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RepositoryObjectSearchAttributesUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' In the designer there is no repository, so loading is skipped.
             If Me.DesignMode Then Exit Sub

@@ -18,7 +18,7 @@ Public Class RuleTreeConditionalRuleUserControl
         _rule = rule
     End Sub
 
-    Private Sub RuleTreeRuleUserControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub RuleTreeConditionalRuleUserControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             populate()
         Catch ex As Exception

@@ -56,7 +56,7 @@ Public Class RuleTreeExplorerSplineForm
     ''' Yes saves, Cancel keeps the form open, No closes and drops the edits. Any error is ignored
     ''' so closing is not blocked.
     ''' </summary>
-    Private Sub RuleTreeExplorerForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub RuleTreeExplorerSplineForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             If HasChanges Then
                 Dim ans As MsgBoxResult = MessageBoxes.SaveChangesYNC(_rtd.Description)

@@ -29,7 +29,7 @@ Public Class RuleTreeInListConditionUserControl
         _ruleCondition = ruleCondition
     End Sub
 
-    Private Sub DataViewValueFilterUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RuleTreeInListConditionUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
 

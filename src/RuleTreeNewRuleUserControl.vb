@@ -84,7 +84,7 @@ Partial Public Class RuleTreeNewRuleUserControl
 
     End Sub
 
-    Private Sub DataViewFilterUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub RuleTreeNewRuleUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' set the maximum and minimum control size to equal its initial size
         MinimumSize = Size
         MaximumSize = Size

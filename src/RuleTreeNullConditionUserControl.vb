@@ -29,7 +29,7 @@ Public Class RuleTreeNullConditionUserControl
 
     End Sub
 
-    Private Sub DataViewValueFilterUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub RuleTreeNullConditionUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             populate()
             ColumnNameLabel.Text = _ruleCondition.ValueExpression.Column

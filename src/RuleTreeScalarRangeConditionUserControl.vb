@@ -29,7 +29,7 @@ Public Class RuleTreeScalarRangeConditionUserControl
         _ruleCondition = ruleCondition
     End Sub
 
-    Private Sub DataViewScalarFilterUseControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RuleTreeScalarRangeConditionUserControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             PopulateControls()
 

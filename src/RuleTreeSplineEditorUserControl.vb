@@ -89,7 +89,7 @@ Public Class RuleTreeSplineEditorUserControl
     ''' Builds the layout only on the first Load. Later loads keep the existing layout. The designer
     ''' surface is skipped.
     ''' </summary>
-    Private Sub RuleTreeEditorUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RuleTreeSplineEditorUserControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If DesignMode Then Exit Sub
             If Not _loaded Then

@@ -105,7 +105,7 @@ Partial Public Class SqlCommandControl
     ''' </summary>
     Private IgnoreCommandTextChanged As Boolean = True
 
-    Private Sub SqlCommandForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SqlCommandControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             _fh = New FormHelper()
             AddHandler RepositoryObjectDescriptionToolStripItem.DescriptionChanged, AddressOf descriptionChanged

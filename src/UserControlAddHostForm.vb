@@ -31,7 +31,7 @@ Public Class UserControlAddHostForm
 		End Set
 	End Property
 
-	Private Sub UserControlAddForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub UserControlAddHostForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Try
 			Me.Text = _title
 			DescLabel.Text = _desc

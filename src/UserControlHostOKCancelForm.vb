@@ -27,7 +27,7 @@ Public Class UserControlHostOKCancelForm
 		_title = title
 	End Sub
 
-	Private Sub UserControlHostForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub UserControlHostOKCancelForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Me.HostPanel.Controls.Add(_uc)
 
 		' The control must already be in the panel before sizing. It is docked only after sizing,
