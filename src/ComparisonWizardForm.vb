@@ -1,4 +1,3 @@
-Imports Replay.Core
 Imports System.Threading
 
 Public Class ComparisonWizardForm

@@ -1,5 +1,3 @@
-Imports CitrusUtils
-
 Public Class DataSeriesUserControl
     Inherits System.Windows.Forms.UserControl
 

@@ -4,10 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Data.OleDb
 
 
-Imports Replay.ComponentModel
 Imports Replay.DataSource
-Imports Replay.DataSource.DataSource
-Imports encode = Replay.DdlEncoder
 
 Imports FirebirdSql.Data.FirebirdClient
 Imports FirebirdSql.Data.Isql

@@ -1,7 +1,6 @@
 #Region "Usings"
 
 Imports C1.Win.C1TrueDBGrid
-Imports Replay.DataSourceMetaHash
 
 
 #End Region

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports Citrus.Knowledge
 Imports System.Reflection
 Imports System.Text
 Imports System.ComponentModel

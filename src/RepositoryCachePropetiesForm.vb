@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 
 Imports Microsoft.VisualBasic
-Imports Replay.ComponentModel
 
 Partial Public Class RepositoryCachePropetiesForm
     Inherits System.Windows.Forms.Form

@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports cdr = Citrus.DataRetriever
 Imports Replay.SearchTermFactory
 Imports System.IO
 

@@ -6,10 +6,7 @@ Imports System.Data.SqlClient
 Imports System.Data.OleDb
 
 
-Imports Replay.ComponentModel
 Imports Replay.DataSource
-Imports Replay.DataSource.DataSource
-Imports encode = Replay.DdlEncoder
 
 Public Class SqlServerRepositoryBuilder
      Inherits DataSourceRepositoryBuilder
