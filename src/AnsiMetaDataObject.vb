@@ -234,10 +234,10 @@ Public Class AnsiMetaDataObject
     ' Only a strictly broader parent can contain this object, and every part down to the
     ' parent's level must match. For example, "S.T" is under schema "S" but not under "S.T".
     If parent.ObjectType >= ObjectType Then Return False
-    If parent.ObjectType >= 0 AndAlso StringHelper.CaseInsensitiveCompare([Cluster], parent.Cluster) <> 0 Then Return False
-    If parent.ObjectType >= 1 AndAlso StringHelper.CaseInsensitiveCompare([Catalog], parent.Catalog) <> 0 Then Return False
-    If parent.ObjectType >= 2 AndAlso StringHelper.CaseInsensitiveCompare([Schema], parent.Schema) <> 0 Then Return False
-    If parent.ObjectType >= 3 AndAlso StringHelper.CaseInsensitiveCompare([Object], parent.Object) <> 0 Then Return False
+    If parent.ObjectType >= Level.Cluster AndAlso StringHelper.CaseInsensitiveCompare([Cluster], parent.Cluster) <> 0 Then Return False
+    If parent.ObjectType >= Level.Catalog AndAlso StringHelper.CaseInsensitiveCompare([Catalog], parent.Catalog) <> 0 Then Return False
+    If parent.ObjectType >= Level.Schema AndAlso StringHelper.CaseInsensitiveCompare([Schema], parent.Schema) <> 0 Then Return False
+    If parent.ObjectType >= Level.Object AndAlso StringHelper.CaseInsensitiveCompare([Object], parent.Object) <> 0 Then Return False
     Return True
   End Function
 

@@ -228,7 +228,7 @@ Public Class ControlResizeBorder
             Marshal.StructureToPtr(mmi, m.LParam, True)
         ElseIf m.Msg = WM_EXITSIZEMOVE Then
             RaiseEvent ResizeComplete(Me, New EventArgs)
-            m.Result = CType(0, IntPtr) ' not sure if this is necessary
+            m.Result = IntPtr.Zero ' not sure if this is necessary
         Else
             MyBase.WndProc(m)
         End If

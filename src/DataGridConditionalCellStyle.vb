@@ -106,7 +106,7 @@ Public Class DataGridRegexMatchCellStyle
       Return False
     End If
     ' this is a bit of a kludge
-    If (o Is "Byte Array") Then
+    If (o Is DataGridHelper.InternedByteArrayDescription) Then
       Return False
     End If
     ' A rule without a pattern yet matches nothing.

@@ -102,11 +102,11 @@ Public Class DataSourceConfigurationForm
             GenericConnectionTextBox.Text = ds.ProviderString
 
             GenericProviderComboBox.Items.Clear()
-            GenericProviderComboBox.Items.Add("Ole")
-            GenericProviderComboBox.Items.Add("ODBC")
+            GenericProviderComboBox.Items.Add(Replay.DataSource.DriverTypeOle)
+            GenericProviderComboBox.Items.Add(Replay.DataSource.DriverTypeODBC)
             ' Any ProviderType other than "Ole" shows as ODBC, and OK then writes "ODBC" back.
             ' Indexes 0 and 1 follow the Items order just added.
-            If ds.ProviderType = "Ole" Then
+            If ds.ProviderType = Replay.DataSource.DriverTypeOle Then
                 GenericProviderComboBox.SelectedIndex = 0
             Else
                 GenericProviderComboBox.SelectedIndex = 1

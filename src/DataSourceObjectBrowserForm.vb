@@ -320,7 +320,7 @@ Public Class DataSourceObjectBrowserForm
                 Try
                     ' The OLE explorer opens only when the driver list contains "Ole". The ADO
                     ' browser opens either way.
-                    If Array.IndexOf(_ds.SupportedDrivers, "Ole") >= 0 Then
+                    If Array.IndexOf(_ds.SupportedDrivers, DataSource.DriverTypeOle) >= 0 Then
                         Dim ole As New OleExplorer(_metaData.DataSource)
                         ole.MdiParent = MdiParent
                         ole.Show()

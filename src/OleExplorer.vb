@@ -24,7 +24,7 @@ Public Class OleExplorer
         Try
             ' The "Ole" entry of the data source's connection strings is required; without it the
             ' form closes before anything is listed.
-            If _ds Is Nothing OrElse _ds.ConnectionString("Ole") = "" Then
+            If _ds Is Nothing OrElse _ds.ConnectionString(DataSource.DriverTypeOle) = "" Then
                 MsgBox("An OLE connection cannot be made to this data source", MsgBoxStyle.Critical, "Unable to retrieve data source meta data")
                 Me.Close()
                 Return
@@ -64,7 +64,7 @@ Public Class OleExplorer
         Try
             Me.Cursor = Cursors.WaitCursor
 
-            con = New OleDbConnection(_ds.ConnectionString("Ole"))
+            con = New OleDbConnection(_ds.ConnectionString(DataSource.DriverTypeOle))
             con.Open()
 
             Dim dt As DataTable

@@ -52,7 +52,7 @@ Public Class OracleRepositoryBuilder
 
     Public Shared Function NewDataSource() As OracleDataSource
         Dim ds As New OracleDataSource()
-        ds.ConnectionType = "Native"
+        ds.ConnectionType = DataSource.DriverTypeNative
         Return ds
     End Function
 

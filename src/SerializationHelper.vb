@@ -245,7 +245,7 @@ Public Class SerializationHelper
         Public Property Font() As Font
             Get
                 ' Style starts as Regular (0) and each set flag is ORed in.
-                Dim fs As FontStyle = CType(0, FontStyle)
+                Dim fs As FontStyle = FontStyle.Regular
                 If Bold Then
                     fs = fs Or FontStyle.Bold
                 End If
