@@ -125,7 +125,7 @@ Public Class Cerealizer
 
         For j = 0 To dt.Columns.Count - 1
             'write a byte array for each.
-            Dim ba() As Byte = CType(Array.CreateInstance(GetType(Byte), byteCount), Byte())
+            Dim ba() As Byte = New Byte(byteCount - 1) {}
             ' Bit i lands in byte i \ 8, low bit first. The BitArray(Byte()) constructor used on
             ' read unpacks the same layout.
             nullBits(j).CopyTo(ba, 0)

@@ -218,7 +218,7 @@ Public Class DataSourceAggregate
                 DatasetHelper.RenameColumnWithSubcript(dt.Columns(dt.Columns.Count - 1), "Count")
             End If
 
-            InnerResultObject = New CompactDataSetRepositoryObject(ds, CType(Me, RepositoryObject))
+            InnerResultObject = New CompactDataSetRepositoryObject(ds, Me)
             ResultHandle = New RepositoryObjectHandle(InnerResultObject)
         Catch ex As Exception
             ErrorText = ex.Message
@@ -375,7 +375,7 @@ Public Class DataSourceAggregate
     ''' </summary>
     Public Overrides Sub Persist()
         ' need to add the result
-        Dim col As New RepositoryObjectCollection(CType(Me, RepositoryObject))
+        Dim col As New RepositoryObjectCollection(Me)
 
         'the result table
         If InnerResult IsNot Nothing AndAlso InnerResultObject.ObjectState <> PersistanceStatus.Unchanged Then
@@ -592,7 +592,7 @@ Public Class DataSourceAggregateDrilldown
 
             Me.SetKinBySqlHash(acc, sel.ExecutedCommand)
 
-            InnerResultObject = New CompactDataSetRepositoryObject(ds, CType(Me, RepositoryObject))
+            InnerResultObject = New CompactDataSetRepositoryObject(ds, Me)
             ResultHandle = New RepositoryObjectHandle(InnerResultObject)
         Catch ex As Exception
             ErrorText = ex.Message

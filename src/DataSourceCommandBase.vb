@@ -93,7 +93,7 @@ Public MustInherit Class DataSourceCommandBase
         ExecutedCommand = executedSql
         If ds.Tables.Count > 0 Then DatasetHelper.RenameNaughtyColumns(ds.Tables(0))
         SetKinBySqlHash(acc, executedSql)
-        InnerResultObject = New CompactDataSetRepositoryObject(ds, CType(Me, RepositoryObject))
+        InnerResultObject = New CompactDataSetRepositoryObject(ds, Me)
         ResultHandle = New RepositoryObjectHandle(InnerResultObject)
     End Sub
 
@@ -118,7 +118,7 @@ Public MustInherit Class DataSourceCommandBase
     ''' Stores the command with its result when the result is new.
     ''' </summary>
     Public Overrides Sub Persist()
-        Dim col As New RepositoryObjectCollection(CType(Me, RepositoryObject))
+        Dim col As New RepositoryObjectCollection(Me)
         If InnerResult IsNot Nothing AndAlso InnerResultObject.ObjectState <> PersistanceStatus.Unchanged Then
             col.Add(InnerResultObject)
         End If

@@ -53,7 +53,7 @@ Public Class RowHighlightManager
           Observers.RemoveAt(x)
         Else
           ' Skip the control that raised the change, so a view never reapplies its own selection.
-          If Not (Highlighter Is CType(Sender, Object)) Then
+          If Not (Highlighter Is Sender) Then
             Highlighter.SelectRows(e.Identifier, e.RowIndexes, e.RetainExisting)
           End If
           x += 1
@@ -134,7 +134,7 @@ Partial Public Class DataSourceRuleCommandUserControl
       populateForm()
 
       ' Add event handler that subscribes to the row highlight update
-      RowHighlightManager.Attach(CType(Me, IHighlightRows), MyBase.ParentForm)
+      RowHighlightManager.Attach(Me, MyBase.ParentForm)
 
       ToolStripHelper.ManageExpandingToolStripItem(DescToolStripItem)
 

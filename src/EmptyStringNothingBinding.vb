@@ -9,14 +9,14 @@ Public Class EmptyStringNothingBinding
 	End Sub
 
 	Private Shared Sub NothingToEmptyString(ByVal sender As Object, ByVal cevent As ConvertEventArgs)
-		If CType(cevent.DesiredType, Object) Is GetType(String) AndAlso cevent.Value Is Nothing Then
+		If cevent.DesiredType Is GetType(String) AndAlso cevent.Value Is Nothing Then
 			cevent.Value = String.Empty
 		End If
 	End Sub
 
 	Private Shared Sub EmptyStringToNothing(ByVal sender As Object, ByVal cevent As ConvertEventArgs)
 		' CStr of Nothing is "", so a Nothing value also matches.
-		If CType(cevent.DesiredType, Object) Is GetType(String) AndAlso CStr(cevent.Value) = "" Then
+		If cevent.DesiredType Is GetType(String) AndAlso CStr(cevent.Value) = "" Then
 			cevent.Value = Nothing
 		End If
 	End Sub

@@ -30,7 +30,7 @@ Public Class FirebirdEmbeddedRepositoryBuilder
     End Sub
 
     Private Shared Sub ShutDownEmbeddedRepository(ByVal filename As String)
-        ShutDownEmbeddedRepository(CType(New FirebirdEmbeddedDataSource(filename), DataSource))
+        ShutDownEmbeddedRepository(New FirebirdEmbeddedDataSource(filename))
     End Sub
 
     ''' <summary>

@@ -99,7 +99,7 @@ Public Class LOVUserControl
 
         setupTabPagesOnInit()
 
-        RowHighlightManager.Attach(CType(Me, IHighlightRows), ParentForm)
+        RowHighlightManager.Attach(Me, ParentForm)
 
         ToolStripHelper.ManageExpandingToolStripItem(Me.DescToolStripUserControl)
         populateForm()

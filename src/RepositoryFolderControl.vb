@@ -1356,7 +1356,7 @@ Public Class RepositoryFolderControl
             ' State records only the chosen columns and the folder identifier.
             Dim rfcvpm As New RepositoryFolderControlVisualPropertyMemento(MementoColumns)
             rfcvpm.Identifier = _f.Identifier
-            Return CType(rfcvpm, SetMemento)
+            Return rfcvpm
         End Get
         Set(ByVal Value As SetMemento)
             Try

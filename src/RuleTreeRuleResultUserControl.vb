@@ -30,7 +30,7 @@ Public Class RuleTreeRuleResultUserControl
             Grid.ContextMenu = GridContextMenu
             ' ParentForm is only set once the control sits on a form, so highlighting is attached
             ' in Load rather than the constructor.
-            RowHighlightManager.Attach(CType(Me, IHighlightRows), ParentForm)
+            RowHighlightManager.Attach(Me, ParentForm)
             populateForm()
 
         Catch ex As Exception

@@ -114,7 +114,7 @@ Public Class SerializationHelper
             ' CompactDataSetRepositoryObject.
             CType(result, CompactDataSetRepositoryObject).DataSet = ds
         Else
-            result = CType(ser.Deserialize(reader), Object)
+            result = ser.Deserialize(reader)
         End If
         reader.Close()
 
@@ -314,7 +314,7 @@ Public Class SerializationHelper
             Dim formatter As BinaryFormatter = New BinaryFormatter()
             ' Returns True only if BinaryFormatter can write the whole object graph. The graph
             ' is fully serialized into memory to find out.
-            formatter.Serialize(ms, CType(obj, Object))
+            formatter.Serialize(ms, obj)
             Return True
         Catch e As Exception
             Return False
