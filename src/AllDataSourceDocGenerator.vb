@@ -28,8 +28,7 @@ Public Class AllDataSourceDocGenerator
     End Sub
 
     Public Function Generate() As RepositoryFolder Implements IRepositoryFolderGenerator.Generate
-        Dim t As RepositoryFolder = _rep.GetObjectsByType(_dsDesc)
-        Return t
+        Return _rep.GetObjectsByType(_dsDesc)
     End Function
 
     Public ReadOnly Property Repository() As Repository Implements IRepositoryFolderGenerator.Repository

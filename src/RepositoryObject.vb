@@ -208,8 +208,7 @@ Public MustInherit Class RepositoryObject
     ''' one lineage.
     ''' </summary>
     Public Shared Function GenerateKinIdByHash(ByVal inputHash As String) As String
-        Dim encoded As String = HashHelper.GetMd5HashHexString(inputHash)
-        Return encoded
+        Return HashHelper.GetMd5HashHexString(inputHash)
     End Function
 
     '------------------------------------------------------------------------------

@@ -318,8 +318,7 @@ Public Class RepositoryObjectMappingForm
     Private Function ReferencedObjectImageIndex(ByVal ro As RepositoryObject) As Integer
         Try
             Dim rot As String = RepositoryObjectTypeDescriptionFactory.TypeDescription(ro.GetType)
-            Dim idx As Int32 = RepositoryFolderControl.GetImageIndexForTypeDescription(rot)
-            Return idx
+            Return RepositoryFolderControl.GetImageIndexForTypeDescription(rot)
         Catch ex As Exception
             ' Falls back to the first image when the type has no known icon.
             Return 0

@@ -57,8 +57,7 @@ Public Class SerializationHelper
         If TypeOf o Is CompactDataSetRepositoryObject Then
             stat.SerializationMethod = SerializationMethod.XMLCompactDataSet
             Dim bw As BinaryWriter = New BinaryWriter(writer)
-            Dim tmp As CompactDataSetRepositoryObject = CType(o, CompactDataSetRepositoryObject)
-            Cerealizer.Cerealize(tmp.DataSet, bw)
+            Cerealizer.Cerealize(CType(o, CompactDataSetRepositoryObject).DataSet, bw)
             bw.Flush()
         End If
         ser.Serialize(writer, o)
@@ -282,8 +281,7 @@ Public Class SerializationHelper
             ' Any failure is logged and Nothing is returned, so callers cannot tell an error
             ' from a Nothing result.
             ser.Serialize(writer, o)
-            Dim result As String = writer.ToString()
-            Return result
+            Return writer.ToString()
         Catch ex As Exception
             TraceLog.Log(ex)
             Return Nothing

@@ -135,14 +135,12 @@ Public Class StringHelper
 
     Public Shared Function ToUTF8Base64(ByVal s As String) As String
         Dim bytes() As Byte = utf8.GetBytes(s)
-        Dim result As String = System.Convert.ToBase64String(bytes)
-        Return result
+        Return System.Convert.ToBase64String(bytes)
     End Function
 
     Public Shared Function FromUTF8Base64(ByVal s As String) As String
         Dim bytes() As Byte = System.Convert.FromBase64String(s)
-        Dim result As String = utf8.GetString(bytes)
-        Return result
+        Return utf8.GetString(bytes)
     End Function
 
     ''' <summary>

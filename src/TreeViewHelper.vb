@@ -120,8 +120,7 @@ Public Class TreeViewHelper
         ' DragEventArgs gives screen coordinates, so they must be converted to client coordinates
         ' before GetNodeAt.
         Dim pt As Point = tv.PointToClient(New Point(e.X, e.Y))
-        Dim targetNode As TreeNode = tv.GetNodeAt(pt)
-        Return targetNode
+        Return tv.GetNodeAt(pt)
     End Function
 
     ''' <summary>
