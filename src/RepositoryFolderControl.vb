@@ -599,7 +599,7 @@ Public Class RepositoryFolderControl
     End Sub
 
     Private Sub launchAppropriateEditor(ByVal h As RepositoryObjectHandle)
-        ' bug 101565: open other editors if not a datasource
+        ' Open other editors if not a datasource
         Dim obj As RepositoryObject = Nothing
         Try
             obj = _f.Repository.GetObject(h.Identifier)
@@ -1205,7 +1205,7 @@ Public Class RepositoryFolderControl
     Private Sub FolderListView_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FolderListView.DragDrop
         Try
             Dim index As Integer = ListViewHelper.GetIndexUnderMouse(FolderListView)
-            ' bug 101566: protect drop into folders in index
+            ' Protect drop into folders in index
             Dim dropIntoFolder As Boolean = index >= 0 AndAlso LookupClassType(CType(FolderListView.Items.Item(index).Tag, RepositoryObjectHandle)) Is GetType(RepositoryFolder)
             If _FolderListViewItemDrag Then
                 If Not _allowEdits Then Exit Sub
