@@ -7,7 +7,7 @@ Imports C1.Win.C1TrueDBGrid
 Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
-''' Charts, comparisons, merges, lists of values, aggregates and the profile wizard (issue 9), run
+''' Charts, comparisons, merges, lists of values, aggregates and the profile wizard, run
 ''' in the program started on a repository whose favorites hold two results of a Firebird file:
 ''' PEOPLE_A and PEOPLE_B overlap in part, and CITY has repeats and nulls.
 ''' </summary>
@@ -213,9 +213,9 @@ Public Class AnalysisTests
 
 #End Region
 
-#Region " Charts (jobs 29-33) "
+#Region " Charts "
 
-    ' Job 29: Tools > Chart opens an empty chart; a result dropped on it becomes a series.
+    ' Tools > Chart opens an empty chart; a result dropped on it becomes a series.
     <Test>
     Public Sub NewChartTakesADroppedResult()
         Click(main, "ToolsChartMenuItem")
@@ -230,7 +230,7 @@ Public Class AnalysisTests
         Assert.AreEqual(left.Identifier, saved.Series(0).SourceIdentifier.Identifier)
     End Sub
 
-    ' Job 30: two results chart as two bar series over the names of both (x NAME, y ID).
+    ' Two results chart as two bar series over the names of both (x NAME, y ID).
     <Test>
     Public Sub ChartOfTwoResultsSharesOneCategoryAxis()
         FolderMenu("&Chart...", left, right)
@@ -242,7 +242,7 @@ Public Class AnalysisTests
         Assert.AreEqual(Chart2DTypeEnum.Bar, chart.ChartGroups(0).ChartType)
     End Sub
 
-    ' Job 31: the chart type and legend choices are saved and come back when the chart reopens.
+    ' The chart type and legend choices are saved and come back when the chart reopens.
     <Test>
     Public Sub EditedChartReopensAsSaved()
         FolderMenu("&Chart...", left, right)
@@ -264,7 +264,7 @@ Public Class AnalysisTests
         Assert.AreEqual(2, chart.ChartGroups(0).ChartData.SeriesList.Count)
     End Sub
 
-    ' Job 32 (and issue 3): Save Image writes the format chosen in the file dialog's filter.
+    ' Save Image writes the format chosen in the file dialog's filter.
     <Test>
     Public Sub ChartImageIsWrittenInTheChosenFormat()
         FolderMenu("&Chart...", left, right)
@@ -307,7 +307,7 @@ Public Class AnalysisTests
         tm.Dispose()
     End Sub
 
-    ' Job 33: a region dragged over the bars of Dan, Eve and Fay selects those rows in both
+    ' A region dragged over the bars of Dan, Eve and Fay selects those rows in both
     ' source editors.
     <Test>
     Public Sub ChartRegionHighlightsTheSourceRows()
@@ -367,9 +367,9 @@ Public Class AnalysisTests
 
 #End Region
 
-#Region " Comparisons (jobs 34-37) "
+#Region " Comparisons "
 
-    ' Job 34: Tools > Compare data; sources are dropped on the form, the conditions guessed from
+    ' Tools > Compare data; sources are dropped on the form, the conditions guessed from
     ' the common columns, and one removed through the list's menu.
     <Test>
     Public Sub ComparisonConditionsAreGuessedAndEdited()
@@ -385,7 +385,7 @@ Public Class AnalysisTests
         Assert.AreEqual("ID = ID,NAME = NAME,CITY = CITY", String.Join(",", list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
     End Sub
 
-    ' Job 35: Execute matches the rows on all four columns (Eve's amount differs), stores the
+    ' Execute matches the rows on all four columns (Eve's amount differs), stores the
     ' comparison with its four result sets and shows their sizes.
     <Test>
     Public Sub ComparisonRunStoresFourResultSets()
@@ -404,7 +404,7 @@ Public Class AnalysisTests
         Assert.AreEqual({"1,2,3,5", "4,6,7", "4,6,7", "5,8,9"}, ids.ToArray)
     End Sub
 
-    ' Job 36: Compare... on two results opens a comparison of the first with the second on
+    ' Compare... on two results opens a comparison of the first with the second on
     ' their common columns.
     <Test>
     Public Sub ComparisonWizardComparesTwoResults()
@@ -436,7 +436,7 @@ Public Class AnalysisTests
         Assert.AreEqual(Values(left.Result, "NAME"), Values(rerun.Result, "NAME"))
     End Sub
 
-    ' Job 37: a result set opens in its grid; its Open Comparison button reopens the comparison.
+    ' A result set opens in its grid; its Open Comparison button reopens the comparison.
     <Test>
     Public Sub ComparisonResultSetShowsItsRows()
         Dim dc As New DatasetComparison(rep)
@@ -544,9 +544,9 @@ Public Class AnalysisTests
 
 #End Region
 
-#Region " Merge (job 28) "
+#Region " Merge "
 
-    ' Job 28: Merge... offers the columns common to both results (asked for again, still one
+    ' Merge... offers the columns common to both results (asked for again, still one
     ' mapping row per source); Generate with the execute date opens the merged rows, and OK
     ' stores them.
     <Test>
@@ -601,7 +601,7 @@ Public Class AnalysisTests
 
 #End Region
 
-#Region " Lists of values, aggregates and the profile wizard (jobs 44-48) "
+#Region " Lists of values, aggregates and the profile wizard "
 
     ''' <summary>The aggregate shown in the newest list-of-values window, once its run is stored.</summary>
     Private Function RunAggregate() As DataSourceAggregate
@@ -611,7 +611,7 @@ Public Class AnalysisTests
         Return CType(rep.GetObject(CType(Member(lov, "_persistedAgg"), RepositoryObject).Identifier), DataSourceAggregate)
     End Function
 
-    ' Job 44: List of Values on a column runs at once and stores each value with its count,
+    ' List of Values on a column runs at once and stores each value with its count,
     ' nulls included.
     <Test>
     Public Sub ListOfValuesCountsEachValue()
@@ -622,7 +622,7 @@ Public Class AnalysisTests
         Assert.AreEqual("NULL=2,Oslo=1,Paris=3,Rome=1", Counts(agg.Result))
     End Sub
 
-    ' Job 45: in the aggregate editor, values that occur more than once, grouped on the trimmed
+    ' In the aggregate editor, values that occur more than once, grouped on the trimmed
     ' column (Firebird's own trim), run with Execute; the option clicked keeps the focus, and the
     ' editor then shows the new rows.
     <Test>
@@ -643,7 +643,7 @@ Public Class AnalysisTests
         StringAssert.StartsWith("2/2 Rows", CType(Member(lov, "RowCountTextBox"), TextBox).Text)
     End Sub
 
-    ' Job 46: Patterns counts the shapes of the values: capitals, small letters and digits.
+    ' Patterns counts the shapes of the values: capitals, small letters and digits.
     <Test>
     Public Sub PatternsCountTheShapesOfValues()
         BrowserMenu(Column("PEOPLE_A", "CITY"), "&Patterns")
@@ -651,7 +651,7 @@ Public Class AnalysisTests
         Assert.AreEqual("Aaaa=2,Aaaaa=3,NULL=2", Counts(agg.Result))
     End Sub
 
-    ' Job 47: Drilldown on the selected values (a null among them) opens and stores the rows
+    ' Drilldown on the selected values (a null among them) opens and stores the rows
     ' that carry them.
     <Test>
     Public Sub DrilldownFetchesTheRowsOfTheSelectedValues()
@@ -674,7 +674,7 @@ Public Class AnalysisTests
         Assert.AreEqual(2, drill.AggregateResult.Rows.Count)
     End Sub
 
-    ' Job 48: the profile wizard, from a table's menu, runs the queued actions on a column into
+    ' The profile wizard, from a table's menu, runs the queued actions on a column into
     ' a new folder and reports them.
     <Test>
     Public Sub ProfileWizardRunsQueuedActions()
@@ -750,7 +750,7 @@ Public Class AnalysisTests
 
 #End Region
 
-#Region " Storage (issue 3) "
+#Region " Storage "
 
     ' A result written through the compressing stream reads back equal, nulls included.
     <Test>

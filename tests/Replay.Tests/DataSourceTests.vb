@@ -4,8 +4,8 @@ Imports System.Runtime.InteropServices
 Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
-''' Data sources, the schema browser, SQL commands with their results, and Map and Execute
-''' (issue 6), on a Firebird Embedded file and on the Firebird server at 127.0.0.1:3050.
+''' Data sources, the schema browser, SQL commands with their results, and Map and Execute,
+''' on a Firebird Embedded file and on the Firebird server at 127.0.0.1:3050.
 ''' </summary>
 <TestFixture>
 Public Class DataSourceTests
@@ -187,7 +187,7 @@ Public Class DataSourceTests
 
 #End Region
 
-    ' Job 9: the Data Sources window lists every data source and nothing else; its Add button
+    ' The Data Sources window lists every data source and nothing else; its Add button
     ' starts a new one.
     <Test>
     Public Sub DataSourcesWindowListsTheDataSources()
@@ -206,7 +206,7 @@ Public Class DataSourceTests
         End Using
     End Sub
 
-    ' Job 10: a Firebird Embedded source picked from the template, given its file and confirmed, is
+    ' A Firebird Embedded source picked from the template, given its file and confirmed, is
     ' saved and its schema opens.
     <Test>
     Public Sub NewEmbeddedSourceIsSavedAndBrowsed()
@@ -232,7 +232,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Jobs 10 and 15 when the connection fails: the editor asks before saving (No keeps it open
+    ' When the connection fails: the editor asks before saving (No keeps it open
     ' and unsaved, Yes saves without opening the schema), and the browser asks before retrying.
     <Test>
     Public Sub FailedConnectionAsksBeforeSavingOrRetrying()
@@ -257,7 +257,7 @@ Public Class DataSourceTests
         End Using
     End Sub
 
-    ' Job 12: Test with a wrong server password reports the failure, and the next Test asks again.
+    ' Test with a wrong server password reports the failure, and the next Test asks again.
     <Test>
     Public Sub WrongPasswordIsAskedForAgain()
         Dim db As String = NewDatabase(True, 1)
@@ -281,7 +281,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Job 11: the editor opened on a stored source saves the changed details.
+    ' The editor opened on a stored source saves the changed details.
     <Test>
     Public Sub EditedDetailsAreSaved()
         Dim db1 As String = NewDatabase(True, 1), db2 As String = NewDatabase(True, 2)
@@ -302,7 +302,7 @@ Public Class DataSourceTests
         DeleteDatabases(db1, db2)
     End Sub
 
-    ' Job 13: the driver button of a generic source lists the OLE DB providers and ODBC drivers
+    ' The driver button of a generic source lists the OLE DB providers and ODBC drivers
     ' the registry holds; here a registry folder of the test's own holds one of each.
     <Test>
     Public Sub DriverButtonListsTheRegisteredDrivers()
@@ -334,7 +334,7 @@ Public Class DataSourceTests
         End Try
     End Sub
 
-    ' Job 15: the schema browser lists tables and, on selection, their columns; F5 reads the schema
+    ' The schema browser lists tables and, on selection, their columns; F5 reads the schema
     ' again; Ctrl+C copies the name quoted in the source's dialect.
     <Test>
     Public Sub SchemaBrowserListsTablesColumnsAndRefreshes()
@@ -360,7 +360,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Job 19: New SQL Command on a table opens a command that selects from it in the source's
+    ' New SQL Command on a table opens a command that selects from it in the source's
     ' dialect; on the root node the text is empty.
     <Test>
     Public Sub NewSqlCommandSelectsFromTheTable()
@@ -396,7 +396,7 @@ Public Class DataSourceTests
         Return CType(Member(sql, "DisplayedCommand"), DataSourceTextCommand)
     End Function
 
-    ' Job 20: a SELECT shows its rows in the grid; a faulty statement run next shows its error and
+    ' A SELECT shows its rows in the grid; a faulty statement run next shows its error and
     ' is kept as a new command, while the first run keeps its rows.
     <Test>
     Public Sub RunShowsRowsThenAnErrorAndKeepsBothRuns()
@@ -439,7 +439,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Job 21: a saved command reopens from the repository file with its text and rows, and its
+    ' A saved command reopens from the repository file with its text and rows, and its
     ' result alone opens in the plain grid.
     <Test>
     Public Sub SavedCommandReopensWithItsRows()
@@ -464,7 +464,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Job 66: the SQL text keeps the height the splitter gave it when the command opens again.
+    ' The SQL text keeps the height the splitter gave it when the command opens again.
     <Test>
     Public Sub SqlTextHeightComesBackWithTheCommand()
         Dim db As String = NewDatabase(False, 1)
@@ -483,7 +483,7 @@ Public Class DataSourceTests
         DeleteDatabases(db)
     End Sub
 
-    ' Job 25: Map and Execute re-runs a command against the target chosen for its source and keeps
+    ' Map and Execute re-runs a command against the target chosen for its source and keeps
     ' the copy; Execute runs it again on its own source.
     <Test>
     Public Sub MapAndExecuteRunsOnTheChosenSource()

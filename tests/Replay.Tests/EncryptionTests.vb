@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Passphrases, encrypted objects, the default encryption and cached passwords (issue 5).
+''' Passphrases, encrypted objects, the default encryption and cached passwords.
 ''' </summary>
 <TestFixture>
 Public Class EncryptionTests
@@ -196,7 +196,7 @@ Public Class EncryptionTests
 
 #End Region
 
-    ' Job 59: Encryption > New Passphrase stores the passphrase; "Use as default" makes it the
+    ' Encryption > New Passphrase stores the passphrase; "Use as default" makes it the
     ' default the status bar shows.
     <Test>
     Public Sub NewPassphraseIsStoredAndBecomesDefault()
@@ -214,7 +214,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 59: OK is possible only with a description and two equal passphrases.
+    ' OK is possible only with a description and two equal passphrases.
     <Test>
     Public Sub CreatePassphraseNeedsMatchingConfirmation()
         Using t As New TestRepository, f As New CreatePasswordForm(t.Repository)
@@ -231,7 +231,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 59: a stored passphrase can't be changed.
+    ' A stored passphrase can't be changed.
     <Test>
     Public Sub StoredPassphraseCannotBeChanged()
         Using t As New TestRepository
@@ -241,7 +241,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 50: the first start on a repository asks for a default passphrase and encrypts the new
+    ' The first start on a repository asks for a default passphrase and encrypts the new
     ' favorites with it.
     <Test>
     Public Sub FirstFavoritesAreEncryptedWithNewDefault()
@@ -254,7 +254,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 60: Encryption > Show Passphrases lists every passphrase.
+    ' Encryption > Show Passphrases lists every passphrase.
     <Test>
     Public Sub ShowPassphrasesListsEveryPassphrase()
         Using t As TestRepository = NewRepository()
@@ -267,7 +267,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 61: Encryption > Set Default asks for the chosen passphrase, the status bar shows it,
+    ' Encryption > Set Default asks for the chosen passphrase, the status bar shows it,
     ' and the next start asks for it again and restores it.
     <Test>
     Public Sub DefaultEncryptionComesBackAtNextStart()
@@ -289,7 +289,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 61: a wrong passphrase keeps "Set default encryption" open and the default unchanged.
+    ' A wrong passphrase keeps "Set default encryption" open and the default unchanged.
     <Test>
     Public Sub WrongPassphraseKeepsDefaultDialogOpen()
         Using t As TestRepository = NewRepository()
@@ -310,7 +310,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Jobs 61 and 64: cancelled prompts at the start still open the windows, and the cancelled
+    ' Cancelled prompts at the start still open the windows, and the cancelled
     ' session default is cleared with a message.
     <Test>
     Public Sub CancelledPassphraseAtStartStillOpensWindows()
@@ -330,7 +330,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 62: Encryption > Show Usage checks the passphrase and lists the objects encrypted with
+    ' Encryption > Show Usage checks the passphrase and lists the objects encrypted with
     ' it (not their children, not the passphrase).
     <Test>
     Public Sub ShowUsageListsObjectsEncryptedWithPassphrase()
@@ -352,7 +352,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 62: "(No encryption)" lists the objects stored without a passphrase.
+    ' "(No encryption)" lists the objects stored without a passphrase.
     <Test>
     Public Sub NoEncryptionChoiceListsPlainObjects()
         Using t As New TestRepository
@@ -366,7 +366,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 63: "Convert" re-encrypts the selected objects and their children with the chosen
+    ' "Convert" re-encrypts the selected objects and their children with the chosen
     ' passphrase and cypher, and reports the count.
     <Test>
     Public Sub ConvertReencryptsObjectsAndChildren()
@@ -394,7 +394,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 63: each of the four cyphers stores an object that reads back with the passphrase.
+    ' Each of the four cyphers stores an object that reads back with the passphrase.
     <Test>
     Public Sub EachCypherReadsBack()
         Using t As New TestRepository
@@ -412,7 +412,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 64: the password prompt opens an encrypted object only with its passphrase; a wrong or
+    ' The password prompt opens an encrypted object only with its passphrase; a wrong or
     ' cancelled answer is not kept, so the next read asks again.
     <Test>
     Public Sub EncryptedObjectOpensOnlyWithItsPassphrase()
@@ -430,7 +430,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 64: a passphrase is asked for once, whatever number of objects it opens.
+    ' A passphrase is asked for once, whatever number of objects it opens.
     <Test>
     Public Sub PassphraseIsAskedOnce()
         Using t As New TestRepository
@@ -448,7 +448,7 @@ Public Class EncryptionTests
         End Using
     End Sub
 
-    ' Job 17: Data Sources > Passwords lists the sources whose password was asked for, and Delete
+    ' Data Sources > Passwords lists the sources whose password was asked for, and Delete
     ' forgets the selected one after the confirmation.
     <Test>
     Public Sub PasswordsWindowForgetsSelectedSource()
@@ -474,7 +474,7 @@ Public Class EncryptionTests
         Assert.AreEqual(2, asker.Asked)
     End Sub
 
-    ' Job 27: the properties window tells the passphrase and cypher an object is encrypted with.
+    ' The properties window tells the passphrase and cypher an object is encrypted with.
     <Test>
     Public Sub PropertiesTellEncryption()
         Using t As New TestRepository

@@ -20,7 +20,7 @@ Public Class RepositoryTests
 
 #Region " Jobs "
 
-    ' Job 5: a new Standard repository reopens from its file with what was stored.
+    ' A new Standard repository reopens from its file with what was stored.
     <Test>
     Public Sub CreatedRepositoryReopensWithItsObjects()
         Using t As New TestRepository
@@ -33,7 +33,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 3: the Recent tab's Open connects to the repository listed there.
+    ' The Recent tab's Open connects to the repository listed there.
     <Test>
     Public Sub RecentTabOpensTheListedRepository()
         Using t As New TestRepository
@@ -53,7 +53,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 4: a file that isn't there, or isn't a repository, fails to open (the dialog then offers
+    ' A file that isn't there, or isn't a repository, fails to open (the dialog then offers
     ' to create it), and creating it over the file gives a repository.
     <Test>
     Public Sub OpeningAFileThatIsNotARepositoryFails()
@@ -70,7 +70,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 6: the Delete key in the Recent list forgets the selected repository.
+    ' The Delete key in the Recent list forgets the selected repository.
     <Test>
     Public Sub DeleteKeyForgetsARecentRepository()
         Using t As New TestRepository
@@ -93,7 +93,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 1: a .dwb named on the command line opens, with its windows.
+    ' A .dwb named on the command line opens, with its windows.
     <Test>
     Public Sub FileOnTheCommandLineOpens()
         Using t As New TestRepository
@@ -109,7 +109,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 7: Exit keeps the windows' places in the repository, and the next start shows them
+    ' Exit keeps the windows' places in the repository, and the next start shows them
     ' again where they were.
     <Test>
     Public Sub ExitKeepsTheWindowsForTheNextStart()
@@ -129,7 +129,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 8: the export window lists the selection with what it refers to, transitively, and the
+    ' The export window lists the selection with what it refers to, transitively, and the
     ' export copies all of it into the other repository.
     <Test>
     Public Sub ExportCopiesTheSelectionWithWhatItRefersTo()
@@ -153,7 +153,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 14: Delete Connection Details in the Data Sources window deletes the data source.
+    ' Delete Connection Details in the Data Sources window deletes the data source.
     <Test>
     Public Sub DeleteConnectionDetailsRemovesTheDataSource()
         Using t As New TestRepository
@@ -170,7 +170,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 49: Folder > New stores a new folder linked from nowhere.
+    ' Folder > New stores a new folder linked from nowhere.
     <Test>
     Public Sub NewFolderIsStored()
         Using t As New TestRepository
@@ -183,7 +183,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 50: the favorites folder is made once per user, and then takes the default encryption.
+    ' The favorites folder is made once per user, and then takes the default encryption.
     <Test>
     Public Sub FavoritesAreMadeOnceAndTakeTheDefaultEncryption()
         Using t As New TestRepository
@@ -200,7 +200,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 51: the Delete key removes a link from an editable folder, and Copy and Paste add it to
+    ' The Delete key removes a link from an editable folder, and Copy and Paste add it to
     ' another; both are stored.
     <Test>
     Public Sub LinksAreDeletedAndPastedInFolders()
@@ -224,7 +224,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 52: Rename > Rename renames the object and its link.
+    ' Rename > Rename renames the object and its link.
     <Test>
     Public Sub RenameRenamesTheObjectAndTheLink()
         Using t As New TestRepository
@@ -244,7 +244,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 53: Delete Underlying Object is refused for an object another object refers to; the
+    ' Delete Underlying Object is refused for an object another object refers to; the
     ' link stays and an "Other references" window lists the referrer.
     <Test>
     Public Sub DeleteOfAReferencedObjectOpensOtherReferences()
@@ -271,7 +271,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 54: Cleanup Deleted Items drops only the links whose object is gone.
+    ' Cleanup Deleted Items drops only the links whose object is gone.
     <Test>
     Public Sub CleanupDropsOnlyDeadLinks()
         Using t As New TestRepository
@@ -295,7 +295,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 55: the display columns kept in a folder window's memento are shown, with the values
+    ' The display columns kept in a folder window's memento are shown, with the values
     ' of the attributes they name; F5 reloads.
     <Test>
     Public Sub DisplayColumnsShowTheChosenAttributes()
@@ -322,7 +322,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 56: the Quick Report writes one sheet per object of the folder.
+    ' The Quick Report writes one sheet per object of the folder.
     <Test>
     Public Sub QuickReportWritesASheetPerObject()
         Using t As New TestRepository
@@ -339,7 +339,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 57: the search window finds objects by the text typed.
+    ' The search window finds objects by the text typed.
     <Test>
     Public Sub SearchWindowFindsObjects()
         Using t As New TestRepository
@@ -358,7 +358,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 57: the search calendar draws its days; a day picked on it, then a range as a drag
+    ' The search calendar draws its days; a day picked on it, then a range as a drag
     ' picks, becomes the Modified condition and lists what was modified then.
     <Test>
     Public Sub SearchCalendarFindsObjectsModifiedInTheDaysPicked()
@@ -393,7 +393,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 58: Recent Analysis lists the user's objects, newest change first, without system
+    ' Recent Analysis lists the user's objects, newest change first, without system
     ' objects or objects stored as another's child.
     <Test>
     Public Sub RecentAnalysisListsNewestFirst()
@@ -411,7 +411,7 @@ Public Class RepositoryTests
         End Using
     End Sub
 
-    ' Job 68: the Cache Status window shows the cache's figures, and they fall to nothing when the
+    ' The Cache Status window shows the cache's figures, and they fall to nothing when the
     ' cache is flushed.
     <Test>
     Public Sub CacheStatusShowsAndFlushes()

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
-''' Issue 8: segmentation models, rule editors and rule filters (jobs 23, 38-43), over the stored
+''' Segmentation models, rule editors and rule filters, over the stored
 ''' result of "select * from SALES" run against a Firebird Embedded data source.
 ''' </summary>
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
@@ -183,7 +183,7 @@ Public Class RuleTreeTests
 
 #Region "Jobs"
 
-    ' Job 38: Segment... on the result in Recent Analysis opens the explorer on its stored rows.
+    ' Segment... on the result in Recent Analysis opens the explorer on its stored rows.
     <Test>
     Public Sub SegmentOpensExplorerOverStoredResult()
         Dim rfc As RepositoryFolderControl = All(Of RepositoryFolderControl)(main.MdiChildren.First(Function(c) c.Text = "Recent Analysis"))(0)
@@ -196,7 +196,7 @@ Public Class RuleTreeTests
         Assert.IsNotNull(Card(f, "New Segmentation"))
     End Sub
 
-    ' Job 39: Segment New Snapshot... on a table stores a Table Snapshot and segments its rows.
+    ' Segment New Snapshot... on a table stores a Table Snapshot and segments its rows.
     <Test>
     Public Sub SnapshotOfTableOpensExplorerOnItsRows()
         Dim b As New DataSourceObjectBrowserForm(ds)
@@ -212,7 +212,7 @@ Public Class RuleTreeTests
         Assert.AreEqual(10, Editor(f).SourceTable.Rows.Count)
     End Sub
 
-    ' Job 40: a card's Add Sub Rule panel adds a rule per value; Edit Sub Rules cuts one away.
+    ' A card's Add Sub Rule panel adds a rule per value; Edit Sub Rules cuts one away.
     <Test>
     Public Sub AddSubRulePerValueThenCutOneInEditSubRules()
         Dim f As RuleTreeExplorerSplineForm = Segment()
@@ -239,7 +239,7 @@ Public Class RuleTreeTests
         Assert.IsFalse(All(Of RuleTreeStatisticsSummaryUserControl)(f).Any(Function(c) Ctl(Of TextBox)(c, "DescTextBox").Text = "Null"))
     End Sub
 
-    ' Job 40: the Add Sub Rule window holds all its controls, however its host scales it, and
+    ' The Add Sub Rule window holds all its controls, however its host scales it, and
     ' Cancel closes it.
     <Test>
     Public Sub AddSubRuleWindowShowsAllItsControls()
@@ -254,7 +254,7 @@ Public Class RuleTreeTests
         Assert.IsTrue(host.IsDisposed)
     End Sub
 
-    ' Job 41: Save stores the model; reopened, its rules, conditions and aggregates still hold.
+    ' Save stores the model; reopened, its rules, conditions and aggregates still hold.
     <Test>
     Public Sub SavedModelReopensWithItsRules()
         Dim f As RuleTreeExplorerSplineForm = Segment()
@@ -276,7 +276,7 @@ Public Class RuleTreeTests
         Assert.AreEqual(2, ed2.RuleTree.DataAggregates.Count)
     End Sub
 
-    ' Job 42: Create model for checked nodes, mapped onto SALES and run, stores a Model Execution.
+    ' Create model for checked nodes, mapped onto SALES and run, stores a Model Execution.
     <Test>
     Public Sub CheckedRulesRunAsSqlAgainstTheMappedTable()
         Dim f As RuleTreeExplorerSplineForm = Segment()
@@ -302,7 +302,7 @@ Public Class RuleTreeTests
         Assert.AreEqual(3, run.Result.Rows.Count)
     End Sub
 
-    ' Job 43: a Model Execution opens with its rows and SQL, and Execute runs it again as a new one.
+    ' A Model Execution opens with its rows and SQL, and Execute runs it again as a new one.
     <Test>
     Public Sub ModelExecutionShowsRowsAndReruns()
         Dim tree As New RuleTree With {.Description = "Apple model"}
@@ -321,7 +321,7 @@ Public Class RuleTreeTests
         StringAssert.StartsWith("4/4 Rows", All(Of StatusStrip)(uc)(0).Items("RowCountToolStripLabel").Text)
     End Sub
 
-    ' Job 23: Filter in a SQL result opens a rule tree; checking a rule narrows the grid to its rows.
+    ' Filter in a SQL result opens a rule tree; checking a rule narrows the grid to its rows.
     <Test>
     Public Sub FilterWindowNarrowsSqlResultToCheckedRule()
         Dim editorForm As Form = EditorFormFactory.OpenDefaultEditor(cmd)

@@ -4,7 +4,7 @@ Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
 ''' Database creation, the byte viewer, the metadata explorers, the driver preferences and the
-''' installer's activation step (issue 10: jobs 16, 18, 71-76). Nothing here sends the licence
+''' installer's activation step. Nothing here sends the licence
 ''' forms' requests to the vendor.
 ''' </summary>
 <TestFixture>
@@ -72,9 +72,9 @@ Public Class ToolsTests
 
 #End Region
 
-#Region " Database creation (71, 72) "
+#Region " Database creation "
 
-    ' Job 71: OK creates the embedded database and opens the editor for its new data source.
+    ' OK creates the embedded database and opens the editor for its new data source.
     <Test>
     Public Sub CreateFirebirdDatabaseMakesTheFileAndItsDataSource()
         Dim file As String = Path.Combine(_folder, "made.fdb")
@@ -113,7 +113,7 @@ Public Class ToolsTests
         End Using
     End Sub
 
-    ' Job 72: the SQL Server source stays behind the Community Edition check.
+    ' The SQL Server source stays behind the Community Edition check.
     <Test>
     Public Sub CreateSqlServerDatabaseStopsAtTheCommunityEditionCheck()
         Dim f As New CreateDatabaseSqlServerForm
@@ -130,9 +130,9 @@ Public Class ToolsTests
 
 #End Region
 
-#Region " Byte viewer (73) "
+#Region " Byte viewer "
 
-    ' Job 73: Tools > File Viewer shows a file's bytes, in each display type.
+    ' Tools > File Viewer shows a file's bytes, in each display type.
     <Test>
     Public Sub FileViewerShowsTheBytesInTheChosenDisplayType()
         Dim file As String = Path.Combine(_folder, "sample.bin")
@@ -165,9 +165,9 @@ Public Class ToolsTests
 
 #End Region
 
-#Region " Metadata explorers (16) "
+#Region " Metadata explorers "
 
-    ' Job 16: F1's ADO browser lists the driver's schema collections and shows the one chosen.
+    ' F1's ADO browser lists the driver's schema collections and shows the one chosen.
     <Test>
     Public Sub AdoMetadataBrowserShowsTheFirebirdTables()
         Dim b As New ADOMetadataBrowser(NewDatabase())
@@ -198,7 +198,7 @@ Public Class ToolsTests
 
 #End Region
 
-#Region " Connection options (18) "
+#Region " Connection options "
 
     ''' <summary>Shows the options, types rows into the grid's new-row line as the user does,
     ''' leaving the last cell's edit open, then clicks the button.</summary>
@@ -218,7 +218,7 @@ Public Class ToolsTests
         CType(Member(f, button), Button).PerformClick()
     End Sub
 
-    ' Job 18: OK keeps the row being added, and the driver manager then allows only its driver.
+    ' OK keeps the row being added, and the driver manager then allows only its driver.
     <Test>
     Public Sub ConnectionOptionsRestrictTheDriversChosen()
         Dim ds As New FirebirdEmbeddedDataSource(Path.Combine(_folder, "x.fdb"))
@@ -264,9 +264,9 @@ Public Class ToolsTests
 
 #End Region
 
-#Region " Installer action (74-76) "
+#Region " Installer action "
 
-    ' Jobs 74 and 76: the install draws the logo, asks for activation and, cancelled, aborts
+    ' The install draws the logo, asks for activation and, cancelled, aborts
     ' without writing Preferences.ini; the uninstall removes the logo again.
     <Test>
     Public Sub CancelledActivationAbortsTheInstallAndUninstallCleansUp()
@@ -303,7 +303,7 @@ Public Class ToolsTests
         Assert.IsFalse(ok.Enabled, "not agreed")
     End Sub
 
-    ' Job 75: Get License opens the key request form (its OK, which asks the vendor, isn't run).
+    ' Get License opens the key request form (its OK, which asks the vendor, isn't run).
     <Test>
     Public Sub GetLicenseOpensTheKeyRequestForm()
         Dim f As New LicensingForm

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Tracing, window and grid memory, the host windows, row highlighting and the Debug and Help
-''' menus (issue 7).
+''' menus.
 ''' </summary>
 <TestFixture>
 Public Class UITests
@@ -60,7 +60,7 @@ Public Class UITests
 
 #End Region
 
-    ' Job 2: /DEBUG, in any letter case, shows the Debug menu.
+    ' /DEBUG, in any letter case, shows the Debug menu.
     <Test>
     Public Sub DebugSwitchShowsDebugMenu()
         Using t As TestRepository = NewRepository()
@@ -70,7 +70,7 @@ Public Class UITests
         End Using
     End Sub
 
-    ' Job 69: Debug > Repository Info shows the Firebird information of the repository.
+    ' Debug > Repository Info shows the Firebird information of the repository.
     <Test>
     Public Sub RepositoryInfoShowsFirebirdMonitor()
         Using t As TestRepository = NewRepository()
@@ -88,7 +88,7 @@ Public Class UITests
         End Using
     End Sub
 
-    ' Job 70: Help > About names the edition and the assembly.
+    ' Help > About names the edition and the assembly.
     <Test>
     Public Sub AboutNamesEditionAndAssembly()
         Using t As TestRepository = NewRepository()
@@ -100,7 +100,7 @@ Public Class UITests
         End Using
     End Sub
 
-    ' Job 22: the result grid's menu offers the grid views, Next Selection, Quick Statistics and a
+    ' The result grid's menu offers the grid views, Next Selection, Quick Statistics and a
     ' viewer for each byte array column.
     <Test>
     Public Sub ResultGridToolsWork()
@@ -134,7 +134,7 @@ Public Class UITests
         g.FindForm.Close()
     End Sub
 
-    ' Job 24: rows selected in one view of an object are selected in its other views, and not in
+    ' Rows selected in one view of an object are selected in its other views, and not in
     ' views of other objects.
     <Test>
     Public Sub SelectedRowsAreHighlightedInOtherViews()
@@ -181,7 +181,7 @@ Public Class UITests
         g.FindForm.Close()
     End Sub
 
-    ' Job 26: Show History lists every version of the object and nothing else.
+    ' Show History lists every version of the object and nothing else.
     <Test>
     Public Sub ShowHistoryListsTheVersions()
         Using t As TestRepository = NewRepository()
@@ -200,7 +200,7 @@ Public Class UITests
         End Using
     End Sub
 
-    ' Job 27: Properties shows the object's search attributes and its storage, in one window per
+    ' Properties shows the object's search attributes and its storage, in one window per
     ' object.
     <Test>
     Public Sub PropertiesShowAttributesAndStorage()
@@ -220,7 +220,7 @@ Public Class UITests
         End Using
     End Sub
 
-    ' Job 65: a regular expression rule added in Tools > Highlighting colours the matching cells.
+    ' A regular expression rule added in Tools > Highlighting colours the matching cells.
     <Test>
     Public Sub HighlightingRuleColoursMatchingCells()
         Dim upf As New UserPropertiesForm
@@ -243,7 +243,7 @@ Public Class UITests
         End Try
     End Sub
 
-    ' Jobs 66 and 65: a window's place, the main window's size and the highlighting rules come
+    ' A window's place, the main window's size and the highlighting rules come
     ' back after the window and the program are closed and opened again.
     <Test>
     Public Sub LayoutAndRulesComeBackAfterRestart()
@@ -340,7 +340,7 @@ Public Class UITests
         StringAssert.DoesNotContain("silent", sw.ToString)
     End Sub
 
-    ' Job 67: Trace Settings sends the trace to the log file and to a trace window until Stop All.
+    ' Trace Settings sends the trace to the log file and to a trace window until Stop All.
     <Test>
     Public Sub TraceGoesToLogFileAndWindowUntilStopAll()
         Dim file As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString("N") & ".log")
