@@ -4,10 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Data.OleDb
 
 
-Imports Replay.ComponentModel
 Imports Replay.DataSource
-Imports Replay.DataSource.DataSource
-Imports encode = Replay.DdlEncoder
 
 Imports FirebirdSql.Data.FirebirdClient
 Imports FirebirdSql.Data.Isql
@@ -33,7 +30,7 @@ Public Class FirebirdEmbeddedRepositoryBuilder
     End Sub
 
     Private Shared Sub ShutDownEmbeddedRepository(ByVal filename As String)
-        ShutDownEmbeddedRepository(CType(New FirebirdEmbeddedDataSource(filename), DataSource))
+        ShutDownEmbeddedRepository(New FirebirdEmbeddedDataSource(filename))
     End Sub
 
     ''' <summary>

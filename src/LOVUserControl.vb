@@ -1,7 +1,6 @@
 #Region "Usings"
 
 Imports C1.Win.C1TrueDBGrid
-Imports Replay.DataSourceMetaHash
 
 
 #End Region
@@ -100,7 +99,7 @@ Public Class LOVUserControl
 
         setupTabPagesOnInit()
 
-        RowHighlightManager.Attach(CType(Me, IHighlightRows), ParentForm)
+        RowHighlightManager.Attach(Me, ParentForm)
 
         ToolStripHelper.ManageExpandingToolStripItem(Me.DescToolStripUserControl)
         populateForm()

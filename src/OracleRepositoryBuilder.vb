@@ -4,10 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Data.OleDb
 
 
-Imports Replay.ComponentModel
 Imports Replay.DataSource
-Imports Replay.DataSource.DataSource
-Imports encode = Replay.DdlEncoder
 
 Imports FirebirdSql.Data.FirebirdClient
 Imports FirebirdSql.Data.Isql
@@ -55,7 +52,7 @@ Public Class OracleRepositoryBuilder
 
     Public Shared Function NewDataSource() As OracleDataSource
         Dim ds As New OracleDataSource()
-        ds.ConnectionType = "Native"
+        ds.ConnectionType = DataSource.DriverTypeNative
         Return ds
     End Function
 

@@ -57,8 +57,7 @@ Public Class SerializationHelper
         If TypeOf o Is CompactDataSetRepositoryObject Then
             stat.SerializationMethod = SerializationMethod.XMLCompactDataSet
             Dim bw As BinaryWriter = New BinaryWriter(writer)
-            Dim tmp As CompactDataSetRepositoryObject = CType(o, CompactDataSetRepositoryObject)
-            Cerealizer.Cerealize(tmp.DataSet, bw)
+            Cerealizer.Cerealize(CType(o, CompactDataSetRepositoryObject).DataSet, bw)
             bw.Flush()
         End If
         ser.Serialize(writer, o)
@@ -114,7 +113,7 @@ Public Class SerializationHelper
             ' CompactDataSetRepositoryObject.
             CType(result, CompactDataSetRepositoryObject).DataSet = ds
         Else
-            result = CType(ser.Deserialize(reader), Object)
+            result = ser.Deserialize(reader)
         End If
         reader.Close()
 
@@ -245,7 +244,7 @@ Public Class SerializationHelper
         Public Property Font() As Font
             Get
                 ' Style starts as Regular (0) and each set flag is ORed in.
-                Dim fs As FontStyle = CType(0, FontStyle)
+                Dim fs As FontStyle = FontStyle.Regular
                 If Bold Then
                     fs = fs Or FontStyle.Bold
                 End If
@@ -282,8 +281,7 @@ Public Class SerializationHelper
             ' Any failure is logged and Nothing is returned, so callers cannot tell an error
             ' from a Nothing result.
             ser.Serialize(writer, o)
-            Dim result As String = writer.ToString()
-            Return result
+            Return writer.ToString()
         Catch ex As Exception
             TraceLog.Log(ex)
             Return Nothing
@@ -314,7 +312,7 @@ Public Class SerializationHelper
             Dim formatter As BinaryFormatter = New BinaryFormatter()
             ' Returns True only if BinaryFormatter can write the whole object graph. The graph
             ' is fully serialized into memory to find out.
-            formatter.Serialize(ms, CType(obj, Object))
+            formatter.Serialize(ms, obj)
             Return True
         Catch e As Exception
             Return False
