@@ -1,5 +1,5 @@
 ' Stand-in for Microsoft SQL Server Compact's ADO.NET provider (System.Data.SqlServerCe), written
-' from Replay's caller (src/DataAccessFactory.vb, NativeSqlServerCompactDataAccessFactory). The
+' from Replay's caller (src/NativeSqlServerCompactDataAccessFactory.vb). The
 ' engine can't be had here, so these are plain System.Data.Common classes with no engine behind
 ' them: a connection, command, data adapter and parameter can be made and filled in as the
 ' caller does, but opening the connection fails with a plain message, and so does anything that
