@@ -104,13 +104,7 @@ Public Class ComparisonWizardForm
             ' Runs in Finally so the form always closes, even when a command fails; comparisons
             ' built before the failure are still shown. Invoke blocks this thread until WakeUp
             ' returns.
-            Try
-                Me.Invoke(New ThreadStart(AddressOf WakeUp)) 'the rest must be done on the main thread
-            Catch ex As ObjectDisposedException
-                TraceLog.Log(ex)
-            Catch ex As InvalidOperationException
-                TraceLog.Log(ex)
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New ThreadStart(AddressOf WakeUp)) 'the rest must be done on the main thread
         End Try
     End Sub
 

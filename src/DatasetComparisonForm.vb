@@ -284,11 +284,7 @@ Public Class DatasetComparisonForm
         Finally
             ' This is in Finally so the UI is always re-enabled, even when Execute throws. Invoke
             ' runs wakeUp on the UI thread.
-            Try
-                If Not IsDisposed Then Invoke(New System.Threading.ThreadStart(AddressOf wakeUp))
-            Catch ex As ObjectDisposedException
-            Catch ex As InvalidOperationException
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New System.Threading.ThreadStart(AddressOf wakeUp))
         End Try
     End Sub
 

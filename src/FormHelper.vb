@@ -3,6 +3,18 @@ Public Class FormHelper
 
 #Region "static"
     ''' <summary>
+    ''' Runs method on c's UI thread from a worker thread. When the user has closed c meanwhile,
+    ''' Invoke throws and the call is only logged: there is nothing left to update.
+    ''' </summary>
+    Public Shared Sub InvokeUnlessClosed(ByVal c As Control, ByVal method As [Delegate], ByVal ParamArray args() As Object)
+        Try
+            c.Invoke(method, args)
+        Catch ex As InvalidOperationException
+            TraceLog.Log(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' True only if every child really closed. A child that cancels its closing stays open and
     ''' makes the result False.
     ''' </summary>

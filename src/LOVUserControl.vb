@@ -397,12 +397,7 @@ Public Class LOVUserControl
         Catch ex As Exception
             TraceLog.Log(ex)
         Finally
-            Try
-                Me.Invoke(New Threading.ThreadStart(AddressOf workerThreadEnd))
-            Catch ex As InvalidOperationException
-                ' The editor has been closed; there is nothing to refresh.
-                TraceLog.Log(ex)
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New Threading.ThreadStart(AddressOf workerThreadEnd))
         End Try
     End Sub
 
@@ -593,12 +588,7 @@ Public Class LOVUserControl
             TraceLog.Log(ex)
         Finally
             ' Always call back into UI thread to open the drilldown
-            Try
-                Me.Invoke(New DrillInNewThreadCompleteDelegate(AddressOf DrillInNewThreadComplete), New Object() {d})
-            Catch ex As InvalidOperationException
-                ' The editor has been closed; the drilldown is not opened.
-                TraceLog.Log(ex)
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New DrillInNewThreadCompleteDelegate(AddressOf DrillInNewThreadComplete), New Object() {d})
         End Try
     End Sub
 

@@ -403,11 +403,7 @@ Public Class RepositoryObjectMappingForm
 
         Finally
             ' Invoke blocks this thread until the result tab has been built on the UI thread.
-            Try
-                Invoke(New Threading.ThreadStart(AddressOf AddExecutionResultTab))
-            Catch ex As InvalidOperationException
-                ' The form has been closed; there is no tab to add.
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New Threading.ThreadStart(AddressOf AddExecutionResultTab))
         End Try
     End Sub
 

@@ -195,12 +195,7 @@ Partial Public Class SqlCommandControl
         Finally
             ' Runs even when Execute or Persist throws, so threadFinished always runs on the UI
             ' thread and re-enables the controls.
-            Try
-                Me.Invoke(New System.Threading.ThreadStart(AddressOf threadFinished))
-            Catch ex As InvalidOperationException
-                ' The editor has been closed; there are no controls to re-enable.
-                TraceLog.Log(ex)
-            End Try
+            FormHelper.InvokeUnlessClosed(Me, New System.Threading.ThreadStart(AddressOf threadFinished))
         End Try
     End Sub
 
