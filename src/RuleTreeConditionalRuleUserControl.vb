@@ -55,7 +55,6 @@ Public Class RuleTreeConditionalRuleUserControl
                 Me.ConditionsTabControl.TabPages.Remove(oldPage)
                 oldPage.Dispose()
             Loop
-            Me.ConditionsTabControl.TabPages.Clear()
             If TypeOf _rule Is RuleTreeConditionalRule Then
                 buildRuleTabPage(_rule)
             End If
