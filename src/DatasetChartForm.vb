@@ -77,7 +77,7 @@ Public Class DatasetChartForm
     Private Sub PropFormFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         ' When the user closes the properties window it is hidden instead, so the panel and its
         ' controls survive for the next show.
-        If Not ThisFormClosing Then
+        If Not ThisFormClosing AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             ShowPropertiesForm(False)
         End If
@@ -180,7 +180,8 @@ Public Class DatasetChartForm
     Private Sub DataSetChartForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
 
-            ' Yes saves and then closes. A failed save is only logged and the form still closes.
+            ' Yes saves and then closes. A failed save is logged and the form stays open with its
+            ' edits.
             If HasChanges Then
                 Dim ans As MsgBoxResult = MessageBoxes.SaveChangesYNC(_dsc.Description)
                 If ans = MsgBoxResult.Cancel Then
@@ -189,6 +190,10 @@ Public Class DatasetChartForm
                 End If
                 If ans = MsgBoxResult.Yes Then
                     SaveChart()
+                    If HasChanges Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 End If
             End If
 

@@ -228,10 +228,11 @@ Public Class DatasetMergeUserControl
             ' gridCellChange sets this text too. The comparison stops that from renaming and
             ' rebinding when nothing changed.
             If Me._merge.Column(colIndex).Name <> colName Then
-                Me._merge.Column(colIndex).Name = colName
                 ' RemoveOutputColumn finds the mapping column by name, so both names must change
-                ' together.
+                ' together. The mapping column goes first: a name another column holds throws
+                ' there and leaves both unchanged.
                 Me._merge.ColumnMapping.Columns(colIndex).ColumnName = colName
+                Me._merge.Column(colIndex).Name = colName
                 Me.ColumnsGrid.Rebind(False)
             End If
         Catch ex As Exception
@@ -409,8 +410,9 @@ Public Class DatasetMergeUserControl
         End Property
         Public Sub AddOutputColumn(ByVal oc As OutputColumn)
 
-            Me.Columns.Add(oc)
+            ' A name the mapping already holds throws here, before the output list changes.
             Dim col As DataColumn = Me.ColumnMapping.Columns.Add(oc.Name, GetType(String))
+            Me.Columns.Add(oc)
 
             ' Mapping rows are created only when the first output column arrives, because a
             ' DataTable needs a column before rows are useful.

@@ -81,7 +81,7 @@ Public Class RepositorySearchPane
 	End Sub
 
 	Private Sub SearchTextDragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles SearchStringRichTextBox.DragEnter
-		If e.Data.GetDataPresent(DataFormats.Text) Then
+		If e.Data.GetDataPresent(DataFormats.Text) OrElse e.Data.GetDataPresent(GetType(RepositoryObjectHandleCollection)) Then
 			e.Effect = DragDropEffects.Copy
 		End If
 	End Sub
@@ -92,6 +92,7 @@ Public Class RepositorySearchPane
 		ElseIf e.Data.GetDataPresent(GetType(RepositoryObjectHandleCollection)) Then
 			e.Effect = DragDropEffects.Copy
 		End If
+		PasteSearchFromDataObject(e.Data)
 	End Sub
 
 	Private Sub PasteSearchFromDataObject(ByVal dobj As IDataObject)

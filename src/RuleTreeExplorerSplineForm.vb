@@ -53,8 +53,8 @@ Public Class RuleTreeExplorerSplineForm
     End Sub
 
     ''' <summary>
-    ''' Yes saves, Cancel keeps the form open, No closes and drops the edits. Any error is ignored
-    ''' so closing is not blocked.
+    ''' Yes saves, Cancel keeps the form open, No closes and drops the edits. A save that fails
+    ''' keeps the form open with its edits; any other error is ignored so closing is not blocked.
     ''' </summary>
     Private Sub RuleTreeExplorerSplineForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -62,6 +62,7 @@ Public Class RuleTreeExplorerSplineForm
                 Dim ans As MsgBoxResult = MessageBoxes.SaveChangesYNC(_rtd.Description)
                 If ans = MsgBoxResult.Yes Then
                     saveChanges()
+                    e.Cancel = HasChanges
                 ElseIf ans = MsgBoxResult.Cancel Then
                     e.Cancel = True
                 End If
@@ -130,7 +131,7 @@ Public Class RuleTreeExplorerSplineForm
             ' The mapping gets a clone, not the tree this form edits.
             Dim rtWhere As RuleTree = _rtd.RuleTree.DeepClone
             Dim dsrc As New DataSourceRuleTreeCommand(rtWhere)
-            Dim d As New RepositoryObjectMappingForm(Repository.DefaultRepository, dsrc)
+            Dim d As New RepositoryObjectMappingForm(_rep, dsrc)
             ' Opens as a sibling window under the same MDI parent.
             d.MdiParent = MdiParent
             d.Show()

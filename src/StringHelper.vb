@@ -126,8 +126,8 @@ Public Class StringHelper
     Public Shared Function ToHexString(ByVal bytes() As Byte) As String
         Dim sb As New System.Text.StringBuilder
         For i As Integer = 0 To bytes.Length - 1
-            ' Format "x" has no padding, so byte 10 appends "a" and byte 255 appends "ff".
-            sb.Append(bytes(i).ToString("x"))
+            ' Two digits a byte, so byte 10 appends "0a" and byte 255 appends "ff".
+            sb.Append(bytes(i).ToString("x2"))
         Next
         Return sb.ToString
     End Function

@@ -230,6 +230,32 @@ Public Class AnalysisTests
         Assert.AreEqual(left.Identifier, saved.Series(0).SourceIdentifier.Identifier)
     End Sub
 
+    ' Yes to saving at close, when the save fails (its passphrase prompt cancelled), keeps the
+    ' chart open with its edits; the properties window, hidden by its own close box, closes
+    ' with the main window.
+    <Test>
+    Public Sub ChartStaysOpenWhenItsSaveFails()
+        Click(main, "ToolsChartMenuItem")
+        Dim f As DatasetChartForm = Newest(Of DatasetChartForm)()
+        Drop(Member(f, "Chart"), left)
+        Dim chart As RepositoryObject = CType(Member(f, "_dsc"), RepositoryObject)
+        chart.EncryptionSettings = UnknownPassphrase()
+        Pressing(AddressOf f.Close, "Yes", "Cancel")
+        Assert.IsFalse(f.IsDisposed)
+        chart.EncryptionSettings = New EncryptionSettings
+        Pressing(AddressOf f.Close, "Yes")
+        Assert.IsTrue(f.IsDisposed)
+
+        Click(main, "ToolsChartMenuItem")
+        Dim props As Form = CType(Invoke(Newest(Of DatasetChartForm)(), "PropertiesForm"), Form)
+        Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+        Raise(props, "OnFormClosing", closing)
+        Assert.IsTrue(closing.Cancel)
+        closing = New FormClosingEventArgs(CloseReason.MdiFormClosing, False)
+        Raise(props, "OnFormClosing", closing)
+        Assert.IsFalse(closing.Cancel)
+    End Sub
+
     ' Two results chart as two bar series over the names of both (x NAME, y ID).
     <Test>
     Public Sub ChartOfTwoResultsSharesOneCategoryAxis()
@@ -573,6 +599,10 @@ Public Class AnalysisTests
         FolderMenu("&Merge...", left, right)
         Dim uc As DatasetMergeUserControl = Hosted(Of DatasetMergeUserControl)().First
         CType(Member(uc, "ColumnsGrid"), C1TrueDBGrid).Col = 3
+        ' A name another column holds is refused, by the output column and its mapping alike.
+        CType(Member(uc, "ColumnNameTextBox"), TextBox).Text = "ID"
+        Dim merge As DatasetMergeUserControl.RepositoryResultDataTableMerger = CType(Member(uc, "_merge"), DatasetMergeUserControl.RepositoryResultDataTableMerger)
+        Assert.AreEqual("AMOUNT AMOUNT", merge.Column(3).Name & " " & merge.ColumnMapping.Columns(3).ColumnName)
         For i As Integer = 1 To "B_AMOUNT".Length
             CType(Member(uc, "ColumnNameTextBox"), TextBox).Text = "B_AMOUNT".Substring(0, i)
         Next
@@ -593,6 +623,8 @@ Public Class AnalysisTests
         m.ColumnMapping.Rows(0)("WHO") = "NAME"
         m.ColumnMapping.Rows(0)("NUM") = "AMOUNT"
         m.ColumnMapping.Rows(1)("NUM") = "NAME"
+        ' A second output column of a name already taken is refused and leaves the mapping whole.
+        Assert.Throws(Of DuplicateNameException)(Sub() m.AddOutputColumn(New DatasetMergeUserControl.RepositoryResultDataTableMerger.OutputColumn With {.Name = "WHO", .Type = GetType(String)}))
         Dim r As DataTable = m.Merge
         Assert.AreEqual("Ann,Bob,Cid,Dan,Eve,Fay,Gus,,,,,,", Values(r, "WHO"))
         Assert.AreEqual("10,20,30,40,50,60,70,,,,,,", Values(r, "NUM"))

@@ -354,6 +354,17 @@ Public Class RepositoryTests
                 Dim found As RepositoryObjectHandleCollection = Find(Of RepositoryFolderControl)(pane, "WorkbookFolderControl").Folder.Items
                 Assert.AreEqual(1, found.Count)
                 Assert.AreEqual("Alpha", found(0).Description)
+
+                ' The folder dragged from the list onto the box becomes a query of its attributes.
+                Dim box As RichTextBox = Find(Of RichTextBox)(pane, "SearchStringRichTextBox")
+                box.Text = ""
+                Dim drag As New DragEventArgs(New DataObject(found), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+                Run(box, "OnDragEnter", drag)
+                Assert.AreEqual(DragDropEffects.Copy, drag.Effect)
+                Run(box, "OnDragDrop", drag)
+                Find(Of Button)(pane, "SearchButton").PerformClick()
+                found = Find(Of RepositoryFolderControl)(pane, "WorkbookFolderControl").Folder.Items
+                Assert.AreEqual("Alpha", String.Join(",", found.Cast(Of RepositoryObjectHandle).Select(Function(h) h.Description)))
             End Using
         End Using
     End Sub

@@ -276,6 +276,35 @@ Public Class RuleTreeTests
         Assert.AreEqual(2, ed2.RuleTree.DataAggregates.Count)
     End Sub
 
+    ' Yes to saving at close, when the save fails (its passphrase prompt cancelled), keeps the
+    ' model open with its edits.
+    <Test>
+    Public Sub ModelStaysOpenWhenItsSaveFails()
+        Dim f As RuleTreeExplorerSplineForm = Segment()
+        AddRegionRules(Editor(f))
+        f.HasChanges = True
+        CType(Member(f, "_rtd"), RepositoryObject).EncryptionSettings = UnknownPassphrase()
+        Pressing(AddressOf f.Close, "Yes", "Cancel")
+        Assert.IsFalse(f.IsDisposed)
+        Assert.IsTrue(f.HasChanges)
+    End Sub
+
+    ' Create model works in the model's own repository, whichever repository is the default.
+    <Test>
+    Public Sub ModelMappingOpensOnTheModelsRepository()
+        Dim f As RuleTreeExplorerSplineForm = Segment()
+        Try
+            Using other As New TestRepository
+                Tool(f, "CreateXMToolStripButton").PerformClick()
+                Dim map As RepositoryObjectMappingForm = Opened(Of RepositoryObjectMappingForm)()
+                map.Close()
+                Assert.AreSame(rep, Member(map, "Repository"))
+            End Using
+        Finally
+            Repository.DefaultRepository = rep
+        End Try
+    End Sub
+
     ' Create model for checked nodes, mapped onto SALES and run, stores a Model Execution.
     <Test>
     Public Sub CheckedRulesRunAsSqlAgainstTheMappedTable()

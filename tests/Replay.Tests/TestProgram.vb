@@ -49,6 +49,36 @@ Friend Module TestProgram
         Return o.GetType.GetField(name, flags).GetValue(o)
     End Function
 
+    ''' <summary>
+    ''' Runs the action, pressing in each modal window it opens the button named next, as a user
+    ''' answers a message box or cancels a password prompt.
+    ''' </summary>
+    Friend Sub Pressing(ByVal action As Action, ByVal ParamArray buttons As String())
+        Dim queue As New Queue(Of String)(buttons)
+        Dim seen As New List(Of Form)(Application.OpenForms.Cast(Of Form))
+        Using tm As New Timer With {.Interval = 100}
+            AddHandler tm.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                        If seen.Contains(f) OrElse Not f.Modal OrElse queue.Count = 0 Then Continue For
+                                        seen.Add(f)
+                                        Dim name As String = queue.Dequeue
+                                        ButtonsOf(f).First(Function(b) b.Text.Replace("&", "") = name).PerformClick()
+                                    Next
+                                End Sub
+            tm.Start()
+            action()
+        End Using
+    End Sub
+
+    Private Function ButtonsOf(ByVal c As Control) As IEnumerable(Of Button)
+        Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(child) ButtonsOf(child)))
+    End Function
+
+    ''' <summary>Encryption with a passphrase whose password the repository has not been given.</summary>
+    Friend Function UnknownPassphrase() As EncryptionSettings
+        Return New EncryptionSettings(New RepositoryObjectHandle(New RepositoryPassphraseChallenge), CryptoProvider.AES)
+    End Function
+
     Friend Function OpenForm(ByVal title As String) As Form
         Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
     End Function
